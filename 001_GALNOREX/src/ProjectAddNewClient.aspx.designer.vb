@@ -175,9 +175,9 @@ Partial Public Class ProjectAddNewClient
     '''<remarks>
     '''Auto-generated property.
     '''</remarks>
-    Protected Shadows ReadOnly Property ApplicationInstance() As Global.ASP.global_asax
+    Protected Shadows ReadOnly Property ApplicationInstance() As ASP.global_asax
         Get
-            Return CType(Me.Context.ApplicationInstance, Global.ASP.global_asax)
+            Return CType(Me.Context.ApplicationInstance, ASP.global_asax)
         End Get
     End Property
 End Class

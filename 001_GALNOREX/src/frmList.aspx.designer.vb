@@ -68,9 +68,9 @@ Partial Public Class frmList
     '''<remarks>
     '''Auto-generated property.
     '''</remarks>
-    Protected ReadOnly Property ApplicationInstance() As Global.ASP.global_asax
+    Protected ReadOnly Property ApplicationInstance() As ASP.global_asax
         Get
-            Return CType(Me.Context.ApplicationInstance, Global.ASP.global_asax)
+            Return CType(Me.Context.ApplicationInstance, ASP.global_asax)
         End Get
     End Property
 

@@ -183,9 +183,9 @@ Partial Public Class UserPreference
     '''<remarks>
     '''Auto-generated property.
     '''</remarks>
-    Protected ReadOnly Property ApplicationInstance() As Global.ASP.global_asax
+    Protected ReadOnly Property ApplicationInstance() As ASP.global_asax
         Get
-            Return CType(Context.ApplicationInstance, Global.ASP.global_asax)
+            Return CType(Context.ApplicationInstance, ASP.global_asax)
         End Get
     End Property
 End Class

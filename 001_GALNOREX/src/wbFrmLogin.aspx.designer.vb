@@ -193,9 +193,9 @@ Partial Public Class wbFrmLogin
     '''<remarks>
     '''Auto-generated property.
     '''</remarks>
-    Protected ReadOnly Property ApplicationInstance() As Global.ASP.global_asax
+    Protected ReadOnly Property ApplicationInstance() As ASP.global_asax
         Get
-            Return CType(Global.System.Web.HttpContext.Current.ApplicationInstance, Global.ASP.global_asax)
+            Return CType(Global.System.Web.HttpContext.Current.ApplicationInstance, ASP.global_asax)
         End Get
     End Property
 End Class

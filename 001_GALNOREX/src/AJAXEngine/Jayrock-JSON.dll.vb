@@ -407,36 +407,6 @@ Public Class GetDataTables
     End Function
 
 
-    Private Function gf_GetDataTable( _
-    ByRef pcnGlobal As OleDb.OleDbConnection, ByVal SQL As String, _
-    ByVal pCurrentPage As Int16, ByVal pPageSize As Int16, ByVal maxRecords As Integer, Optional ByVal GetAllRows As Boolean = False) As DataTable
-
-        Dim da As OleDb.OleDbDataAdapter = New OleDb.OleDbDataAdapter(SQL, pcnGlobal)
-        Dim ds As DataSet = New DataSet
-        Dim dt As DataTable = New DataTable
-        Dim pIndex As Integer = CType(pCurrentPage * pPageSize, Int16)
-        Try
-            ds.EnforceConstraints = False
-
-            If (GetAllRows) Then
-                da.Fill(ds, 0, maxRecords, "WS")
-                dt = ds.Tables("WS")
-            Else
-                da.Fill(ds, pIndex, pPageSize, "WS")
-                dt = ds.Tables("WS")
-            End If
-
-            Return dt
-        Catch ex As Exception
-            Return Nothing
-        Finally
-            dt.Dispose()
-            ds.Dispose()
-            da.Dispose()
-        End Try
-
-    End Function
-
     ''' <summary>
     ''' This method returns Datatable of Projects, Vendors, Activities, Employees and Expenses depending on the TableName.
     ''' </summary>

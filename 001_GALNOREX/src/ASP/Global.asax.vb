@@ -8,7 +8,7 @@ Imports System.Web.UI.Page
 Imports System.Data.OleDb
 Imports System.DBNull
 
-Namespace Global.ASP
+Namespace Global.GALNOREX
 Public Class global_asax
     Inherits System.Web.HttpApplication
 

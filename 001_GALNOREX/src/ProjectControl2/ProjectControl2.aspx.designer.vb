@@ -311,9 +311,9 @@ Partial Public Class Project_ProjectControl2
     '''<remarks>
     '''Auto-generated property.
     '''</remarks>
-    Protected ReadOnly Property ApplicationInstance() As Global.ASP.global_asax
+    Protected ReadOnly Property ApplicationInstance() As ASP.global_asax
         Get
-            Return CType(Context.ApplicationInstance, Global.ASP.global_asax)
+            Return CType(Context.ApplicationInstance, ASP.global_asax)
         End Get
     End Property
 End Class

@@ -1,0 +1,150 @@
+Imports System.IO
+Imports System.Net
+Imports System.Text.RegularExpressions
+
+''' <summary>
+''' Serves a copy of the site (nginx + fastcgi-mono-server4 on a loopback port) against the test
+''' database galnorex_test, with the test-only page TestSession.aspx added to the copy.
+''' </summary>
+Public Class SiteFixture
+    Implements IDisposable
+
+    Public Const Database As String = "galnorex_test"
+    Public ReadOnly BaseUrl As String
+    Public ReadOnly Root As String
+    Private ReadOnly runDir As String
+    Private ReadOnly siteScript As String
+
+    Public Sub New()
+        Dim here As String = Path.GetDirectoryName(GetType(SiteFixture).Assembly.Location)
+        Dim repo As String = Path.GetFullPath(Path.Combine(here, "..", "..", "..", "..", ".."))
+        Dim galnorex As String = Path.Combine(repo, "001_GALNOREX")
+        Shell("bash", Path.Combine(galnorex, "db", "setup.sh") & " " & Database)
+        ' Each part of the suite keeps its own test data in a testdata*.sql file.
+        For Each data As String In Directory.GetFiles(here, "testdata*.sql").OrderBy(Function(f) f)
+            Shell("su", "postgres -c ""psql -q -v ON_ERROR_STOP=1 -d " & Database & " -c 'SET ROLE \""VelroVioSQL\""' -f " & data & """")
+        Next
+
+        Dim tmp As String = Path.Combine(Path.GetTempPath(), "galnorex-test-" & Guid.NewGuid().ToString("N"))
+        Root = Path.Combine(tmp, "site")
+        runDir = Path.Combine(tmp, "run")
+        CopyTree(Path.Combine(galnorex, "src"), Root)
+        Dim config As String = File.ReadAllText(Path.Combine(Root, "web.config"))
+        config = config.Replace("key='InitialCatalog' value = 'GALNOREX'", "key='InitialCatalog' value = '" & Database & "'")
+        config = config.Replace("key='ShowDisclaimer' value = '0'", "key='ShowDisclaimer' value = '-1'")
+        config = config.Replace("key='DisclaimerText' value = ''", "key='DisclaimerText' value = 'Test terms of use'")
+        File.WriteAllText(Path.Combine(Root, "web.config"), config)
+        File.WriteAllText(Path.Combine(Root, "TestSession.aspx"), "<%@ Page Language=""C#"" AutoEventWireup=""false"" Inherits=""GALNOREX.Tests.TestSession"" %>")
+        File.Copy(GetType(SiteFixture).Assembly.Location, Path.Combine(Root, "bin", "GALNOREX.Tests.dll"), True)
+        For Each dll As String In Directory.GetFiles(here, "xunit*.dll")
+            File.Copy(dll, Path.Combine(Root, "bin", Path.GetFileName(dll)), True)
+        Next
+
+        Dim port As Integer = FreePort()
+        siteScript = Path.Combine(galnorex, "site.sh")
+        Shell("bash", siteScript & " start " & Root & " " & port & " " & runDir)
+        BaseUrl = "http://127.0.0.1:" & port & "/"
+    End Sub
+
+    Public Function NewBrowser() As Browser
+        Return New Browser(BaseUrl)
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Shell("bash", siteScript & " stop " & runDir)
+    End Sub
+
+    ''' <summary>Runs a SQL statement on the test database and returns its first value as text.</summary>
+    Public Function Query(ByVal sql As String) As String
+        Return Shell("su", "postgres -c ""psql -tA -d " & Database & " -c \""" & sql.Replace("""", "\\\""") & "\""""").Trim()
+    End Function
+
+    Private Shared Function Shell(ByVal exe As String, ByVal args As String) As String
+        Dim psi As New ProcessStartInfo(exe, args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        Using p As Process = Process.Start(psi)
+            Dim output As String = p.StandardOutput.ReadToEnd()
+            Dim err As String = p.StandardError.ReadToEnd()
+            p.WaitForExit()
+            If p.ExitCode <> 0 Then Throw New Exception(exe & " " & args & " failed: " & err)
+            Return output
+        End Using
+    End Function
+
+    Private Shared Sub CopyTree(ByVal source As String, ByVal target As String)
+        Directory.CreateDirectory(target)
+        For Each f As String In Directory.GetFiles(source)
+            File.Copy(f, Path.Combine(target, Path.GetFileName(f)))
+        Next
+        For Each d As String In Directory.GetDirectories(source)
+            If Path.GetFileName(d) <> "obj" Then CopyTree(d, Path.Combine(target, Path.GetFileName(d)))
+        Next
+    End Sub
+
+    Private Shared Function FreePort() As Integer
+        Dim l As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        l.Start()
+        Dim port As Integer = CType(l.LocalEndpoint, IPEndPoint).Port
+        l.Stop()
+        Return port
+    End Function
+End Class
+
+<CollectionDefinition("site")>
+Public Class SiteCollection
+    Implements ICollectionFixture(Of SiteFixture)
+End Class
+
+''' <summary>A browser session: keeps the cookies, and posts a page's form back with its hidden fields.</summary>
+Public Class Browser
+    Private ReadOnly baseUrl As String
+    Private ReadOnly cookies As New CookieContainer()
+    Public Html As String = ""
+    Public Url As String = ""
+
+    Public Sub New(ByVal baseUrl As String)
+        Me.baseUrl = baseUrl
+    End Sub
+
+    Public Function [Get](ByVal page As String) As String
+        Return Send(page, Nothing)
+    End Function
+
+    ''' <summary>Posts the current page's form with its hidden fields plus the given fields.</summary>
+    Public Function Post(ByVal fields As IDictionary(Of String, String)) As String
+        Dim form As New Dictionary(Of String, String)
+        For Each m As Match In Regex.Matches(Html, "<input type=""hidden"" name=""([^""]+)"" id=""[^""]*"" value=""([^""]*)""")
+            form(m.Groups(1).Value) = WebUtility.HtmlDecode(m.Groups(2).Value)
+        Next
+        For Each kv In fields
+            form(kv.Key) = kv.Value
+        Next
+        Dim body As String = String.Join("&", form.Select(Function(kv) Uri.EscapeDataString(kv.Key) & "=" & Uri.EscapeDataString(kv.Value)))
+        Return Send(Url, body)
+    End Function
+
+    Private Function Send(ByVal page As String, ByVal body As String) As String
+        Dim req As HttpWebRequest = CType(WebRequest.Create(New Uri(New Uri(baseUrl), page)), HttpWebRequest)
+        req.CookieContainer = cookies
+        req.Timeout = 120000
+        If body IsNot Nothing Then
+            req.Method = "POST"
+            req.ContentType = "application/x-www-form-urlencoded"
+            Dim bytes As Byte() = Text.Encoding.UTF8.GetBytes(body)
+            Using s As Stream = req.GetRequestStream()
+                s.Write(bytes, 0, bytes.Length)
+            End Using
+        End If
+        Dim resp As HttpWebResponse
+        Try
+            resp = CType(req.GetResponse(), HttpWebResponse)
+        Catch ex As WebException When ex.Response IsNot Nothing
+            resp = CType(ex.Response, HttpWebResponse)
+        End Try
+        Using reader As New StreamReader(resp.GetResponseStream())
+            Html = reader.ReadToEnd()
+        End Using
+        Url = resp.ResponseUri.AbsolutePath.TrimStart("/"c)
+        resp.Close()
+        Return Html
+    End Function
+End Class

@@ -1,0 +1,1 @@
+<%@ Application Inherits="GALNOREX.global_asax" Language="C#" %>
