@@ -9,7 +9,8 @@ Imports System.Text.RegularExpressions
 Public Class SiteFixture
     Implements IDisposable
 
-    Public Const Database As String = "galnorex_test"
+    ''' <summary>The test database: galnorex_test, or the name in GALNOREX_TEST_DB.</summary>
+    Public Shared ReadOnly Database As String = If(Environment.GetEnvironmentVariable("GALNOREX_TEST_DB"), "galnorex_test")
     Public ReadOnly BaseUrl As String
     Public ReadOnly Root As String
     Private ReadOnly runDir As String
@@ -29,16 +30,17 @@ Public Class SiteFixture
         Root = Path.Combine(tmp, "site")
         runDir = Path.Combine(tmp, "run")
         CopyTree(Path.Combine(galnorex, "src"), Root)
+        ' The site runs the assemblies this test run was built with.
+        Directory.CreateDirectory(Path.Combine(Root, "bin"))
+        For Each dll As String In Directory.GetFiles(here, "*.dll")
+            File.Copy(dll, Path.Combine(Root, "bin", Path.GetFileName(dll)), True)
+        Next
         Dim config As String = File.ReadAllText(Path.Combine(Root, "web.config"))
         config = config.Replace("key='InitialCatalog' value = 'GALNOREX'", "key='InitialCatalog' value = '" & Database & "'")
         config = config.Replace("key='ShowDisclaimer' value = '0'", "key='ShowDisclaimer' value = '-1'")
         config = config.Replace("key='DisclaimerText' value = ''", "key='DisclaimerText' value = 'Test terms of use'")
         File.WriteAllText(Path.Combine(Root, "web.config"), config)
         File.WriteAllText(Path.Combine(Root, "TestSession.aspx"), "<%@ Page Language=""C#"" AutoEventWireup=""false"" Inherits=""GALNOREX.Tests.TestSession"" %>")
-        File.Copy(GetType(SiteFixture).Assembly.Location, Path.Combine(Root, "bin", "GALNOREX.Tests.dll"), True)
-        For Each dll As String In Directory.GetFiles(here, "xunit*.dll")
-            File.Copy(dll, Path.Combine(Root, "bin", Path.GetFileName(dll)), True)
-        Next
 
         Dim port As Integer = FreePort()
         siteScript = Path.Combine(galnorex, "site.sh")
@@ -76,7 +78,7 @@ Public Class SiteFixture
             File.Copy(f, Path.Combine(target, Path.GetFileName(f)))
         Next
         For Each d As String In Directory.GetDirectories(source)
-            If Path.GetFileName(d) <> "obj" Then CopyTree(d, Path.Combine(target, Path.GetFileName(d)))
+            If Path.GetFileName(d) <> "obj" AndAlso Path.GetFileName(d) <> "bin" Then CopyTree(d, Path.Combine(target, Path.GetFileName(d)))
         Next
     End Sub
 
