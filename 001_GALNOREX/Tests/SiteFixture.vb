@@ -14,6 +14,7 @@ Public Class SiteFixture
     Public ReadOnly BaseUrl As String
     Public ReadOnly Root As String
     Private ReadOnly runDir As String
+    Private ReadOnly tmp As String
     Private ReadOnly siteScript As String
 
     Public Sub New()
@@ -26,7 +27,7 @@ Public Class SiteFixture
             Shell("su", "postgres -c ""psql -q -v ON_ERROR_STOP=1 -d " & Database & " -c 'SET ROLE \""VelroVioSQL\""' -f " & data & """")
         Next
 
-        Dim tmp As String = Path.Combine(Path.GetTempPath(), "galnorex-test-" & Guid.NewGuid().ToString("N"))
+        tmp = Path.Combine(Path.GetTempPath(), "galnorex-test-" & Guid.NewGuid().ToString("N"))
         Root = Path.Combine(tmp, "site")
         runDir = Path.Combine(tmp, "run")
         CopyTree(Path.Combine(galnorex, "src"), Root)
@@ -36,6 +37,8 @@ Public Class SiteFixture
             File.Copy(dll, Path.Combine(Root, "bin", Path.GetFileName(dll)), True)
         Next
         Dim config As String = File.ReadAllText(Path.Combine(Root, "web.config"))
+        ' Sessions end after a minute, so that the log-off test sees Session_End run.
+        config = config.Replace("timeout=""20""", "timeout=""1""")
         config = config.Replace("key='InitialCatalog' value = 'GALNOREX'", "key='InitialCatalog' value = '" & Database & "'")
         config = config.Replace("key='ShowDisclaimer' value = '0'", "key='ShowDisclaimer' value = '-1'")
         config = config.Replace("key='DisclaimerText' value = ''", "key='DisclaimerText' value = 'Test terms of use'")
@@ -54,6 +57,7 @@ Public Class SiteFixture
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Shell("bash", siteScript & " stop " & runDir)
+        Directory.Delete(tmp, True)
     End Sub
 
     ''' <summary>Runs a SQL statement on the test database and returns its first value as text.</summary>
@@ -122,6 +126,13 @@ Public Class Browser
         Next
         Dim body As String = String.Join("&", form.Select(Function(kv) Uri.EscapeDataString(kv.Key) & "=" & Uri.EscapeDataString(kv.Value)))
         Return Send(Url, body)
+    End Function
+
+    ''' <summary>Posts the form back as the link with this text does (a LinkButton, a pager or sort link).</summary>
+    Public Function ClickLink(ByVal text As String) As String
+        Dim m As Match = Regex.Match(Html, "__doPostBack\(&#39;([^&]+)&#39;,&#39;([^&]*)&#39;\)""[^>]*>" & Regex.Escape(WebUtility.HtmlEncode(text)) & "</a>")
+        If Not m.Success Then Throw New Exception("no link " & text & " in " & Url)
+        Return Post(New Dictionary(Of String, String) From {{"__EVENTTARGET", m.Groups(1).Value}, {"__EVENTARGUMENT", m.Groups(2).Value}})
     End Function
 
     Private Function Send(ByVal page As String, ByVal body As String) As String

@@ -17,7 +17,7 @@ Public Class TestSession
         Session("cnGlobal") = cn
         Session("ID") = Session.SessionID
         Session("ProdCode") = "WS07E"
-        Session("gs_ClientIPAddress") = Request.UserHostAddress
+        Session("gs_ClientIPAddress") = Request.UserHostName
         Session("gs_UserID") = user
         Session("gs_CoName") = "Test Company"
         Session("gb_SecurityOn") = Request.QueryString("security") = "on"

@@ -24,9 +24,35 @@ CREATE TABLE WebSecurity (EmployeeID varchar(50) NOT NULL, SecModule integer NOT
   PRIMARY KEY (EmployeeID, SecModule));
 CREATE TABLE Project (ProjectID varchar(100) PRIMARY KEY, ProjectCode varchar(50), ProjectPhase varchar(50),
   ProjectName varchar(200), ClientID varchar(50), EmployeeID varchar(50), ProjectStatus varchar(20),
-  AutoApproveTE smallint DEFAULT 0, AutoApproveEL smallint DEFAULT 0);
+  AutoApproveTE smallint DEFAULT 0, AutoApproveEL smallint DEFAULT 0, BudgetID varchar(50),
+  PreventTEEL smallint DEFAULT 0, Use_EmpfromBudgetOnly smallint DEFAULT 0, Use_ACfromBudgetOnly smallint DEFAULT 0,
+  Use_ECfromBudgetOnly smallint DEFAULT 0);
 
 -- user management (002_ValleNex)
 -- Employee groups, for the "Employee Groups" / "Vendor Groups" views of frmUserManagment.
 CREATE TABLE IF NOT EXISTS EmployeeGroup (EGID varchar(50) PRIMARY KEY, EGName varchar(100));
 CREATE TABLE IF NOT EXISTS EmployeeGroupDetail (EGID varchar(50), EmployeeID varchar(50));
+
+-- The lookup list (frmList) and the pages that share these tables.
+CREATE TABLE Client (ClientID varchar(50) PRIMARY KEY, ClientCompany varchar(100), ClientLName varchar(50),
+  ClientFName varchar(50), EmployeeID varchar(50), Status varchar(10) DEFAULT 'Active');
+CREATE TABLE Activity (ActivityID varchar(50) PRIMARY KEY, ActivityDescription varchar(100),
+  ActivityBillable smallint DEFAULT -1, AC_MinHours numeric DEFAULT 0, AC_BillRate numeric DEFAULT 0, IsInActive smallint DEFAULT 0);
+CREATE TABLE Expense (ExpID varchar(50) PRIMARY KEY, ExpDescription varchar(100), ExpBillable smallint DEFAULT -1,
+  ExpCost numeric DEFAULT 0, ExpMarkUp numeric DEFAULT 0, Reimbursable smallint DEFAULT 0, IsInActive smallint DEFAULT 0,
+  Tax1_Rate numeric DEFAULT 0, Tax2_Rate numeric DEFAULT 0, Tax3_Rate numeric DEFAULT 0);
+CREATE TABLE ActivityGroup (AGID varchar(50) PRIMARY KEY, AGDesc varchar(100));
+CREATE TABLE ActivityGroupDetail (AGID varchar(50), ActivityID varchar(50));
+CREATE TABLE ExpenseGroup (XGID varchar(50) PRIMARY KEY, XGName varchar(100));
+CREATE TABLE ExpenseGroupDetail (XGID varchar(50), ExpID varchar(50));
+CREATE TABLE ProjectGroup (PGID varchar(50) PRIMARY KEY, PGName varchar(100));
+CREATE TABLE ProjectGroupDetail (PGID varchar(50), ProjectID varchar(100));
+CREATE TABLE ClientGroup (CGID varchar(50) PRIMARY KEY, CGName varchar(100));
+CREATE TABLE ClientGroupDetail (CGDetailID varchar(50), ClientID varchar(50), CGID varchar(50));
+CREATE TABLE ProjectControl (ProjectControlID varchar(50), ProjectID varchar(100), ControlType integer,
+  ControlID varchar(50), LastUpdated timestamp);
+CREATE TABLE BudgetActivity (BAID uuid PRIMARY KEY, BudgetID varchar(50), EmployeeID varchar(50), EGID varchar(50),
+  AGID varchar(50), ActivityID varchar(50));
+CREATE TABLE BudgetExpense (BEID uuid PRIMARY KEY, BudgetID varchar(50), EmployeeID varchar(50), EGID varchar(50),
+  XGID varchar(50), ExpID varchar(50));
+CREATE TABLE TransactionTable (TransactionInvNum varchar(50), isDraft smallint, ProjectID varchar(100), ClientID varchar(50));

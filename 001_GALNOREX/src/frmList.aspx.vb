@@ -668,7 +668,7 @@ Public Class frmList
             Session("TLIST_LastSortOrder") = "ASC"
         End If
         dView.Sort = strtProjExpn
-        gridlist.DataSource = dView.Table
+        gridlist.DataSource = dView
         gridlist.DataBind()
         gridlist.SelectedIndex = -1
     End Sub

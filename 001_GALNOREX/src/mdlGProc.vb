@@ -63,9 +63,11 @@ Public Module mdlGProc
         End Try
     End Sub
 
-    ''' <summary>Gives a grid and its parts the suite's style classes.</summary>
+    ''' <summary>
+    ''' Gives the parts of a grid the suite's style classes (not the grid's own style: Mono's DataGrid
+    ''' can't load back the view state of a control style changed at run time).
+    ''' </summary>
     Public Sub gp_SetCSSGrid(ByVal pGrid As DataGrid)
-        pGrid.CssClass = "Grid"
         pGrid.HeaderStyle.CssClass = "GridHeader"
         pGrid.ItemStyle.CssClass = "GridItem"
         pGrid.AlternatingItemStyle.CssClass = "GridAltItem"

@@ -416,7 +416,7 @@ Partial Public Class frmWebiServer
 		' encrypted line, and its decrypted form is returned.
 		If Err.Number() = 53 Then
 			ls_temp = "57FA E3EE5 5"
-			ls_tmp = mdlGProc.DoDecrypt(ls_temp)
+			ls_tmp = DoDecrypt(ls_temp)
 			llFileNum = FreeFile()
 			FileOpen(llFileNum, ls_PwdfileName, OpenMode.Output)
 			PrintLine(llFileNum, ls_temp)
@@ -427,7 +427,7 @@ Partial Public Class frmWebiServer
 			ls_temp = LineInput(llFileNum)
 		End If
 
-		ls_tmp = mdlGProc.DoDecrypt(ls_temp)
+		ls_tmp = DoDecrypt(ls_temp)
 		' A blank decrypted password resets to "admin". An encryption is kept only if ff_crypt
 		' decrypts it back to the same text. After 101 mismatches the loop stops and the last
 		' result is still written.

@@ -282,8 +282,8 @@ Partial Public Class frmWebiServer
 
         Try
             'Fix so that web folder always has a '\' at the end
-            If Microsoft.VisualBasic.Right(txtWebFolder.Text.Trim, 1) <> "\" Then
-                txtWebFolder.Text = txtWebFolder.Text.Trim & "\"
+            If Microsoft.VisualBasic.Right(txtWebFolder.Text.Trim, 1) <> Path.DirectorySeparatorChar Then
+                txtWebFolder.Text = txtWebFolder.Text.Trim & Path.DirectorySeparatorChar
             End If
 
             If Dir(txtWebFolder.Text.Trim) = "" Or txtWebFolder.Text.Trim = "" Then
@@ -299,7 +299,7 @@ Partial Public Class frmWebiServer
                     txtWebFolder.Text = lsAppPath
                 End If
             End If
-            If Dir(txtWebFolder.Text.Trim & "Web.Config") = "" Then
+            If Dir(txtWebFolder.Text.Trim & "web.config") = "" Then
                 Dim lsAppPath, tempregstring, regBQKey As String
                 lsAppPath = ""
                 tempregstring = "Software\Microsoft\Windows\CurrentVersion\App Paths\WebSuiteSetup2007.exe\" : regBQKey = "Path"
@@ -314,7 +314,7 @@ Partial Public Class frmWebiServer
 
             inFile = Nothing
             Try
-                inFile = New System.IO.StreamReader(System.IO.File.OpenRead(txtWebFolder.Text & "Web.Config"))
+                inFile = New System.IO.StreamReader(System.IO.File.OpenRead(txtWebFolder.Text & "web.config"))
                 lstr_WebConfigData = inFile.ReadToEnd
             Catch
             Finally
@@ -460,7 +460,7 @@ Partial Public Class frmWebiServer
 
             outFile = Nothing
             Try
-                outFile = New StreamWriter(txtWebFolder.Text & "Web.Config")
+                outFile = New StreamWriter(txtWebFolder.Text & "web.config")
                 outFile.Write(lstr_WebConfigData)
             Catch
             Finally

@@ -145,8 +145,8 @@ Partial Public Class frmWebiServer
             If sPath.Trim <> "" Then
                 ' The stored folder always ends in a backslash. For example, C:\Web becomes
                 ' C:\Web\.
-                If Strings.Right(sPath, 1) <> "\" Then
-                    txtWebFolder.Text = sPath & "\"
+                If Strings.Right(sPath, 1) <> IO.Path.DirectorySeparatorChar Then
+                    txtWebFolder.Text = sPath & IO.Path.DirectorySeparatorChar
                 Else
                     txtWebFolder.Text = sPath
                 End If
