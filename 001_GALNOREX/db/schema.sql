@@ -30,3 +30,7 @@ CREATE TABLE Project (ProjectID varchar(100) PRIMARY KEY, ProjectCode varchar(50
 -- Employee groups, for the "Employee Groups" / "Vendor Groups" views of frmUserManagment.
 CREATE TABLE IF NOT EXISTS EmployeeGroup (EGID varchar(50) PRIMARY KEY, EGName varchar(100));
 CREATE TABLE IF NOT EXISTS EmployeeGroupDetail (EGID varchar(50), EmployeeID varchar(50));
+
+-- reports (Report_View): printing an invoice reads the rows of its number (the invoice review owns this table)
+CREATE TABLE IF NOT EXISTS TransactionTable (TransactionID uuid, TransactionInvNum varchar(50), ProjectID varchar(100),
+  ClientID varchar(50), EmployeeID varchar(50), TransactionDate timestamp, InvoiceDate timestamp);

@@ -225,4 +225,21 @@ Public Module mdlGProc
         Return ""
     End Function
 
+    ''' <summary>
+    ''' Opens the report viewer in a window of its own for a named report (or "IR"/"BR", the invoice
+    ''' or bill the calling page selected). pFromScreen: True from a page's Print button, False from the
+    ''' reports navigator, whose reports start without the last report's filters. Every caller passes
+    ''' False as the last argument; nothing here reads it.
+    ''' </summary>
+    Public Sub gp_OpenReport(ByVal pReportName As String, ByVal pSession As System.Web.SessionState.HttpSessionState, ByVal pPage As System.Web.UI.Page, ByVal pFromScreen As Boolean, ByVal pReserved As Boolean)
+        pSession("Report_Name") = pReportName
+        pSession("ReportFromNavigator") = Not pFromScreen
+        pPage.ClientScript.RegisterStartupScript(GetType(mdlGProc), "OpenReport", "window.open('" & pPage.ResolveUrl("~/Reports/Report_View.aspx") & "','Report','status=0,toolbar=0,height=700,width=760,scrollbars=1,resizable=1');", True)
+    End Sub
+
+    ''' <summary>Opens the report viewer on a group of the reports navigator (a key such as "project_ReportItems"): the list of its reports.</summary>
+    Public Sub gp_OpenReportSelection(ByVal pGroupKey As String, ByVal pSession As System.Web.SessionState.HttpSessionState, ByVal pPage As System.Web.UI.Page)
+        gp_OpenReport(pGroupKey, pSession, pPage, False, False)
+    End Sub
+
 End Module
