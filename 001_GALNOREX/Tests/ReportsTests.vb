@@ -9,6 +9,9 @@ Public Class ReportsTests
 
     Public Sub New(ByVal site As SiteFixture)
         Me.site = site
+        ' A firm's own invoice template (the template choice takes it when the file is there).
+        Directory.CreateDirectory(Path.Combine(site.Root, "Reports(SQL)"))
+        File.WriteAllText(Path.Combine(site.Root, "Reports(SQL)", "Custom Inv.rpc"), "")
         File.WriteAllText(Path.Combine(site.Root, "ReportHandOver.aspx"), "<%@ Page Language=""C#"" AutoEventWireup=""false"" Inherits=""GALNOREX.Tests.ReportHandOver"" %><form runat=""server""></form>")
     End Sub
 
@@ -82,6 +85,7 @@ Public Class ReportsTests
     <Theory>
     <InlineData("IR_ContractType=Hourly&IR_IsJointInv=False&IR_ProjectInvoiceType=", "Reports(SQL)\Hourly Invoices\Hourly Invoice(sql).rpc")>
     <InlineData("IR_ContractType=Recurring&IR_IsJointInv=False&IR_ProjectInvoiceType=Custom&IR_ProjectInvoiceFile=Mine.rpc", "Reports(SQL)\Fixed Invoices\Fixed Invoice(sql).rpc")>
+    <InlineData("IR_ContractType=Fixed&IR_IsJointInv=False&IR_ProjectInvoiceType=Custom&IR_ProjectInvoiceFile=Custom Inv.rpc", "Reports(SQL)\Custom Inv.rpc")>
     <InlineData("IR_ContractType=Hourly&IR_IsJointInv=True&IR_ProjectInvoiceType=", "Reports(SQL)\Joint Invoices\Joint Invoice(sql).rpc")>
     Public Sub InvoicePrintingChoosesTheTemplate(ByVal invoice As String, ByVal template As String)
         Dim html As String = HandOver("report=IR&AllowtoPrintPrevInvs_IR=True&IR_InvNum=R10-INV1&IR_IsManualInv=False&" & invoice).Html
