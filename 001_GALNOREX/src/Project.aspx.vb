@@ -144,6 +144,8 @@ Partial Public Class Project
     ''' counts with it sees 0 unless it is assigned first in that request.
     ''' </summary>
     Dim fs_MaxRecords As Integer
+    Dim AutoProjectID As Boolean
+    Dim gs_LastProjectID As String
 
     ''' <summary>
     ''' A new adapter exists per request and carries no row state of its own. Update acts only on

@@ -225,4 +225,34 @@ Public Module mdlGProc
         Return ""
     End Function
 
+    ''' <summary>
+    ''' The code after the last one handed out: the number in it (its first run of digits, braces
+    ''' left out) goes up by one and comes back in braces with the text around it, e.g. "{PROJ1001}"
+    ''' gives "PROJ{1002}". With no last code the count starts after prefix{1000}, as the login
+    ''' starts the invoice numbers at {1000}. The session, key and flag are not needed for this.
+    ''' </summary>
+    Public Function gf_AutoIncrement(ByVal pSession As SessionState.HttpSessionState, ByVal pLast As String, ByVal pKey As String, ByVal pFlag As Boolean, ByVal pPrefix As String) As String
+        Dim last As String = (pLast & "").Replace("{", "").Replace("}", "").Trim()
+        If last = "" Then last = pPrefix & "1000"
+        Dim m As Match = Regex.Match(last, "^(\D*)(\d*)(.*)$", RegexOptions.Singleline)
+        Return m.Groups(1).Value & "{" & (Val(m.Groups(2).Value) + 1) & "}" & m.Groups(3).Value
+    End Function
+
+    ''' <summary>Puts a new record into the group of all records of its kind (group 'ALL').</summary>
+    Public Sub gp_UpdateGroupTables(ByVal pCN As OleDbConnection, ByVal pID As String, ByVal pTable As String, ByVal pDataProvider As String, ByVal pGroupID As String)
+        Select Case pTable
+            Case "Project"
+                Dim cmd As New OleDbCommand("INSERT INTO ProjectGroupDetail (PGID, ProjectID) VALUES ('ALL', ?)", pCN)
+                cmd.Parameters.AddWithValue("@ProjectID", pID)
+                cmd.ExecuteNonQuery()
+                cmd.Dispose()
+        End Select
+    End Sub
+
+    ''' <summary>Opens a report in the report viewer's window: the viewer reads its name from Session("Report_Name").</summary>
+    Public Sub gp_OpenReport(ByVal pReportName As String, ByVal pSession As SessionState.HttpSessionState, ByVal pPage As UI.Page, ByVal pFlag1 As Boolean, ByVal pFlag2 As Boolean)
+        pSession("Report_Name") = pReportName
+        pPage.ClientScript.RegisterStartupScript(GetType(mdlGProc), "OpenReport", "<script language=Javascript>var Nwnd= window.open('" & pPage.ResolveUrl("~/Report_View.aspx") & "','Report_View','status=0,toolbar=0,scrollbars=1,resizable=1');Nwnd.focus();</script>")
+    End Sub
+
 End Module
