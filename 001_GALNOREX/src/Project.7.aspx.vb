@@ -180,8 +180,8 @@ Partial Public Class Project
             End If
 
             ' A missing or blank InterestDays becomes "0" before any save uses it.
-            If Trim(Session("InterestDays")) = "" Then
-                Session("InterestDays") = "0"
+            If Trim(Session("ProjectIRateDays")) = "" Then
+                Session("ProjectIRateDays") = "0"
             End If
 
             ' Or evaluates every operand, so all four fields are trimmed on each call. Contract
