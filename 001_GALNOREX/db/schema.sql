@@ -30,3 +30,95 @@ CREATE TABLE Project (ProjectID varchar(100) PRIMARY KEY, ProjectCode varchar(50
 -- Employee groups, for the "Employee Groups" / "Vendor Groups" views of frmUserManagment.
 CREATE TABLE IF NOT EXISTS EmployeeGroup (EGID varchar(50) PRIMARY KEY, EGName varchar(100));
 CREATE TABLE IF NOT EXISTS EmployeeGroupDetail (EGID varchar(50), EmployeeID varchar(50));
+
+-- Projects page and its quick-client popup (Project/Project.aspx, Project/ProjectAddNewClient.aspx).
+-- Tables other pages share are created only where missing, and columns added only where missing,
+-- so this part loads after theirs whatever they hold.
+ALTER TABLE Project ADD COLUMN IF NOT EXISTS ProjectStreet varchar(100), ADD COLUMN IF NOT EXISTS ProjectStreet2 varchar(100),
+  ADD COLUMN IF NOT EXISTS ProjectCity varchar(50), ADD COLUMN IF NOT EXISTS ProjectState varchar(50),
+  ADD COLUMN IF NOT EXISTS ProjectZip varchar(20), ADD COLUMN IF NOT EXISTS ProjectCountry varchar(50),
+  ADD COLUMN IF NOT EXISTS ProjectOther1 varchar(100), ADD COLUMN IF NOT EXISTS ProjectOther2 varchar(100),
+  ADD COLUMN IF NOT EXISTS ProjectOther3 varchar(100), ADD COLUMN IF NOT EXISTS ProjectOther4 varchar(100),
+  ADD COLUMN IF NOT EXISTS ProjectOther5 varchar(100), ADD COLUMN IF NOT EXISTS ProjectOther6 varchar(100),
+  ADD COLUMN IF NOT EXISTS ProjectOther7 varchar(100), ADD COLUMN IF NOT EXISTS ProjectMemo text,
+  ADD COLUMN IF NOT EXISTS ProjectConType varchar(30), ADD COLUMN IF NOT EXISTS ProjectPONum varchar(50),
+  ADD COLUMN IF NOT EXISTS ProjectInvoiceType varchar(50), ADD COLUMN IF NOT EXISTS ProjectInvoiceFile varchar(255),
+  ADD COLUMN IF NOT EXISTS ProjectJointInvType varchar(50), ADD COLUMN IF NOT EXISTS ProjectJointInvFile varchar(255),
+  ADD COLUMN IF NOT EXISTS ProjectStatementType varchar(50), ADD COLUMN IF NOT EXISTS ProjectStatementFile varchar(255),
+  ADD COLUMN IF NOT EXISTS ProjectMIType varchar(50), ADD COLUMN IF NOT EXISTS ProjectMIFile varchar(255),
+  ADD COLUMN IF NOT EXISTS ProjectBillSchedFreq varchar(30), ADD COLUMN IF NOT EXISTS BudgetID varchar(50),
+  ADD COLUMN IF NOT EXISTS FSID varchar(50), ADD COLUMN IF NOT EXISTS FSExpID varchar(50), ADD COLUMN IF NOT EXISTS FSID2 varchar(50),
+  ADD COLUMN IF NOT EXISTS ProfileCode varchar(50), ADD COLUMN IF NOT EXISTS CliConID varchar(50),
+  ADD COLUMN IF NOT EXISTS ParentProjectID varchar(100), ADD COLUMN IF NOT EXISTS PhaseDescription varchar(255),
+  ADD COLUMN IF NOT EXISTS ProjectStartDate timestamp, ADD COLUMN IF NOT EXISTS DueDate timestamp,
+  ADD COLUMN IF NOT EXISTS LastUpdated timestamp, ADD COLUMN IF NOT EXISTS TermID uuid, ADD COLUMN IF NOT EXISTS CurrencyID uuid,
+  ADD COLUMN IF NOT EXISTS ProjectConAmt numeric, ADD COLUMN IF NOT EXISTS ProjectConSettlementPercent numeric,
+  ADD COLUMN IF NOT EXISTS ContractLaborAmount numeric, ADD COLUMN IF NOT EXISTS ContractExpAmount numeric,
+  ADD COLUMN IF NOT EXISTS PercentComplete numeric, ADD COLUMN IF NOT EXISTS ProjectBillSchedRecurrAmt numeric,
+  ADD COLUMN IF NOT EXISTS ProjectConRetainer numeric, ADD COLUMN IF NOT EXISTS PhasePercent numeric,
+  ADD COLUMN IF NOT EXISTS ProjectIRateDays numeric, ADD COLUMN IF NOT EXISTS ProjectIRate numeric,
+  ADD COLUMN IF NOT EXISTS MainServiceTax numeric, ADD COLUMN IF NOT EXISTS MainExpenseTax numeric,
+  ADD COLUMN IF NOT EXISTS SeparatePhaseInvoice numeric, ADD COLUMN IF NOT EXISTS SendInvToContact numeric,
+  ADD COLUMN IF NOT EXISTS ProjectCost numeric, ADD COLUMN IF NOT EXISTS calc_TotLaborCostWOExtra numeric,
+  ADD COLUMN IF NOT EXISTS calc_TotLaborCostExtra numeric, ADD COLUMN IF NOT EXISTS calc_TotalLaborCostAmt numeric,
+  ADD COLUMN IF NOT EXISTS calc_TotalLaborBillAmtWOExtra numeric, ADD COLUMN IF NOT EXISTS calc_TotalExtraLaborBillAmt numeric,
+  ADD COLUMN IF NOT EXISTS calc_TotalLaborBillAmt numeric, ADD COLUMN IF NOT EXISTS calc_TotNonReimbExpCost numeric,
+  ADD COLUMN IF NOT EXISTS calc_TotReimbExpCost numeric, ADD COLUMN IF NOT EXISTS calc_TotalExpCostAmt numeric,
+  ADD COLUMN IF NOT EXISTS calc_TotalExpBillAmt numeric, ADD COLUMN IF NOT EXISTS calc_TotalAmtBillable numeric,
+  ADD COLUMN IF NOT EXISTS calc_TotalAmtBilled numeric, ADD COLUMN IF NOT EXISTS calc_TotalAmtPaid numeric,
+  ADD COLUMN IF NOT EXISTS calc_TotalAmtOwed numeric, ADD COLUMN IF NOT EXISTS calc_RetainerPaid numeric,
+  ADD COLUMN IF NOT EXISTS calc_Total_bHours numeric, ADD COLUMN IF NOT EXISTS calc_Total_aHours numeric,
+  ADD COLUMN IF NOT EXISTS ProjectIsPhase smallint DEFAULT 0, ADD COLUMN IF NOT EXISTS SkipTEEval smallint DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS SkipELEval smallint DEFAULT 0, ADD COLUMN IF NOT EXISTS StopatLimit smallint DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS PreventTEEL smallint DEFAULT 0, ADD COLUMN IF NOT EXISTS UseProjectMemoOnInv smallint DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS AlwaysInBR smallint DEFAULT 0, ADD COLUMN IF NOT EXISTS ACRateSwitch smallint DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS Use_ACfromBudgetOnly smallint DEFAULT 0, ADD COLUMN IF NOT EXISTS Use_ECfromBudgetOnly smallint DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS Use_EmpfromBudgetOnly smallint DEFAULT 0, ADD COLUMN IF NOT EXISTS Email_Invoice smallint DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS Joint_Invoice smallint DEFAULT 0, ADD COLUMN IF NOT EXISTS NoTax smallint DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS StopatCtrlHrs smallint DEFAULT 0, ADD COLUMN IF NOT EXISTS StopatCtrlExp smallint DEFAULT 0;
+CREATE TABLE IF NOT EXISTS Client (ClientID varchar(50) PRIMARY KEY);
+ALTER TABLE Client ADD COLUMN IF NOT EXISTS ClientCompany varchar(100), ADD COLUMN IF NOT EXISTS ClientLName varchar(50),
+  ADD COLUMN IF NOT EXISTS ClientFName varchar(50), ADD COLUMN IF NOT EXISTS EmployeeID varchar(50),
+  ADD COLUMN IF NOT EXISTS Status varchar(10) DEFAULT 'Active', ADD COLUMN IF NOT EXISTS ClientStreet varchar(100),
+  ADD COLUMN IF NOT EXISTS ClientStreet2 varchar(100), ADD COLUMN IF NOT EXISTS ClientCity varchar(50),
+  ADD COLUMN IF NOT EXISTS ClientState varchar(50), ADD COLUMN IF NOT EXISTS ClientZip varchar(20),
+  ADD COLUMN IF NOT EXISTS ClientCountry varchar(50), ADD COLUMN IF NOT EXISTS ClientSince timestamp,
+  ADD COLUMN IF NOT EXISTS LastUpdated timestamp, ADD COLUMN IF NOT EXISTS MainExpenseTax numeric DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS MainServiceTax numeric DEFAULT 0, ADD COLUMN IF NOT EXISTS Joint_Invoice smallint DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS Email_Invoice smallint DEFAULT 0, ADD COLUMN IF NOT EXISTS NoTax smallint DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS TermID uuid, ADD COLUMN IF NOT EXISTS CurrencyID uuid;
+CREATE TABLE IF NOT EXISTS ClientContact (CliConID varchar(50), CliConLName varchar(50), CliConFName varchar(50), ClientID varchar(50));
+CREATE TABLE IF NOT EXISTS ClientGroup (CGID varchar(50) PRIMARY KEY, CGName varchar(100));
+CREATE TABLE IF NOT EXISTS ClientGroupDetail (CGDetailID varchar(50), ClientID varchar(50), CGID varchar(50));
+CREATE TABLE IF NOT EXISTS ProjectGroup (PGID varchar(50) PRIMARY KEY, PGName varchar(100));
+CREATE TABLE IF NOT EXISTS ProjectGroupDetail (PGID varchar(50), ProjectID varchar(100));
+CREATE TABLE IF NOT EXISTS TermsTable (TermID uuid PRIMARY KEY, Name varchar(50));
+CREATE TABLE IF NOT EXISTS CurrencyMultiplier (CurrencyID uuid PRIMARY KEY, Country varchar(50));
+CREATE TABLE IF NOT EXISTS FeeSchedule (FSID varchar(50) PRIMARY KEY, FSName varchar(100), status varchar(10));
+CREATE TABLE IF NOT EXISTS FeeScheduleExp (FSExpID varchar(50) PRIMARY KEY, FSName varchar(100), status varchar(10));
+CREATE TABLE IF NOT EXISTS Budget (BudgetID varchar(50) PRIMARY KEY);
+ALTER TABLE Budget ADD COLUMN IF NOT EXISTS BudgetGroupDesc varchar(100), ADD COLUMN IF NOT EXISTS IsEstimate smallint DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS status varchar(10);
+CREATE TABLE IF NOT EXISTS Activity (ActivityID varchar(50) PRIMARY KEY);
+ALTER TABLE Activity ADD COLUMN IF NOT EXISTS ActivityBillable smallint DEFAULT -1;
+CREATE TABLE IF NOT EXISTS TimeEntry (ProjectID varchar(100));
+ALTER TABLE TimeEntry ADD COLUMN IF NOT EXISTS ProjectID varchar(100), ADD COLUMN IF NOT EXISTS ActivityID varchar(50),
+  ADD COLUMN IF NOT EXISTS TEHours numeric DEFAULT 0, ADD COLUMN IF NOT EXISTS aHours numeric DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS TECostRate numeric DEFAULT 0, ADD COLUMN IF NOT EXISTS TEBillRate numeric DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS TETax1 numeric DEFAULT 0, ADD COLUMN IF NOT EXISTS TETax2 numeric DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS TETax3 numeric DEFAULT 0, ADD COLUMN IF NOT EXISTS TEXtraWork smallint DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS TEBill smallint DEFAULT 0;
+CREATE TABLE IF NOT EXISTS ExpenseLog (ProjectID varchar(100));
+ALTER TABLE ExpenseLog ADD COLUMN IF NOT EXISTS ProjectID varchar(100), ADD COLUMN IF NOT EXISTS ELCost numeric DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS ELUnits numeric DEFAULT 0, ADD COLUMN IF NOT EXISTS ELChgAmt numeric DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS ELBillable smallint DEFAULT 0;
+CREATE TABLE IF NOT EXISTS TransactionTable (ProjectID varchar(100));
+ALTER TABLE TransactionTable ADD COLUMN IF NOT EXISTS ProjectID varchar(100), ADD COLUMN IF NOT EXISTS ClientID varchar(50),
+  ADD COLUMN IF NOT EXISTS TransactionInvNum varchar(50), ADD COLUMN IF NOT EXISTS PayID uuid,
+  ADD COLUMN IF NOT EXISTS TransactionPayAmtApplied numeric DEFAULT 0, ADD COLUMN IF NOT EXISTS TransactionInvBillAmt numeric DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS MainServiceTaxAmt numeric DEFAULT 0, ADD COLUMN IF NOT EXISTS MainExpenseTaxAmt numeric DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS ServiceAmt numeric DEFAULT 0, ADD COLUMN IF NOT EXISTS ExpAmt numeric DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS InvRetainerAmtApplied numeric DEFAULT 0, ADD COLUMN IF NOT EXISTS CRA numeric DEFAULT 0;
+CREATE TABLE IF NOT EXISTS Payment (PayID uuid PRIMARY KEY);
+ALTER TABLE Payment ADD COLUMN IF NOT EXISTS ClientID varchar(50), ADD COLUMN IF NOT EXISTS PayAmt numeric DEFAULT 0,
+  ADD COLUMN IF NOT EXISTS PayRetainer smallint DEFAULT 0, ADD COLUMN IF NOT EXISTS PayMethod varchar(10);
