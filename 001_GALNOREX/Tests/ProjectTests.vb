@@ -86,7 +86,11 @@ Public Class ProjectTests
     <Fact>
     Public Sub UpdateWithANewClientMovesTransactionsAndPayments()
         Dim b As Browser = OpenProject("P4-MOVE")
-        Post(b, New Dictionary(Of String, String) From {{"txtClientAjax", "P4CLI2"}, {"HiddenField1", "1"}, {"cmdUpdate.x", "1"}, {"cmdUpdate.y", "1"}})
+        ' A post-back with another client in the box (e.g. RefreshOpener after the quick client)
+        ' wires Update to chkclient, which sets HiddenField1 to "1" once the user agrees.
+        Post(b, New Dictionary(Of String, String) From {{"txtClientAjax", "P4CLI2"}})
+        Assert.Matches("name=""cmdUpdate""[^>]*onclick=""javascript:chkclient\(\);""", b.Html)
+        Post(b, New Dictionary(Of String, String) From {{"HiddenField1", "1"}, {"cmdUpdate.x", "1"}, {"cmdUpdate.y", "1"}})
         Assert.Equal("P4CLI2", site.Query("SELECT ClientID FROM Project WHERE ProjectID = 'P4-MOVE:1'"))
         Assert.Equal("P4CLI2", site.Query("SELECT ClientID FROM TransactionTable WHERE ProjectID = 'P4-MOVE:1'"))
         Assert.Equal("P4CLI2", site.Query("SELECT ClientID FROM Payment WHERE PayID = '6f1c2d3e-0000-4000-8000-000000000044'"))

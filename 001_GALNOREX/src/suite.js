@@ -31,3 +31,10 @@ function RefreshOpener() {
 function PrintReport() {
     window.print();
 }
+
+// Projects page, Update with another client in the box: asks whether the project's transactions
+// and payments move to the new client too; yes sets HiddenField1 to "1", which the server reads.
+function chkclient() {
+    var flag = document.getElementById('HiddenField1');
+    if (flag) flag.value = confirm('The client of this project has changed. Move its transactions and payments to the new client too?') ? '1' : '';
+}

@@ -21,7 +21,7 @@
   <asp:Panel ID="btnOptions" runat="server" />
   <asp:LinkButton ID="lnkProjHistory" runat="server" Text="History" />
   <asp:Panel ID="pnlTab" runat="server" />
-  <asp:TextBox ID="HiddenField1" runat="server" />
+  <asp:TextBox ID="HiddenField1" runat="server" style="display:none" />
   <asp:TextBox ID="PanelTextBox" runat="server" />
   <asp:TextBox ID="txtTemp" runat="server" />
   <asp:LinkButton ID="lnkClose" runat="server" Text="Close" />
