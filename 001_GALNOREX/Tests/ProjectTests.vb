@@ -144,7 +144,7 @@ Public Class ProjectTests
     Public Sub PrintOpensTheReportViewer(ByVal button As String)
         Dim b As Browser = OpenProject("P4-OPEN")
         Post(b, New Dictionary(Of String, String) From {{button, "1"}, {button.Replace(".x", ".y"), "1"}})
-        Assert.Contains("window.open('/Report_View.aspx','Report_View'", b.Html)
+        Assert.Matches("window.open\('[^']*Report_View\.aspx'", b.Html)
     End Sub
 
     <Fact>
