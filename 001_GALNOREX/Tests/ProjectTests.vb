@@ -70,8 +70,8 @@ Public Class ProjectTests
         Dim b As Browser = Open("P4AUTO")
         Dim code As String = Field(b, "txtCode")
         Post(b, New Dictionary(Of String, String) From {{"txtPhase", "1"}, {"txtName", "Saved project"}, {"txtClientAjax", "P4CLI"},
-                                                        {"txtMangr", "P4MGR"}, {"cmdSave.x", "1"}, {"cmdSave.y", "1"}})
-        Assert.Equal("Saved project|P4CLI|P4MGR|Hourly|Active", site.Query("SELECT ProjectName || '|' || ClientID || '|' || EmployeeID || '|' || ProjectConType || '|' || ProjectStatus FROM Project WHERE ProjectID = '" & code & ":1'"))
+                                                        {"txtMangr", "P4MGR"}, {"ddProjectTerm", "P4 Net 30"}, {"cmdSave.x", "1"}, {"cmdSave.y", "1"}})
+        Assert.Equal("Saved project|P4CLI|P4MGR|Hourly|Active|6f1c2d3e-0000-4000-8000-000000000041", site.Query("SELECT ProjectName || '|' || ClientID || '|' || EmployeeID || '|' || ProjectConType || '|' || ProjectStatus || '|' || TermID FROM Project WHERE ProjectID = '" & code & ":1'"))
         Assert.Equal("1", site.Query("SELECT COUNT(*) FROM ProjectGroupDetail WHERE PGID = 'ALL' AND ProjectID = '" & code & ":1'"))
         Assert.Equal("{" & code & "}", site.Query("SELECT SettingValue FROM WebSettings WHERE EmployeeID = '' AND SettingName = 'MODULE_LAST_PROJECTID'"))
     End Sub
