@@ -27,14 +27,42 @@ CREATE TABLE Project (ProjectID varchar(100) PRIMARY KEY, ProjectCode varchar(50
   ProjectName varchar(200), ClientID varchar(50), EmployeeID varchar(50), ProjectStatus varchar(20),
   AutoApproveTE smallint DEFAULT 0, AutoApproveEL smallint DEFAULT 0, BudgetID varchar(50),
   PreventTEEL smallint DEFAULT 0, Use_EmpfromBudgetOnly smallint DEFAULT 0,
-  Use_ACfromBudgetOnly smallint DEFAULT 0, Use_ECfromBudgetOnly smallint DEFAULT 0);
+  Use_ACfromBudgetOnly smallint DEFAULT 0, Use_ECfromBudgetOnly smallint DEFAULT 0,
+  ProjectStreet varchar(100), ProjectStreet2 varchar(100), ProjectCity varchar(50), ProjectState varchar(50),
+  ProjectZip varchar(20), ProjectCountry varchar(50), ProjectOther1 varchar(100), ProjectOther2 varchar(100),
+  ProjectOther3 varchar(100), ProjectOther4 varchar(100), ProjectOther5 varchar(100),
+  ProjectOther6 varchar(100), ProjectOther7 varchar(100), ProjectMemo text, ProjectConType varchar(30),
+  ProjectPONum varchar(50), ProjectInvoiceType varchar(50), ProjectInvoiceFile varchar(255),
+  ProjectJointInvType varchar(50), ProjectJointInvFile varchar(255), ProjectStatementType varchar(50),
+  ProjectStatementFile varchar(255), ProjectMIType varchar(50), ProjectMIFile varchar(255),
+  ProjectBillSchedFreq varchar(30), FSID varchar(50), FSExpID varchar(50), FSID2 varchar(50),
+  ProfileCode varchar(50), CliConID varchar(50), ParentProjectID varchar(100), PhaseDescription varchar(255),
+  ProjectStartDate timestamp, DueDate timestamp, LastUpdated timestamp, TermID uuid, CurrencyID uuid,
+  ProjectConAmt numeric, ProjectConSettlementPercent numeric, ContractLaborAmount numeric,
+  ContractExpAmount numeric, PercentComplete numeric, ProjectBillSchedRecurrAmt numeric,
+  ProjectConRetainer numeric, PhasePercent numeric, ProjectIRateDays numeric, ProjectIRate numeric,
+  MainServiceTax numeric, MainExpenseTax numeric, SeparatePhaseInvoice numeric, SendInvToContact numeric,
+  ProjectCost numeric, calc_TotLaborCostWOExtra numeric, calc_TotLaborCostExtra numeric,
+  calc_TotalLaborCostAmt numeric, calc_TotalLaborBillAmtWOExtra numeric, calc_TotalExtraLaborBillAmt numeric,
+  calc_TotalLaborBillAmt numeric, calc_TotNonReimbExpCost numeric, calc_TotReimbExpCost numeric,
+  calc_TotalExpCostAmt numeric, calc_TotalExpBillAmt numeric, calc_TotalAmtBillable numeric,
+  calc_TotalAmtBilled numeric, calc_TotalAmtPaid numeric, calc_TotalAmtOwed numeric,
+  calc_RetainerPaid numeric, calc_Total_bHours numeric, calc_Total_aHours numeric,
+  ProjectIsPhase smallint DEFAULT 0, SkipTEEval smallint DEFAULT 0, SkipELEval smallint DEFAULT 0,
+  StopatLimit smallint DEFAULT 0, UseProjectMemoOnInv smallint DEFAULT 0, AlwaysInBR smallint DEFAULT 0,
+  ACRateSwitch smallint DEFAULT 0, Email_Invoice smallint DEFAULT 0, Joint_Invoice smallint DEFAULT 0,
+  NoTax smallint DEFAULT 0, StopatCtrlHrs smallint DEFAULT 0, StopatCtrlExp smallint DEFAULT 0);
 -- user management (002_ValleNex)
 -- Employee groups, for the "Employee Groups" / "Vendor Groups" views of frmUserManagment.
 CREATE TABLE EmployeeGroup (EGID varchar(50) PRIMARY KEY, EGName varchar(100));
 CREATE TABLE EmployeeGroupDetail (EGID varchar(50), EmployeeID varchar(50));
 -- The lookup list (frmList) and the pages that share these tables.
 CREATE TABLE Client (ClientID varchar(50) PRIMARY KEY, ClientCompany varchar(100), ClientLName varchar(50),
-  ClientFName varchar(50), EmployeeID varchar(50), Status varchar(10) DEFAULT 'Active');
+  ClientFName varchar(50), EmployeeID varchar(50), Status varchar(10) DEFAULT 'Active',
+  ClientStreet varchar(100), ClientStreet2 varchar(100), ClientCity varchar(50), ClientState varchar(50),
+  ClientZip varchar(20), ClientCountry varchar(50), ClientSince timestamp, LastUpdated timestamp,
+  MainExpenseTax numeric DEFAULT 0, MainServiceTax numeric DEFAULT 0, Joint_Invoice smallint DEFAULT 0,
+  Email_Invoice smallint DEFAULT 0, NoTax smallint DEFAULT 0, TermID uuid, CurrencyID uuid);
 CREATE TABLE Activity (ActivityID varchar(50) PRIMARY KEY, ActivityDescription varchar(100),
   ActivityBillable smallint DEFAULT -1, AC_MinHours numeric DEFAULT 0, AC_BillRate numeric DEFAULT 0,
   IsInActive smallint DEFAULT 0);
@@ -59,4 +87,23 @@ CREATE TABLE BudgetExpense (BEID uuid PRIMARY KEY, BudgetID varchar(50), Employe
 -- reports (Report_View): printing an invoice reads the rows of its number (the invoice review owns this table)
 CREATE TABLE TransactionTable (TransactionInvNum varchar(50), isDraft smallint, ProjectID varchar(100),
   ClientID varchar(50), TransactionID uuid, EmployeeID varchar(50), TransactionDate timestamp,
-  InvoiceDate timestamp);
+  InvoiceDate timestamp, PayID uuid, TransactionPayAmtApplied numeric DEFAULT 0,
+  TransactionInvBillAmt numeric DEFAULT 0, MainServiceTaxAmt numeric DEFAULT 0,
+  MainExpenseTaxAmt numeric DEFAULT 0, ServiceAmt numeric DEFAULT 0, ExpAmt numeric DEFAULT 0,
+  InvRetainerAmtApplied numeric DEFAULT 0, CRA numeric DEFAULT 0);
+CREATE TABLE ClientContact (CliConID varchar(50), CliConLName varchar(50), CliConFName varchar(50),
+  ClientID varchar(50));
+CREATE TABLE TermsTable (TermID uuid PRIMARY KEY, Name varchar(50));
+CREATE TABLE CurrencyMultiplier (CurrencyID uuid PRIMARY KEY, Country varchar(50));
+CREATE TABLE FeeSchedule (FSID varchar(50) PRIMARY KEY, FSName varchar(100), status varchar(10));
+CREATE TABLE FeeScheduleExp (FSExpID varchar(50) PRIMARY KEY, FSName varchar(100), status varchar(10));
+CREATE TABLE Budget (BudgetID varchar(50) PRIMARY KEY, BudgetGroupDesc varchar(100),
+  IsEstimate smallint DEFAULT 0, status varchar(10));
+CREATE TABLE TimeEntry (ProjectID varchar(100), ActivityID varchar(50), TEHours numeric DEFAULT 0,
+  aHours numeric DEFAULT 0, TECostRate numeric DEFAULT 0, TEBillRate numeric DEFAULT 0,
+  TETax1 numeric DEFAULT 0, TETax2 numeric DEFAULT 0, TETax3 numeric DEFAULT 0,
+  TEXtraWork smallint DEFAULT 0, TEBill smallint DEFAULT 0);
+CREATE TABLE ExpenseLog (ProjectID varchar(100), ELCost numeric DEFAULT 0, ELUnits numeric DEFAULT 0,
+  ELChgAmt numeric DEFAULT 0, ELBillable smallint DEFAULT 0);
+CREATE TABLE Payment (PayID uuid PRIMARY KEY, ClientID varchar(50), PayAmt numeric DEFAULT 0,
+  PayRetainer smallint DEFAULT 0, PayMethod varchar(10));

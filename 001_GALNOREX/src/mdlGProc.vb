@@ -244,4 +244,28 @@ Public Module mdlGProc
         gp_OpenReport(pGroupKey, pSession, pPage, False, False)
     End Sub
 
+    ''' <summary>
+    ''' The code after the last one handed out: the number in it (its first run of digits, braces
+    ''' left out) goes up by one and comes back in braces with the text around it, e.g. "{PROJ1001}"
+    ''' gives "PROJ{1002}". With no last code the count starts after prefix{1000}, as the login
+    ''' starts the invoice numbers at {1000}. The session, key and flag are not needed for this.
+    ''' </summary>
+    Public Function gf_AutoIncrement(ByVal pSession As SessionState.HttpSessionState, ByVal pLast As String, ByVal pKey As String, ByVal pFlag As Boolean, ByVal pPrefix As String) As String
+        Dim last As String = (pLast & "").Replace("{", "").Replace("}", "").Trim()
+        If last = "" Then last = pPrefix & "1000"
+        Dim m As Match = Regex.Match(last, "^(\D*)(\d*)(.*)$", RegexOptions.Singleline)
+        Return m.Groups(1).Value & "{" & (Val(m.Groups(2).Value) + 1) & "}" & m.Groups(3).Value
+    End Function
+
+    ''' <summary>Puts a new record into the group of all records of its kind (group 'ALL').</summary>
+    Public Sub gp_UpdateGroupTables(ByVal pCN As OleDbConnection, ByVal pID As String, ByVal pTable As String, ByVal pDataProvider As String, ByVal pGroupID As String)
+        Select Case pTable
+            Case "Project"
+                Dim cmd As New OleDbCommand("INSERT INTO ProjectGroupDetail (PGID, ProjectID) VALUES ('ALL', ?)", pCN)
+                cmd.Parameters.AddWithValue("@ProjectID", pID)
+                cmd.ExecuteNonQuery()
+                cmd.Dispose()
+        End Select
+    End Sub
+
 End Module
