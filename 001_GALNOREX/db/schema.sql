@@ -30,3 +30,16 @@ CREATE TABLE Project (ProjectID varchar(100) PRIMARY KEY, ProjectCode varchar(50
 -- Employee groups, for the "Employee Groups" / "Vendor Groups" views of frmUserManagment.
 CREATE TABLE IF NOT EXISTS EmployeeGroup (EGID varchar(50) PRIMARY KEY, EGName varchar(100));
 CREATE TABLE IF NOT EXISTS EmployeeGroupDetail (EGID varchar(50), EmployeeID varchar(50));
+
+-- payments (DORVEDOR_Payments/Payment.aspx: BL_Payments, DL_Payments)
+CREATE TABLE Client (ClientID varchar(50) PRIMARY KEY, ClientCompany varchar(100), Status varchar(10) DEFAULT 'Active');
+-- Invoice lines (TransactionInvNum other than '0'), payment lines (PayID, the invoice's number) and
+-- retainer lines (TransactionInvNum '0'; ProjectID '{CLIENT RETAINER}' for a client's retainer).
+CREATE TABLE TransactionTable (TransactionID uuid PRIMARY KEY, ProjectID varchar(100), ClientID varchar(50),
+  TransactionInvNum varchar(50) DEFAULT '0', IsDraft smallint, InvoiceDate timestamp, PayID uuid,
+  TransactionInvBillAmt numeric DEFAULT 0, TransactionPayAmtApplied numeric DEFAULT 0, TransactionPayLateFeeRecd numeric DEFAULT 0,
+  LateFeeAmt numeric DEFAULT 0, InvRetainerAmtApplied numeric DEFAULT 0, CRA numeric DEFAULT 0);
+-- PayMethod: the hex digit of DORVEDOR_PayMethod (1 Cash … 9 Other, A Use Retainer).
+CREATE TABLE Payment (PayID uuid PRIMARY KEY, ClientID varchar(50), PayDate timestamp, PayAmt numeric DEFAULT 0,
+  PayMethod varchar(1), PayRef varchar(100), PayMemo varchar(255), PayRetainer smallint DEFAULT 0,
+  PayRemainder numeric DEFAULT 0, PayModifiedBy varchar(50));

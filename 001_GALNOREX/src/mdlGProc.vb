@@ -225,4 +225,11 @@ Public Module mdlGProc
         Return ""
     End Function
 
+    ''' <summary>Opens the report viewer (Report_View.aspx at the site root) in a new window for the named report.</summary>
+    Public Sub gp_OpenReport(ByVal pReportName As String, ByVal pSession As SessionState.HttpSessionState, ByVal pPage As UI.Page, ByVal pFromPage As Boolean, ByVal pFlag2 As Boolean)
+        pSession("Report_Name") = pReportName
+        pSession("ReportFromNavigator") = Not pFromPage
+        pPage.ClientScript.RegisterStartupScript(GetType(mdlGProc), "OpenReport", "<script language=Javascript>window.open('" & pPage.ResolveUrl("~/Report_View.aspx") & "','Report','status=0,toolbar=0,scrollbars=1,resizable=1');</script>")
+    End Sub
+
 End Module

@@ -31,3 +31,23 @@ function RefreshOpener() {
 function PrintReport() {
     window.print();
 }
+
+// Payments: the unused part of the amount (txtrem) is the amount less what the invoices' boxes apply.
+function calculate() {
+    var applied = 0, inputs = document.getElementsByTagName('input');
+    for (var i = 0; i < inputs.length; i++) {
+        if (/txtAmntApp/.test(inputs[i].id)) applied += parseFloat(inputs[i].value) || 0;
+    }
+    document.getElementById('txtrem').value = ((parseFloat(document.getElementById('txtAmount').value) || 0) - applied).toFixed(2);
+}
+
+function fillRemainder() {
+    calculate();
+}
+
+// Payments: a checked invoice takes its balance, at most what is still unused; unchecked, nothing.
+function CheckApplyPayment(chkId, balance, remainder, amtId, lateFeeId) {
+    var rem = Math.max(parseFloat(remainder) || 0, 0);
+    document.getElementById(amtId).value = document.getElementById(chkId).checked ? Math.min(parseFloat(balance), rem).toFixed(2) : '0';
+    calculate();
+}
