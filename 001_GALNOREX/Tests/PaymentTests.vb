@@ -148,24 +148,24 @@ Public Class PaymentTests
         Return WebUtility.HtmlDecode(Regex.Match(input, "value=""([^""]*)""").Groups(1).Value)
     End Function
 
-    ' The form as a browser posts it: its text boxes, selected options and ticked boxes, with the given changes.
+    ' The form as a browser posts it (text boxes, selected options, ticked boxes), with the given changes.
     Private Shared Function Form(ByVal b As Browser, ByVal ParamArray changes() As String) As Dictionary(Of String, String)
         Dim f As New Dictionary(Of String, String)
         For Each m As Match In Regex.Matches(b.Html, "<input (?=[^>]*type=""(text|checkbox)"")(?![^>]*disabled)[^>]*>")
             Dim name As String = Regex.Match(m.Value, "name=""([^""]+)""").Groups(1).Value
             If m.Groups(1).Value = "text" Then
                 f(name) = WebUtility.HtmlDecode(Regex.Match(m.Value, "value=""([^""]*)""").Groups(1).Value)
-            ElseIf m.Value.Contains("checked") Then
+            ElseIf m.Value.Contains("checked=""checked""") Then
                 f(name) = "on"
             End If
         Next
         For Each m As Match In Regex.Matches(b.Html, "<select [^>]*name=""([^""]+)""(?![^>]*disabled)[^>]*>.*?</select>", RegexOptions.Singleline)
             Dim selected As Match = Regex.Match(m.Value, "<option selected=""selected"" value=""([^""]*)""")
-            If Not selected.Success Then selected = Regex.Match(m.Value, "<option[^>]* value=""([^""]*)""")
-            f(m.Groups(1).Value) = WebUtility.HtmlDecode(selected.Groups(1).Value)
+            If Not selected.Success AndAlso Not m.Value.Contains(" size=") Then selected = Regex.Match(m.Value, "<option[^>]* value=""([^""]*)""")
+            If selected.Success Then f(m.Groups(1).Value) = WebUtility.HtmlDecode(selected.Groups(1).Value)
         Next
         For i As Integer = 0 To changes.Length - 1 Step 2
-            If changes(i + 1) Is Nothing Then f.Remove(changes(i)) Else f(changes(i)) = changes(i + 1)
+            f(changes(i)) = changes(i + 1)
         Next
         Return f
     End Function
