@@ -90,7 +90,8 @@ CREATE TABLE TransactionTable (TransactionInvNum varchar(50), isDraft smallint, 
   InvoiceDate timestamp, PayID uuid, TransactionPayAmtApplied numeric DEFAULT 0,
   TransactionInvBillAmt numeric DEFAULT 0, MainServiceTaxAmt numeric DEFAULT 0,
   MainExpenseTaxAmt numeric DEFAULT 0, ServiceAmt numeric DEFAULT 0, ExpAmt numeric DEFAULT 0,
-  InvRetainerAmtApplied numeric DEFAULT 0, CRA numeric DEFAULT 0);
+  InvRetainerAmtApplied numeric DEFAULT 0, CRA numeric DEFAULT 0,
+  TransactionPayLateFeeRecd numeric DEFAULT 0, LateFeeAmt numeric DEFAULT 0);
 CREATE TABLE ClientContact (CliConID varchar(50), CliConLName varchar(50), CliConFName varchar(50),
   ClientID varchar(50));
 CREATE TABLE TermsTable (TermID uuid PRIMARY KEY, Name varchar(50));
@@ -105,5 +106,7 @@ CREATE TABLE TimeEntry (ProjectID varchar(100), ActivityID varchar(50), TEHours 
   TEXtraWork smallint DEFAULT 0, TEBill smallint DEFAULT 0);
 CREATE TABLE ExpenseLog (ProjectID varchar(100), ELCost numeric DEFAULT 0, ELUnits numeric DEFAULT 0,
   ELChgAmt numeric DEFAULT 0, ELBillable smallint DEFAULT 0);
+-- PayMethod: the hex digit of DORVEDOR_PayMethod (1 Cash … 9 Other, A Use Retainer).
 CREATE TABLE Payment (PayID uuid PRIMARY KEY, ClientID varchar(50), PayAmt numeric DEFAULT 0,
-  PayRetainer smallint DEFAULT 0, PayMethod varchar(10));
+  PayRetainer smallint DEFAULT 0, PayMethod varchar(10), PayDate timestamp, PayRef varchar(100),
+  PayMemo varchar(255), PayRemainder numeric DEFAULT 0, PayModifiedBy varchar(50));
