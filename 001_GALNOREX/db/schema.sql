@@ -30,3 +30,33 @@ CREATE TABLE Project (ProjectID varchar(100) PRIMARY KEY, ProjectCode varchar(50
 -- Employee groups, for the "Employee Groups" / "Vendor Groups" views of frmUserManagment.
 CREATE TABLE IF NOT EXISTS EmployeeGroup (EGID varchar(50) PRIMARY KEY, EGName varchar(100));
 CREATE TABLE IF NOT EXISTS EmployeeGroupDetail (EGID varchar(50), EmployeeID varchar(50));
+
+-- budget (Budget page): budgets, their activity and expense lines, the groups and fee schedules
+-- that fill a line's rates.
+CREATE TABLE IF NOT EXISTS Budget (BudgetID varchar(50) PRIMARY KEY, BudgetGroupDesc varchar(200),
+  CreatedBy varchar(50), IsEstimate smallint DEFAULT 0, status varchar(20));
+CREATE TABLE IF NOT EXISTS BudgetActivity (BAID uuid PRIMARY KEY, BudgetID varchar(50), EmployeeID varchar(50),
+  EGID varchar(50), ActivityID varchar(50), AGID varchar(50), BADescription varchar(255),
+  BAHours numeric DEFAULT 0, BARate numeric DEFAULT 0);
+CREATE TABLE IF NOT EXISTS BudgetExpense (BEID uuid PRIMARY KEY, BudgetID varchar(50), EmployeeID varchar(50),
+  EGID varchar(50), ExpID varchar(50), XGID varchar(50), BEDescription varchar(255), BEUnits numeric DEFAULT 0,
+  BECost numeric DEFAULT 0, BEMarkup numeric DEFAULT 0, BETax1 numeric DEFAULT 0, BETax2 numeric DEFAULT 0,
+  BETax3 numeric DEFAULT 0, BEDone numeric DEFAULT 0);
+CREATE TABLE IF NOT EXISTS Activity (ActivityID varchar(50) PRIMARY KEY, ActivityDescription varchar(255),
+  ActivityBillable smallint DEFAULT -1, AC_MinHours numeric DEFAULT 0, AC_BillRate numeric DEFAULT 0,
+  IsInActive smallint DEFAULT 0);
+CREATE TABLE IF NOT EXISTS Expense (ExpID varchar(50) PRIMARY KEY, ExpDescription varchar(255),
+  ExpBillable smallint DEFAULT -1, ExpCost numeric DEFAULT 0, ExpMarkUp numeric DEFAULT 0,
+  Reimbursable smallint DEFAULT 0, IsInActive smallint DEFAULT 0, Tax1_Rate numeric DEFAULT 0,
+  Tax2_Rate numeric DEFAULT 0, Tax3_Rate numeric DEFAULT 0);
+CREATE TABLE IF NOT EXISTS ActivityGroup (AGID varchar(50) PRIMARY KEY, AGDesc varchar(200));
+CREATE TABLE IF NOT EXISTS ActivityGroupDetail (AGID varchar(50), ActivityID varchar(50));
+CREATE TABLE IF NOT EXISTS ExpenseGroup (XGID varchar(50) PRIMARY KEY, XGName varchar(200));
+CREATE TABLE IF NOT EXISTS ExpenseGroupDetail (XGID varchar(50), ExpID varchar(50));
+CREATE TABLE IF NOT EXISTS FeeSchedule (FSID varchar(50) PRIMARY KEY, FSName varchar(200), status varchar(20));
+CREATE TABLE IF NOT EXISTS FeeScheduleExp (FSExpID varchar(50) PRIMARY KEY, FSName varchar(200), status varchar(20));
+CREATE TABLE IF NOT EXISTS FeeScheduleDetail (FSID varchar(50), ActivityID varchar(50), EmployeeID varchar(50),
+  EGID varchar(50), AGID varchar(50), FSBillRate numeric, FSMinHours numeric);
+CREATE TABLE IF NOT EXISTS FeeScheduleDetailExp (FSExpID varchar(50), ExpID varchar(50), EmployeeID varchar(50),
+  EGID varchar(50), XGID varchar(50), ExpCost numeric, Amount numeric, FSExpMarkup numeric,
+  Tax1_Rate numeric, Tax2_Rate numeric, Tax3_Rate numeric);

@@ -448,7 +448,7 @@ Partial Public Class Budget
         End If
     End Sub
 
-    Private Sub chkShowVendors_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkShowVendors_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkShowVendors.CheckedChanged
         fp_FillEmpCombo()
         fp_FillEmpCombo()
         fp_SelectBudgetDetails()
@@ -482,7 +482,7 @@ Partial Public Class Budget
         Return False
     End Function
 
-    Private Sub GridExpense_SortCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridSortCommandEventArgs)
+    Private Sub GridExpense_SortCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridSortCommandEventArgs) Handles GridExpense.SortCommand
 
         Try
             Dim sSort As String
@@ -531,7 +531,7 @@ Partial Public Class Budget
     ''' <summary>
     ''' Mirrors the expense sort with the service session keys and setting name.
     ''' </summary>
-    Private Sub gridService_SortCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridSortCommandEventArgs)
+    Private Sub gridService_SortCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridSortCommandEventArgs) Handles gridService.SortCommand
         Try
             Dim sSort As String
 

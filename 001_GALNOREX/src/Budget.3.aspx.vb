@@ -196,7 +196,8 @@ Partial Class Budget
     End Sub
 
     Protected Sub cmdNew_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles cmdNew.Click
-
+        fp_CancelBud()
+        If GridExpense.Visible = True Then fp_AddExpense() Else fp_AddActivity()
     End Sub
 
     Protected Sub lnkHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkHelp.Click

@@ -225,4 +225,14 @@ Public Module mdlGProc
         Return ""
     End Function
 
+    ''' <summary>
+    ''' Opens the report viewer (Report_View.aspx at the site root) in its own window for the named
+    ''' report; a page's Print passes pFromPage True, the reports navigator False.
+    ''' </summary>
+    Public Sub gp_OpenReport(ByVal pReportName As String, ByVal pSession As SessionState.HttpSessionState, ByVal pPage As UI.Page, ByVal pFromPage As Boolean, ByVal pSelection As Boolean)
+        pSession("Report_Name") = pReportName
+        pSession("ReportFromNavigator") = Not pFromPage
+        pPage.ClientScript.RegisterStartupScript(GetType(mdlGProc), "OpenReport", "<script language=Javascript> var Nwnd = window.open('" & pPage.ResolveUrl("~/Report_View.aspx") & "','Report_View','status=0,toolbar=0,scrollbars=1,resizable=1');Nwnd.focus(); </script>")
+    End Sub
+
 End Module
