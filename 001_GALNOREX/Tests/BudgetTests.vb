@@ -18,10 +18,10 @@ Public Class BudgetTests
         Return b
     End Function
 
-    ''' <summary>Posts the form as a browser does: its boxes, ticks and choices, then the given fields.</summary>
-    Private Shared Function Send(ByVal b As Browser, ByVal target As String, ParamArray ByVal fields() As String) As String
+    ''' <summary>Posts the form as a browser does: its boxes, ticks and choices, then the given fields (Nothing leaves one out).</summary>
+    Friend Shared Function Send(ByVal b As Browser, ByVal target As String, ParamArray ByVal fields() As String) As String
         Dim form As New Dictionary(Of String, String)
-        For Each m As Match In Regex.Matches(b.Html, "<input [^>]*type=""(text|checkbox)""[^>]*>")
+        For Each m As Match In Regex.Matches(b.Html, "<input [^>]*type=""(text|checkbox)""(?![^>]*disabled)[^>]*>")
             Dim name As String = Regex.Match(m.Value, " name=""([^""]*)""").Groups(1).Value
             If m.Groups(1).Value = "text" Then
                 form(name) = WebUtility.HtmlDecode(Regex.Match(m.Value, " value=""([^""]*)""").Groups(1).Value)
@@ -35,12 +35,12 @@ Public Class BudgetTests
         Next
         form("__EVENTTARGET") = target
         For i As Integer = 0 To fields.Length - 1 Step 2
-            form(fields(i)) = fields(i + 1)
+            If fields(i + 1) Is Nothing Then form.Remove(fields(i)) Else form(fields(i)) = fields(i + 1)
         Next
         Return b.Post(form)
     End Function
 
-    Private Shared Function Box(ByVal html As String, ByVal id As String) As String
+    Friend Shared Function Box(ByVal html As String, ByVal id As String) As String
         Dim tag As String = Regex.Match(html, "<input [^>]*name=""" & id & """[^>]*>").Value
         Return WebUtility.HtmlDecode(Regex.Match(tag, " value=""([^""]*)""").Groups(1).Value)
     End Function

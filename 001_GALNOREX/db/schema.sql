@@ -24,7 +24,8 @@ CREATE TABLE WebSecurity (EmployeeID varchar(50) NOT NULL, SecModule integer NOT
   PRIMARY KEY (EmployeeID, SecModule));
 CREATE TABLE Project (ProjectID varchar(100) PRIMARY KEY, ProjectCode varchar(50), ProjectPhase varchar(50),
   ProjectName varchar(200), ClientID varchar(50), EmployeeID varchar(50), ProjectStatus varchar(20),
-  AutoApproveTE smallint DEFAULT 0, AutoApproveEL smallint DEFAULT 0);
+  AutoApproveTE smallint DEFAULT 0, AutoApproveEL smallint DEFAULT 0, BudgetID varchar(50), PreventTEEL smallint DEFAULT 0,
+  Use_EmpfromBudgetOnly smallint DEFAULT 0, Use_ACfromBudgetOnly smallint DEFAULT 0, Use_ECfromBudgetOnly smallint DEFAULT 0);
 
 -- user management (002_ValleNex)
 -- Employee groups, for the "Employee Groups" / "Vendor Groups" views of frmUserManagment.
@@ -60,3 +61,15 @@ CREATE TABLE IF NOT EXISTS FeeScheduleDetail (FSID varchar(50), ActivityID varch
 CREATE TABLE IF NOT EXISTS FeeScheduleDetailExp (FSExpID varchar(50), ExpID varchar(50), EmployeeID varchar(50),
   EGID varchar(50), XGID varchar(50), ExpCost numeric, Amount numeric, FSExpMarkup numeric,
   Tax1_Rate numeric, Tax2_Rate numeric, Tax3_Rate numeric);
+
+-- project control (ProjectControl2, projectcontrol.aspx, Project/ProjectClone.aspx): the employees
+-- (ControlType 1), activities (2) and expenses (3) a project allows, one row each; project groups
+-- that a project's control rows are cloned onto.
+CREATE TABLE IF NOT EXISTS ProjectControl (ProjectControlID uuid PRIMARY KEY, ProjectID varchar(100),
+  ControlType numeric, ControlID varchar(50), LastUpdated timestamp);
+CREATE TABLE IF NOT EXISTS ProjectGroup (PGID varchar(50) PRIMARY KEY, PGName varchar(100));
+CREATE TABLE IF NOT EXISTS ProjectGroupDetail (PGID varchar(50), ProjectID varchar(100));
+-- The control hours (of an activity) or units (of an expense) of one employee on one project.
+CREATE TABLE IF NOT EXISTS EmployeeProjectData (LineID uuid PRIMARY KEY, ProjectID varchar(100), EmployeeID varchar(50),
+  ActivityID varchar(50), ExpID varchar(50), ControlHours numeric DEFAULT 0, ControlUnits numeric DEFAULT 0,
+  LastUpdated timestamp);

@@ -65,7 +65,7 @@ Public Module mdlGProc
 
     ''' <summary>Gives a grid and its parts the suite's style classes.</summary>
     Public Sub gp_SetCSSGrid(ByVal pGrid As DataGrid)
-        pGrid.CssClass = "Grid"
+        pGrid.Attributes("class") = "Grid" ' not CssClass: Mono's DataGrid fails to reload a style set while view state is tracked
         pGrid.HeaderStyle.CssClass = "GridHeader"
         pGrid.ItemStyle.CssClass = "GridItem"
         pGrid.AlternatingItemStyle.CssClass = "GridAltItem"

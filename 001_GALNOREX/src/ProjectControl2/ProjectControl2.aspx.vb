@@ -93,6 +93,7 @@ Partial Class Project_ProjectControl2
             Response.Write("<center><font face=Arial><b>You don't have VelroVio Permissions to access this page.<br>Please contact your System Administrator.<br>Thank You!")
             Response.End()
         End If
+        fp_GetPCSecurity(Session("gs_UserID"))
 
         If Obj_ProjCtrl2 Is Nothing Then
             If Session("gs_DataProvider").ToUpper() = "JET" Then
