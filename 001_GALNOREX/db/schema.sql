@@ -78,12 +78,18 @@ CREATE TABLE ProjectGroup (PGID varchar(50) PRIMARY KEY, PGName varchar(100));
 CREATE TABLE ProjectGroupDetail (PGID varchar(50), ProjectID varchar(100));
 CREATE TABLE ClientGroup (CGID varchar(50) PRIMARY KEY, CGName varchar(100));
 CREATE TABLE ClientGroupDetail (CGDetailID varchar(50), ClientID varchar(50), CGID varchar(50));
+-- project control (ProjectControl2, projectcontrol.aspx, Project/ProjectClone.aspx): the employees
+-- (ControlType 1), activities (2) and expenses (3) a project allows, one row each; project groups
+-- that a project's control rows are cloned onto.
 CREATE TABLE ProjectControl (ProjectControlID varchar(50), ProjectID varchar(100), ControlType integer,
   ControlID varchar(50), LastUpdated timestamp);
 CREATE TABLE BudgetActivity (BAID uuid PRIMARY KEY, BudgetID varchar(50), EmployeeID varchar(50),
-  EGID varchar(50), AGID varchar(50), ActivityID varchar(50));
+  EGID varchar(50), AGID varchar(50), ActivityID varchar(50), BADescription varchar(255),
+  BAHours numeric DEFAULT 0, BARate numeric DEFAULT 0);
 CREATE TABLE BudgetExpense (BEID uuid PRIMARY KEY, BudgetID varchar(50), EmployeeID varchar(50),
-  EGID varchar(50), XGID varchar(50), ExpID varchar(50));
+  EGID varchar(50), XGID varchar(50), ExpID varchar(50), BEDescription varchar(255),
+  BEUnits numeric DEFAULT 0, BECost numeric DEFAULT 0, BEMarkup numeric DEFAULT 0, BETax1 numeric DEFAULT 0,
+  BETax2 numeric DEFAULT 0, BETax3 numeric DEFAULT 0, BEDone numeric DEFAULT 0);
 -- reports (Report_View): printing an invoice reads the rows of its number (the invoice review owns this table)
 CREATE TABLE TransactionTable (TransactionInvNum varchar(50), isDraft smallint, ProjectID varchar(100),
   ClientID varchar(50), TransactionID uuid, EmployeeID varchar(50), TransactionDate timestamp,
@@ -98,8 +104,10 @@ CREATE TABLE TermsTable (TermID uuid PRIMARY KEY, Name varchar(50));
 CREATE TABLE CurrencyMultiplier (CurrencyID uuid PRIMARY KEY, Country varchar(50));
 CREATE TABLE FeeSchedule (FSID varchar(50) PRIMARY KEY, FSName varchar(100), status varchar(10));
 CREATE TABLE FeeScheduleExp (FSExpID varchar(50) PRIMARY KEY, FSName varchar(100), status varchar(10));
+-- budget (Budget page): budgets, their activity and expense lines, the groups and fee schedules
+-- that fill a line's rates.
 CREATE TABLE Budget (BudgetID varchar(50) PRIMARY KEY, BudgetGroupDesc varchar(100),
-  IsEstimate smallint DEFAULT 0, status varchar(10));
+  IsEstimate smallint DEFAULT 0, status varchar(10), CreatedBy varchar(50));
 CREATE TABLE TimeEntry (ProjectID varchar(100), ActivityID varchar(50), TEHours numeric DEFAULT 0,
   aHours numeric DEFAULT 0, TECostRate numeric DEFAULT 0, TEBillRate numeric DEFAULT 0,
   TETax1 numeric DEFAULT 0, TETax2 numeric DEFAULT 0, TETax3 numeric DEFAULT 0,
@@ -110,3 +118,12 @@ CREATE TABLE ExpenseLog (ProjectID varchar(100), ELCost numeric DEFAULT 0, ELUni
 CREATE TABLE Payment (PayID uuid PRIMARY KEY, ClientID varchar(50), PayAmt numeric DEFAULT 0,
   PayRetainer smallint DEFAULT 0, PayMethod varchar(10), PayDate timestamp, PayRef varchar(100),
   PayMemo varchar(255), PayRemainder numeric DEFAULT 0, PayModifiedBy varchar(50));
+CREATE TABLE FeeScheduleDetail (FSID varchar(50), ActivityID varchar(50), EmployeeID varchar(50),
+  EGID varchar(50), AGID varchar(50), FSBillRate numeric, FSMinHours numeric);
+CREATE TABLE FeeScheduleDetailExp (FSExpID varchar(50), ExpID varchar(50), EmployeeID varchar(50),
+  EGID varchar(50), XGID varchar(50), ExpCost numeric, Amount numeric, FSExpMarkup numeric,
+  Tax1_Rate numeric, Tax2_Rate numeric, Tax3_Rate numeric);
+-- The control hours (of an activity) or units (of an expense) of one employee on one project.
+CREATE TABLE EmployeeProjectData (LineID uuid PRIMARY KEY, ProjectID varchar(100), EmployeeID varchar(50),
+  ActivityID varchar(50), ExpID varchar(50), ControlHours numeric DEFAULT 0, ControlUnits numeric DEFAULT 0,
+  LastUpdated timestamp);
