@@ -203,8 +203,8 @@ Public Class TimeExpense_SimpleTE
 
                 If Weekday(dTmp) <> CInt(Session("FirstDayOfWeek")) Then
                     dDiff = -1 * (Weekday(dTmp) - CInt(Session("FirstDayOfWeek")))
-                    dTmp = DateAdd(DateInterval.Day, dDiff, dTmp)
-                    If dDiff > 0 Then dTmp = DateAdd(DateInterval.Day, -7, dTmp)
+                    dTmp = DateAdd(DateInterval.Day, dDiff, CDate(dTmp))
+                    If dDiff > 0 Then dTmp = DateAdd(DateInterval.Day, -7, CDate(dTmp))
                 End If
 
                 dTmp2 = DateAdd("d", 6, CDate(dTmp))

@@ -13,7 +13,7 @@ Partial Class TimeEntryPage
         End If
         Dim li_DateDiff As Integer
         '  get Date differenece between recordable days either past and future settings.......
-        li_DateDiff = DateDiff(DateInterval.Day, CDate(lsQualifiedTEDate), (Now.ToShortDateString()))
+        li_DateDiff = DateDiff(DateInterval.Day, CDate(lsQualifiedTEDate), (Now.Date))
 
         ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
         '               EVALUATE SECURTIY SETTINGS FOR RECORDABLE DAYS

@@ -2,7 +2,6 @@ Imports GALNOREX
 Imports System.Data.OleDb
 Imports System.Drawing
 
-Namespace Global.InvoiceReviewWeb
 Partial Public Class TimeEntryPage
 	Inherits System.Web.UI.Page
 
@@ -12,25 +11,9 @@ Partial Public Class TimeEntryPage
 	'
 	'*******************************************************************
 
-	Dim _timeEntryTable As DataTable
 
 #Region " Windows Form Designer generated code "
 
-	Protected WithEvents txtEmpProj2 As System.Web.UI.WebControls.TextBox
-	Protected WithEvents ddYear2 As System.Web.UI.WebControls.DropDownList
-	Protected WithEvents ddDay2 As System.Web.UI.WebControls.DropDownList
-	Protected WithEvents ddMonth2 As System.Web.UI.WebControls.DropDownList
-	Protected WithEvents txtProjectName As System.Web.UI.WebControls.TextBox
-	Protected WithEvents lnkSave As System.Web.UI.WebControls.LinkButton
-	Protected WithEvents cmdSave As System.Web.UI.WebControls.ImageButton
-	Protected WithEvents txtTEID As System.Web.UI.WebControls.TextBox
-	Protected WithEvents gridTE As System.Web.UI.WebControls.DataGrid
-	Protected WithEvents cmbViewBy As System.Web.UI.WebControls.DropDownList
-	Protected WithEvents ddMonth As System.Web.UI.WebControls.DropDownList
-	Protected WithEvents ddDay As System.Web.UI.WebControls.DropDownList
-	Protected WithEvents ddYear As System.Web.UI.WebControls.DropDownList
-	Protected WithEvents txtMsg As System.Web.UI.WebControls.TextBox
-	Protected WithEvents ImgCover As System.Web.UI.WebControls.Image
 
 #End Region
 
@@ -457,4 +440,3 @@ NextLine:
 		End If
 	End Sub
 End Class
-End Namespace
