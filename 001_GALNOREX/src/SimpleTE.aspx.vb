@@ -174,7 +174,7 @@ Public Class TimeExpense_SimpleTE
             dtNew = ViewState("CurrentTable")
 
 
-            If Request(postEventSourceID).StartsWith("gridTESimple_ctl") Then
+            If (Request(postEventSourceID) & "").StartsWith("gridTESimple_ctl") Then
                 gridPostBack(Request(postEventArgumentID), Request(postEventSourceID))
             End If
         End If

@@ -220,7 +220,7 @@ Partial Class TimeEntryPage
             End If
         End If
         If Not IsDBNull(lcTimeEntry.StopTime) Then
-            liItemIndex = ddStartTime.Items.FindByValue(lcTimeEntry.StopTime.ToShortTimeString)
+            liItemIndex = ddStopTime.Items.FindByValue(lcTimeEntry.StopTime.ToShortTimeString)
             If liItemIndex IsNot Nothing Then
                 ddStopTime.SelectedValue = liItemIndex.ToString
             End If

@@ -336,7 +336,7 @@ Partial Public Class TimeEntryPage
         End If
 
         ' The direction applies to ProjectID only; TEDate always sorts ascending.
-        Session("TCWV_OrderBy") = "ORDER BY  TEDate, ProjectID " & SortOrder
+        Session("TCWV_OrderBy") = "ORDER BY  ProjectID " & SortOrder & ", EmployeeID, TEDate"
         ' ddRows_SelectedIndexChanged reruns this stored query, so it must be built here before
         ' rows per page can change.
         Session("TCWV_sSQL") = Session("TCWV_Select") & Session("TCWV_Where") & Session("gs_EmpFilter") & Session("TCWV_OrderBy") & ";"
@@ -365,7 +365,7 @@ Partial Public Class TimeEntryPage
         gridTE.PageSize = ddRows.SelectedValue
 
         _timeEntryTable = gf_GetDataTable(CType(Session("cnGlobal"), OleDb.OleDbConnection), Session("TCWV_sSQL"), 0, ddRows.SelectedValue, Session("MaximumRecords"), False)
-        BindGrid(gridTE, _timeEntryTable)
+        fp_Refresh(0, If(Session("TCWV_TC2GridSortOrder"), "ASC"))
 
     End Sub
 

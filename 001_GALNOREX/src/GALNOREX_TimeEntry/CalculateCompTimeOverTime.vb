@@ -368,8 +368,8 @@ Public Class CalculateCompTimeOverTime
             Else
                 If _AlreadyLoggedHoursDay > _PerDayHours Then
                     _IsOTEntry = True
-                    ExtraHours = _aHours
-                    ExtraOvertimeHours = 0
+                    ExtraHours = 0
+                    ExtraOvertimeHours = _aHours
                 Else
                     ' Example: 8 hours a day, 6 already logged, 4 entered. That leaves 2 regular
                     ' and 2 overtime.
@@ -405,8 +405,8 @@ Public Class CalculateCompTimeOverTime
                     ExtraCompTimeHours = 0
                 Else
                     If _AlreadyLoggedHoursCTFrequency > _CompTimeHours Then
-                        CompRegularHours = HoursEntered
-                        ExtraCompTimeHours = 0
+                        CompRegularHours = 0
+                        ExtraCompTimeHours = HoursEntered
                     Else
                         ' Example: comp threshold 40, 36 logged in the period, 6 entered. That
                         ' gives 4 regular and 2 comp hours.
@@ -444,8 +444,8 @@ Public Class CalculateCompTimeOverTime
                     ExtraCompTimeHours = 0
                 Else
                     If _AlreadyLoggedHoursCTFrequency > _CompTimeHours Then
-                        CompRegularHours = HoursEntered
-                        ExtraCompTimeHours = 0
+                        CompRegularHours = 0
+                        ExtraCompTimeHours = HoursEntered
                     Else
                         CompTimeLeft = _CompTimeHours - _AlreadyLoggedHoursCTFrequency
                         ExtraCompTimeHours = HoursEntered - CompTimeLeft

@@ -139,7 +139,7 @@ Partial Public Class TimeEntryPage
 						Case 1
 							lv_Key = dt.Rows(i).Item("EmployeeID") & ""
 						Case 2
-							lv_Key = dt.Rows(i).Item("EmployeeID") & ""
+							lv_Key = dt.Rows(i).Item("ProjectID") & ""
 					End Select
 
 					lv_TEDate = CDate(dt.Rows(i).Item("TEDate"))
