@@ -22,9 +22,9 @@ Public Class TimeCardTests
     End Function
 
     ''' <summary>Opens a time card page behind the licence check and shows the week of a date for an ID.</summary>
-    Private Function ShowWeek(ByVal page As String, ByVal id As String, ByVal day As Date, Optional ByVal viewBy As String = "Employee", Optional ByVal query As String = "") As Browser
+    Private Function ShowWeek(ByVal page As String, ByVal id As String, ByVal day As Date, Optional ByVal viewBy As String = "Employee") As Browser
         Dim b As Browser = site.NewBrowser()
-        b.Get("TestSession.aspx?go=TimeExpense/" & page & query)
+        b.Get("TestSession.aspx?go=TimeExpense/" & page)
         ' The page restores the user's last view, so the view is chosen first.
         b.Post(Fields("cmbViewBy", viewBy, "__EVENTTARGET", "cmbViewBy"))
         Dim f As Dictionary(Of String, String) = Fields("txtEmpProj", id, "ddMonth", day.Month, "ddDay", day.Day, "ddYear", day.Year)
@@ -197,6 +197,13 @@ Public Class TimeCardTests
         SaveEntry(b, "T5P2", "T5MTG", #6/12/2026#, "6")
         Assert.Contains("4 regular hours and 2 comp time hours", b.Html)
         Assert.Equal("4 0 0 75 35, 2 0 -1 75 35", Entries("T5CMP", "2026-06-12"))
+    End Sub
+
+    <Fact>
+    Public Sub HoursInAPeriodAlreadyOverTheCompThresholdAreAllCompTime()
+        Dim b As Browser = ShowWeek("TC2.aspx", "T5CMP", #6/19/2026#)
+        SaveEntry(b, "T5P2", "T5MTG", #6/19/2026#, "2")
+        Assert.Equal("2 0 -1 75 35", Entries("T5CMP", "2026-06-19"))
     End Sub
 
     ' ---- refusals of a save ----

@@ -26,10 +26,11 @@ INSERT INTO TimeEntry (TEID, TEDate, EmployeeID, ProjectID, ProjectName, Activit
   ('a5000000-0000-0000-0000-000000000004', '2026-06-10', 'T5VEN', 'T5P2', 'Card Project Two', 'T5MTG', 2, 2, 'Meeting', -1),
   ('a5000000-0000-0000-0000-000000000005', '2026-06-11', 'T5VEN', 'T5P2', 'Card Project Two', 'T5MTG', 3, 3, 'Meeting', -1);
 -- Weeks the tests change, one each: a day already over (6/29), a full 40-hour week (7/6-7/10),
--- T5CMP's 36 hours (6/8-6/11), an entry to update (8/4), one to delete (8/12), one to submit (10/5).
+-- T5CMP's 36 hours (6/8-6/11) and 44 hours (6/15-6/18), an entry to update (8/4), one to delete (8/12), one to submit (10/5).
 INSERT INTO TimeEntry (TEID, TEDate, EmployeeID, ProjectID, ProjectName, ActivityID, aHours, TEHours, TEDescription, TEBill)
   SELECT ('a5000000-0000-0000-0000-0000000001' || lpad(n::text, 2, '0'))::uuid, d, e, 'T5P2', 'Card Project Two', 'T5MTG', h, h, 'Meeting', -1
   FROM (VALUES (10, timestamp '2026-06-29', 'T5EMP', 9), (11, '2026-07-06', 'T5EMP', 8), (12, '2026-07-07', 'T5EMP', 8),
     (13, '2026-07-08', 'T5EMP', 8), (14, '2026-07-09', 'T5EMP', 8), (15, '2026-07-10', 'T5EMP', 8),
     (16, '2026-06-08', 'T5CMP', 9), (17, '2026-06-09', 'T5CMP', 9), (18, '2026-06-10', 'T5CMP', 9), (19, '2026-06-11', 'T5CMP', 9),
+    (23, '2026-06-15', 'T5CMP', 11), (24, '2026-06-16', 'T5CMP', 11), (25, '2026-06-17', 'T5CMP', 11), (26, '2026-06-18', 'T5CMP', 11),
     (20, '2026-08-04', 'T5EMP', 5), (21, '2026-08-12', 'T5EMP', 2), (22, '2026-10-05', 'T5EMP', 4)) AS v(n, d, e, h);

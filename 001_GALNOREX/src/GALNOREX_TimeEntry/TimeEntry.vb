@@ -268,7 +268,7 @@ Namespace GALNOREX_TimeEntry
                 End If
             End If
 
-            Dim billedPerActual As Double = IIf(aHours = 0, 1, TEHours / IIf(aHours = 0, 1, aHours))
+            Dim billedPerActual As Double = If(aHours = 0, 1, TEHours / aHours)
             Try
                 If regularHours <> 0 Or extraHours = 0 Then
                     SetRates(IsOverTime)
