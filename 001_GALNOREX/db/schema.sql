@@ -46,7 +46,7 @@ CREATE TABLE TimeEntry (TEID uuid PRIMARY KEY, TEDate timestamp, EmployeeID varc
   TEComp smallint DEFAULT 0, ApprovalStatus smallint DEFAULT 0, ApprovedBy varchar(50), TEFlag1 smallint DEFAULT 0,
   TEFlag2 smallint DEFAULT 0, TEFlag3 smallint DEFAULT 0, TEOther1 varchar(255), TEBillStatus varchar(5) DEFAULT 'N',
   TransactionID uuid, LastUpdated timestamp);
-CREATE TABLE Activity (ActivityID varchar(50) PRIMARY KEY, ActivityDescription varchar(100), ActivityBillable smallint DEFAULT -1,
+CREATE TABLE IF NOT EXISTS Activity (ActivityID varchar(50) PRIMARY KEY, ActivityDescription varchar(100), ActivityBillable smallint DEFAULT -1,
   AC_BillRate numeric DEFAULT 0, AC_MinHours numeric DEFAULT 0, Tax1_Rate numeric DEFAULT 0, Tax2_Rate numeric DEFAULT 0,
   Tax3_Rate numeric DEFAULT 0, IsInActive smallint DEFAULT 0);
 CREATE TABLE IF NOT EXISTS ActivityGroupDetail (AGID varchar(50), ActivityID varchar(50));
