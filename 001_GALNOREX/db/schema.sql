@@ -10,7 +10,10 @@ CREATE TABLE CustomLabel (cTableName varchar(50), cFieldName varchar(50), cField
   cFieldMask varchar(50), cFieldType varchar(20));
 CREATE TABLE Employee (EmployeeID varchar(50) PRIMARY KEY, EmpFName varchar(50), EmpLName varchar(50),
   EmpMI varchar(5), EmpTitle varchar(50), Status varchar(10) DEFAULT 'Active', EmpManager varchar(50),
-  IsSub smallint DEFAULT 0, EmpBillRate numeric DEFAULT 0, BQUser smallint DEFAULT 0);
+  IsSub smallint DEFAULT 0, EmpBillRate numeric DEFAULT 0, BQUser smallint DEFAULT 0,
+  EmpCostRate numeric DEFAULT 0, EmpOTBillRate numeric DEFAULT 0, EmpOTCostRate numeric DEFAULT 0,
+  AutoOTCheck smallint DEFAULT 0, StandardHours numeric, StandardDayHours numeric, CompTimeHours numeric,
+  CompTimeFreq integer);
 -- One row per employee and product module that may use it (Misc1 = the module's code).
 CREATE TABLE WebUsers (EmployeeID varchar(50), Misc1 varchar(20));
 -- Who is logged on: Misc1 = product code, Misc2 = the client's address.
@@ -65,7 +68,8 @@ CREATE TABLE Client (ClientID varchar(50) PRIMARY KEY, ClientCompany varchar(100
   Email_Invoice smallint DEFAULT 0, NoTax smallint DEFAULT 0, TermID uuid, CurrencyID uuid);
 CREATE TABLE Activity (ActivityID varchar(50) PRIMARY KEY, ActivityDescription varchar(100),
   ActivityBillable smallint DEFAULT -1, AC_MinHours numeric DEFAULT 0, AC_BillRate numeric DEFAULT 0,
-  IsInActive smallint DEFAULT 0);
+  IsInActive smallint DEFAULT 0, Tax1_Rate numeric DEFAULT 0, Tax2_Rate numeric DEFAULT 0,
+  Tax3_Rate numeric DEFAULT 0);
 CREATE TABLE Expense (ExpID varchar(50) PRIMARY KEY, ExpDescription varchar(100),
   ExpBillable smallint DEFAULT -1, ExpCost numeric DEFAULT 0, ExpMarkUp numeric DEFAULT 0,
   Reimbursable smallint DEFAULT 0, IsInActive smallint DEFAULT 0, Tax1_Rate numeric DEFAULT 0,
@@ -102,16 +106,25 @@ CREATE TABLE ClientContact (CliConID varchar(50), CliConLName varchar(50), CliCo
   ClientID varchar(50));
 CREATE TABLE TermsTable (TermID uuid PRIMARY KEY, Name varchar(50));
 CREATE TABLE CurrencyMultiplier (CurrencyID uuid PRIMARY KEY, Country varchar(50));
+-- Service fee schedules (Project.FSID): a line for an employee and/or activity (empty = any).
 CREATE TABLE FeeSchedule (FSID varchar(50) PRIMARY KEY, FSName varchar(100), status varchar(10));
 CREATE TABLE FeeScheduleExp (FSExpID varchar(50) PRIMARY KEY, FSName varchar(100), status varchar(10));
 -- budget (Budget page): budgets, their activity and expense lines, the groups and fee schedules
 -- that fill a line's rates.
 CREATE TABLE Budget (BudgetID varchar(50) PRIMARY KEY, BudgetGroupDesc varchar(100),
   IsEstimate smallint DEFAULT 0, status varchar(10), CreatedBy varchar(50));
+-- time cards (TimeExpense/TC2.aspx, TimeExpense/SimpleTE.aspx, TimeExpense/SubmitForm.aspx; GALNOREX_TimeEntry)
+-- TEBill/TEPosted(approved)/TEOT/TEXtraWork/TEComp/TEFlag1-3 are flags; ApprovalStatus 1 = submitted;
+-- TEBillStatus N = not billed; aHours = actual hours, TEHours = billable hours.
 CREATE TABLE TimeEntry (ProjectID varchar(100), ActivityID varchar(50), TEHours numeric DEFAULT 0,
   aHours numeric DEFAULT 0, TECostRate numeric DEFAULT 0, TEBillRate numeric DEFAULT 0,
   TETax1 numeric DEFAULT 0, TETax2 numeric DEFAULT 0, TETax3 numeric DEFAULT 0,
-  TEXtraWork smallint DEFAULT 0, TEBill smallint DEFAULT 0);
+  TEXtraWork smallint DEFAULT 0, TEBill smallint DEFAULT 0, TEID uuid PRIMARY KEY, TEDate timestamp,
+  EmployeeID varchar(50), ProjectName varchar(200), TEDescription varchar(50), TEMemo text,
+  TEStartTime timestamp, TEStopTime timestamp, TEPosted smallint DEFAULT 0, TEOT smallint DEFAULT 0,
+  TEComp smallint DEFAULT 0, ApprovalStatus smallint DEFAULT 0, ApprovedBy varchar(50),
+  TEFlag1 smallint DEFAULT 0, TEFlag2 smallint DEFAULT 0, TEFlag3 smallint DEFAULT 0, TEOther1 varchar(255),
+  TEBillStatus varchar(5) DEFAULT 'N', TransactionID uuid, LastUpdated timestamp);
 CREATE TABLE ExpenseLog (ProjectID varchar(100), ELCost numeric DEFAULT 0, ELUnits numeric DEFAULT 0,
   ELChgAmt numeric DEFAULT 0, ELBillable smallint DEFAULT 0);
 -- PayMethod: the hex digit of DORVEDOR_PayMethod (1 Cash … 9 Other, A Use Retainer).

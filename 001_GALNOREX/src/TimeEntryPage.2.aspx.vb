@@ -13,7 +13,7 @@ Partial Class TimeEntryPage
         End If
         Dim li_DateDiff As Integer
         '  get Date differenece between recordable days either past and future settings.......
-        li_DateDiff = DateDiff(DateInterval.Day, CDate(lsQualifiedTEDate), (Now.ToShortDateString()))
+        li_DateDiff = DateDiff(DateInterval.Day, CDate(lsQualifiedTEDate), (Now.Date))
 
         ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
         '               EVALUATE SECURTIY SETTINGS FOR RECORDABLE DAYS
@@ -220,7 +220,7 @@ Partial Class TimeEntryPage
             End If
         End If
         If Not IsDBNull(lcTimeEntry.StopTime) Then
-            liItemIndex = ddStartTime.Items.FindByValue(lcTimeEntry.StopTime.ToShortTimeString)
+            liItemIndex = ddStopTime.Items.FindByValue(lcTimeEntry.StopTime.ToShortTimeString)
             If liItemIndex IsNot Nothing Then
                 ddStopTime.SelectedValue = liItemIndex.ToString
             End If
