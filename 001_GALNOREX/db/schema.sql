@@ -24,9 +24,32 @@ CREATE TABLE WebSecurity (EmployeeID varchar(50) NOT NULL, SecModule integer NOT
   PRIMARY KEY (EmployeeID, SecModule));
 CREATE TABLE Project (ProjectID varchar(100) PRIMARY KEY, ProjectCode varchar(50), ProjectPhase varchar(50),
   ProjectName varchar(200), ClientID varchar(50), EmployeeID varchar(50), ProjectStatus varchar(20),
-  AutoApproveTE smallint DEFAULT 0, AutoApproveEL smallint DEFAULT 0);
+  AutoApproveTE smallint DEFAULT 0, AutoApproveEL smallint DEFAULT 0, TermID uuid, ProjectInvoiceType varchar(50),
+  ProjectInvoiceFile varchar(255), ProjectMIType varchar(50), ProjectMIFile varchar(255), ProjectStatementType varchar(50),
+  ProjectStatementFile varchar(255), ProjectJointInvType varchar(50), ProjectJointInvFile varchar(255),
+  ProjectIRateDays numeric, ProjectIRate numeric, ProjectConType varchar(50), Email_Invoice smallint DEFAULT 0);
 
 -- user management (002_ValleNex)
 -- Employee groups, for the "Employee Groups" / "Vendor Groups" views of frmUserManagment.
 CREATE TABLE IF NOT EXISTS EmployeeGroup (EGID varchar(50) PRIMARY KEY, EGName varchar(100));
 CREATE TABLE IF NOT EXISTS EmployeeGroupDetail (EGID varchar(50), EmployeeID varchar(50));
+
+-- invoice review (Billing/InvReview.aspx)
+CREATE TABLE IF NOT EXISTS Client (ClientID varchar(50) PRIMARY KEY, ClientCompany varchar(100), TermID uuid);
+CREATE TABLE IF NOT EXISTS ClientGroup (CGID varchar(50) PRIMARY KEY, CGName varchar(100));
+CREATE TABLE IF NOT EXISTS ClientGroupDetail (CGID varchar(50), ClientID varchar(50));
+CREATE TABLE IF NOT EXISTS ProjectGroup (PGID varchar(50) PRIMARY KEY, PGName varchar(100));
+CREATE TABLE IF NOT EXISTS ProjectGroupDetail (PGID varchar(50), ProjectID varchar(100));
+CREATE TABLE IF NOT EXISTS TermsTable (TermID uuid PRIMARY KEY, GraceDays integer);
+CREATE TABLE IF NOT EXISTS Payment (PayID uuid PRIMARY KEY);
+-- One row per project billed on an invoice (a joint invoice has several under one number); a draft's
+-- number is in <>, '0' means none. Send/bill flag 'Y' = not printed, 'B' = printed.
+CREATE TABLE IF NOT EXISTS TransactionTable (TransactionID uuid PRIMARY KEY, TransactionInvNum varchar(50),
+  IsDraft smallint DEFAULT 0, TransactionInvSendBillFlag varchar(1) DEFAULT 'Y', PayID uuid, ProjectID varchar(100),
+  EmployeeID varchar(50), InvoiceDate timestamp, TransactionInvBillAmt numeric, QBLinkID varchar(50),
+  TransactionJointInv smallint DEFAULT 0, TransactionManInv smallint DEFAULT 0, LateFeeAmt numeric, LateFeeDate timestamp,
+  TransactionPayLateFeeRecd numeric, TransactionPayAmtApplied numeric, ServiceAmt numeric, ExpAmt numeric,
+  MainServiceTaxAmt numeric, MainExpenseTaxAmt numeric);
+CREATE TABLE IF NOT EXISTS BillingScheduleDetail (TransactionID uuid, BSDStatus varchar(10));
+CREATE TABLE IF NOT EXISTS TimeEntry (TEID uuid PRIMARY KEY, TEBillStatus varchar(1) DEFAULT 'N', TransactionID uuid);
+CREATE TABLE IF NOT EXISTS ExpenseLog (ELID uuid PRIMARY KEY, ELBilled varchar(1) DEFAULT 'N', TransactionID uuid);

@@ -225,4 +225,10 @@ Public Module mdlGProc
         Return ""
     End Function
 
+    ''' <summary>Opens the report viewer (Report_View.aspx at the site root) in its own window for the named report.</summary>
+    Public Sub gp_OpenReport(ByVal pReportName As String, ByVal pSession As SessionState.HttpSessionState, ByVal pPage As UI.Page, ByVal pFromPage As Boolean, ByVal pSelection As Boolean)
+        pSession("Report_Name") = pReportName
+        pPage.ClientScript.RegisterStartupScript(GetType(mdlGProc), "OpenReport", "<script language=Javascript> window.open('" & pPage.ResolveUrl("~/Report_View.aspx") & "','Report_View'); </script>")
+    End Sub
+
 End Module

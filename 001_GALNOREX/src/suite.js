@@ -31,3 +31,8 @@ function RefreshOpener() {
 function PrintReport() {
     window.print();
 }
+
+// Invoice review: shows ('True') or hides the column chooser panel.
+function ShowPan(show) {
+    document.getElementById('pnlShowTaxes').style.visibility = show == 'True' ? 'visible' : 'hidden';
+}

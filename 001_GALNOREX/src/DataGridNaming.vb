@@ -1,0 +1,18 @@
+Imports System.Web.UI.WebControls
+
+''' <summary>
+''' Mono's DataGrid leaves its inner table without an automatic ID, so its rows are numbered one
+''' lower than ASP.NET numbers them (the first data row is ctl02, not ctl03). The pages build the
+''' names of row controls the ASP.NET way ("gridIR$ctl03$txtInvoiceNo"): web.config maps every
+''' asp:DataGrid onto this class, which gives the table its ID first, as ASP.NET does.
+''' </summary>
+Public Class DataGridNaming
+    Inherits DataGrid
+
+    Protected Overrides Function CreateItem(ByVal itemIndex As Integer, ByVal dataSourceIndex As Integer, ByVal itemType As ListItemType) As DataGridItem
+        If Controls.Count > 0 Then
+            Dim id As String = Controls(0).UniqueID
+        End If
+        Return MyBase.CreateItem(itemIndex, dataSourceIndex, itemType)
+    End Function
+End Class
