@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="false" EnableEventValidation="false" Inherits="GALNOREX.InvReview" %>
+<%@ Page Language="C#" AutoEventWireup="false" EnableEventValidation="false" ValidateRequest="false" Inherits="GALNOREX.InvReview" %>
 <html>
 <head><title>Invoice Review</title><script src="../suite.js"></script></head>
 <body>

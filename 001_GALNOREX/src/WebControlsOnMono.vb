@@ -1,3 +1,4 @@
+Imports System.Collections.Specialized
 Imports System.Web.UI.WebControls
 
 ''' <summary>
@@ -14,5 +15,18 @@ Public Class DataGridNaming
             Dim id As String = Controls(0).UniqueID
         End If
         Return MyBase.CreateItem(itemIndex, dataSourceIndex, itemType)
+    End Function
+End Class
+
+''' <summary>
+''' Mono's multi-select ListBox throws on a post back while it holds no items (the pages fill some
+''' lists in the browser); ASP.NET selects nothing then. web.config maps every asp:ListBox onto this.
+''' </summary>
+Public Class ListBoxPostData
+    Inherits ListBox
+
+    Protected Overrides Function LoadPostData(ByVal postDataKey As String, ByVal postCollection As NameValueCollection) As Boolean
+        If Items.Count = 0 Then Return False
+        Return MyBase.LoadPostData(postDataKey, postCollection)
     End Function
 End Class
