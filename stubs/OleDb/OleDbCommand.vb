@@ -23,7 +23,8 @@ Namespace Global.System.Data.OleDb
 
         ' The SQL as SQL Server takes it, made into PostgreSQL's: "?" becomes @p1, @p2... bound by
         ' position; [name] loses its brackets; SELECT TOP n becomes LIMIT n; CONVERT(type, x)
-        ' becomes CAST(x AS type); UPDATE t SET t.col = becomes SET col =. Strings go untyped, so
+        ' becomes CAST(x AS type); UPDATE t SET t.col = becomes SET col =; a column compared with ''
+        ' in a WHERE is compared as text (a GUID column then never equals ''). Strings go untyped, so
         ' PostgreSQL reads them as the column's type. While a reader (or another request) holds the
         ' connection, the command gets one of its own, as SQLOLEDB does.
         Friend Function ToNpgsql() As NpgsqlCommand
@@ -32,6 +33,7 @@ Namespace Global.System.Data.OleDb
             s = Regex.Replace(s, "^(\s*SELECT\s+(?:DISTINCT\s+)?)TOP\s+(\d+)\s+(.*?)[\s;]*$", "$1$3 LIMIT $2", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
             s = Regex.Replace(s, "\bCONVERT\s*\(\s*(\w+(?:\s*\(\s*\d+\s*\))?)\s*,\s*([^()]*?)\s*\)", "CAST($2 AS $1)", RegexOptions.IgnoreCase)
             s = Regex.Replace(s, "^(\s*UPDATE\s+(\w+)\s+SET\s)(.*?)(?=\bWHERE\b|$)", Function(m) m.Groups(1).Value & Regex.Replace(m.Groups(3).Value, "\b" & m.Groups(2).Value & "\.(?=\w+\s*=)", "", RegexOptions.IgnoreCase), RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+            s = Regex.Replace(s, "(?<=\bWHERE\b.*)\b([\w.]+)\s*(=|<>)\s*''(?!')", "CAST($1 AS text) $2 ''", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
             Dim c As New NpgsqlCommand(s, Connection.Inner) With {.CommandTimeout = CommandTimeout}
             If (Connection.Inner.FullState And (ConnectionState.Executing Or ConnectionState.Fetching)) <> 0 Then c.Connection = New NpgsqlConnection(Connection.Mapped)
             For Each v As Object In Parameters
