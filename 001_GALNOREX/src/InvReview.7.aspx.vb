@@ -376,9 +376,9 @@ Partial Public Class InvReview
             ' Balances of 0.009 or less count as settled and get no fee.
             If CDbl(dr(0)("Balance")) > 0.009 Then
                 If dr(0)("ProjectIRateDays") <> "" And dr(0)("ProjectIRate") <> "" Then
-                    ' The fee is computed on the row's Amount column, dated from the invoice Date
+                    ' The fee is computed on the row's Balance column, dated from the invoice Date
                     ' column and measured up to the apply date from the dropdowns.
-                    dr(0)("Late Fee") = ff_CalcLateFee(dr(0)("Amount"), dr(0)("ProjectIRateDays"), dr(0)("ProjectIRate"), dr(0)("Date"), True)
+                    dr(0)("Late Fee") = ff_CalcLateFee(dr(0)("Balance"), dr(0)("ProjectIRateDays"), dr(0)("ProjectIRate"), dr(0)("Date"), True)
                     ' Late fees already received are subtracted, so the cell shows only what is
                     ' still owed.
                     dr(0)("Late Fee") = CDec(dr(0)("Late Fee")) - CDec(dr(0)("LateFeeRecd"))

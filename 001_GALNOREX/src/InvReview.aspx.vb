@@ -162,9 +162,9 @@ Partial Public Class InvReview
 
     ''' <summary>
     ''' Each name here carries its own parentheses, so all six are String arrays, not single
-    ''' strings. Each stays Nothing until assigned, so check it before reading its Length or looping
+    ''' strings. The first three start empty; the others stay Nothing until assigned, so check it before reading its Length or looping
     ''' over it.
     ''' </summary>
-    Dim getProjectIds(), getEmplyeeIds(), getClientIds(), getInvNums(), getPGIds(), getCGIds() As String
+    Dim getProjectIds(-1), getEmplyeeIds(-1), getClientIds(-1), getInvNums(), getPGIds(), getCGIds() As String
 
 End Class

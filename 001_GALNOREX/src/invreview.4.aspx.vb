@@ -563,7 +563,7 @@ Partial Public Class InvReview
 
                 End If
 
-                drInv(24) = ""
+                'drInv(24) = ""
 
             End If
 
