@@ -162,8 +162,8 @@ Partial Public Class InvReview
 
     ''' <summary>
     ''' Each name here carries its own parentheses, so all six are String arrays, not single
-    ''' strings. The first three start empty; the others stay Nothing until assigned, so check it before reading its Length or looping
-    ''' over it.
+    ''' strings. The first three start empty; the others stay Nothing until assigned, so check
+    ''' them before reading their Length or looping over them.
     ''' </summary>
     Dim getProjectIds(-1), getEmplyeeIds(-1), getClientIds(-1), getInvNums(), getPGIds(), getCGIds() As String
 

@@ -12,6 +12,7 @@ Public Class DataGridNaming
 
     Protected Overrides Function CreateItem(ByVal itemIndex As Integer, ByVal dataSourceIndex As Integer, ByVal itemType As ListItemType) As DataGridItem
         If Controls.Count > 0 Then
+            ' Asking for the table's UniqueID gives it the next automatic ID, before any row.
             Dim id As String = Controls(0).UniqueID
         End If
         Return MyBase.CreateItem(itemIndex, dataSourceIndex, itemType)
