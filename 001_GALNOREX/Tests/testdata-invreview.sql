@@ -1,13 +1,13 @@
 -- Test data for the invoice review (Billing/InvReview.aspx): IDs start with IR (GUIDs with a7).
 INSERT INTO Employee (EmployeeID, EmpFName, EmpLName) VALUES ('IRPM', 'Pat', 'Manager');
-INSERT INTO TermsTable VALUES ('a7000000-0000-0000-0000-0000000000f1', 15);
-INSERT INTO Client VALUES ('IRC1', 'Acme Co', 'a7000000-0000-0000-0000-0000000000f1'), ('IRC2', 'Beta Inc', NULL), ('IRC3', 'Gamma LLC', NULL);
+INSERT INTO TermsTable (TermID, GraceDays) VALUES ('a7000000-0000-0000-0000-0000000000f1', 15);
+INSERT INTO Client (ClientID, ClientCompany, TermID) VALUES ('IRC1', 'Acme Co', 'a7000000-0000-0000-0000-0000000000f1'), ('IRC2', 'Beta Inc', NULL), ('IRC3', 'Gamma LLC', NULL);
 INSERT INTO Project (ProjectID, ProjectName, ClientID, EmployeeID, ProjectIRateDays, ProjectIRate, ProjectConType, TermID) VALUES
   ('IR-P1', 'Main Street', 'IRC1', 'IRPM', 30, 1.5, 'Hourly', 'a7000000-0000-0000-0000-0000000000f1'),
   ('IR-P2', 'Harbour Bridge', 'IRC2', 'ADMIN', 30, 1.5, 'Fixed', NULL), ('IR-P3', 'Town Hall', 'IRC3', 'ADMIN', 30, 1.5, 'Fixed', NULL);
-INSERT INTO ProjectGroup VALUES ('IRPG1', 'Downtown'); INSERT INTO ProjectGroupDetail VALUES ('IRPG1', 'IR-P1');
-INSERT INTO ClientGroup VALUES ('IRCG1', 'Harbour clients'); INSERT INTO ClientGroupDetail VALUES ('IRCG1', 'IRC2');
-INSERT INTO Payment VALUES ('a7000000-0000-0000-0000-0000000000e1'), ('a7000000-0000-0000-0000-0000000000e2');
+INSERT INTO ProjectGroup (PGID, PGName) VALUES ('IRPG1', 'Downtown'); INSERT INTO ProjectGroupDetail (PGID, ProjectID) VALUES ('IRPG1', 'IR-P1');
+INSERT INTO ClientGroup (CGID, CGName) VALUES ('IRCG1', 'Harbour clients'); INSERT INTO ClientGroupDetail (CGID, ClientID) VALUES ('IRCG1', 'IRC2');
+INSERT INTO Payment (PayID) VALUES ('a7000000-0000-0000-0000-0000000000e1'), ('a7000000-0000-0000-0000-0000000000e2');
 INSERT INTO TransactionTable (TransactionID, TransactionInvNum, IsDraft, TransactionInvSendBillFlag, PayID, ProjectID, EmployeeID,
   InvoiceDate, TransactionInvBillAmt, ServiceAmt, ExpAmt, TransactionPayAmtApplied, TransactionJointInv) VALUES
   ('a7000000-0000-0000-0000-000000000001', '1000', 0, 'Y', NULL, 'IR-P1', 'ADMIN', '2026-01-10', 1000, 900, 100, NULL, 0),
@@ -24,9 +24,9 @@ INSERT INTO TransactionTable (TransactionID, TransactionInvNum, IsDraft, Transac
   ('a7000000-0000-0000-0000-000000000010', '<IR5>', -1, 'Y', NULL, 'IR-P1', 'ADMIN', '2026-05-02', 60, 60, 0, NULL, 0);
 -- Payments are rows of their own under the invoice's number (IR900 part paid, IR905 paid).
 -- Time, expenses and billing schedule posted on invoice 1000.
-INSERT INTO TimeEntry VALUES ('a7000000-0000-0000-0000-000000000101', 'B', 'a7000000-0000-0000-0000-000000000001'),
+INSERT INTO TimeEntry (TEID, TEBillStatus, TransactionID) VALUES ('a7000000-0000-0000-0000-000000000101', 'B', 'a7000000-0000-0000-0000-000000000001'),
   ('a7000000-0000-0000-0000-000000000102', 'B', 'a7000000-0000-0000-0000-000000000001');
-INSERT INTO ExpenseLog VALUES ('a7000000-0000-0000-0000-000000000103', 'B', 'a7000000-0000-0000-0000-000000000001');
-INSERT INTO BillingScheduleDetail VALUES ('a7000000-0000-0000-0000-000000000001', 'B');
+INSERT INTO ExpenseLog (ELID, ELBilled, TransactionID) VALUES ('a7000000-0000-0000-0000-000000000103', 'B', 'a7000000-0000-0000-0000-000000000001');
+INSERT INTO BillingScheduleDetail (TransactionID, BSDStatus) VALUES ('a7000000-0000-0000-0000-000000000001', 'B');
 -- IRPM left the page with the project filter ticked (fields 2-3: -1 and list index 0).
-INSERT INTO WebSettings VALUES ('IRPM', 'IR_DisplaySettings', '0,N,-1,0,0,N,0,N,0,N,0,N,0,0,0,0,0,0,0,0,0,0,0,0,0,0,0,0,0');
+INSERT INTO WebSettings (EmployeeID, SettingName, SettingValue) VALUES ('IRPM', 'IR_DisplaySettings', '0,N,-1,0,0,N,0,N,0,N,0,N,0,0,0,0,0,0,0,0,0,0,0,0,0,0,0,0,0');
