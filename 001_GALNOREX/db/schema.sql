@@ -101,10 +101,12 @@ CREATE TABLE TransactionTable (TransactionInvNum varchar(50), isDraft smallint, 
   TransactionInvBillAmt numeric DEFAULT 0, MainServiceTaxAmt numeric DEFAULT 0,
   MainExpenseTaxAmt numeric DEFAULT 0, ServiceAmt numeric DEFAULT 0, ExpAmt numeric DEFAULT 0,
   InvRetainerAmtApplied numeric DEFAULT 0, CRA numeric DEFAULT 0,
-  TransactionPayLateFeeRecd numeric DEFAULT 0, LateFeeAmt numeric DEFAULT 0);
+  TransactionPayLateFeeRecd numeric DEFAULT 0, LateFeeAmt numeric DEFAULT 0,
+  TransactionInvSendBillFlag varchar(1) DEFAULT 'Y', QBLinkID varchar(50),
+  TransactionJointInv smallint DEFAULT 0, TransactionManInv smallint DEFAULT 0, LateFeeDate timestamp);
 CREATE TABLE ClientContact (CliConID varchar(50), CliConLName varchar(50), CliConFName varchar(50),
   ClientID varchar(50));
-CREATE TABLE TermsTable (TermID uuid PRIMARY KEY, Name varchar(50));
+CREATE TABLE TermsTable (TermID uuid PRIMARY KEY, Name varchar(50), GraceDays integer);
 CREATE TABLE CurrencyMultiplier (CurrencyID uuid PRIMARY KEY, Country varchar(50));
 -- Service fee schedules (Project.FSID): a line for an employee and/or activity (empty = any).
 CREATE TABLE FeeSchedule (FSID varchar(50) PRIMARY KEY, FSName varchar(100), status varchar(10));
@@ -126,7 +128,8 @@ CREATE TABLE TimeEntry (ProjectID varchar(100), ActivityID varchar(50), TEHours 
   TEFlag1 smallint DEFAULT 0, TEFlag2 smallint DEFAULT 0, TEFlag3 smallint DEFAULT 0, TEOther1 varchar(255),
   TEBillStatus varchar(5) DEFAULT 'N', TransactionID uuid, LastUpdated timestamp);
 CREATE TABLE ExpenseLog (ProjectID varchar(100), ELCost numeric DEFAULT 0, ELUnits numeric DEFAULT 0,
-  ELChgAmt numeric DEFAULT 0, ELBillable smallint DEFAULT 0);
+  ELChgAmt numeric DEFAULT 0, ELBillable smallint DEFAULT 0, ELID uuid PRIMARY KEY,
+  ELBilled varchar(1) DEFAULT 'N', TransactionID uuid);
 -- PayMethod: the hex digit of DORVEDOR_PayMethod (1 Cash … 9 Other, A Use Retainer).
 CREATE TABLE Payment (PayID uuid PRIMARY KEY, ClientID varchar(50), PayAmt numeric DEFAULT 0,
   PayRetainer smallint DEFAULT 0, PayMethod varchar(10), PayDate timestamp, PayRef varchar(100),
@@ -140,3 +143,4 @@ CREATE TABLE FeeScheduleDetailExp (FSExpID varchar(50), ExpID varchar(50), Emplo
 CREATE TABLE EmployeeProjectData (LineID uuid PRIMARY KEY, ProjectID varchar(100), EmployeeID varchar(50),
   ActivityID varchar(50), ExpID varchar(50), ControlHours numeric DEFAULT 0, ControlUnits numeric DEFAULT 0,
   LastUpdated timestamp);
+CREATE TABLE BillingScheduleDetail (TransactionID uuid, BSDStatus varchar(10));

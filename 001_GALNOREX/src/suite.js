@@ -55,4 +55,7 @@ function CheckApplyPayment(chkId, balance, remainder, amtId, lateFeeId) {
     var rem = Math.max(parseFloat(remainder) || 0, 0);
     document.getElementById(amtId).value = document.getElementById(chkId).checked ? Math.min(parseFloat(balance), rem).toFixed(2) : '0';
     calculate();
+// Invoice review: shows ('True') or hides the column chooser panel.
+function ShowPan(show) {
+    document.getElementById('pnlShowTaxes').style.visibility = show == 'True' ? 'visible' : 'hidden';
 }
