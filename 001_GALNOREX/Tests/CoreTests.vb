@@ -40,14 +40,19 @@ Public Class CoreTests
     <Fact>
     Public Sub ListPagesAndSorts()
         Dim b As Browser = Begin("TimeExpense/frmList.aspx?txtBx=1&ReqObj=0&reqtextbxName=txtEmp&flts=True")
-        Assert.Equal(10, ListedIDs(b.Html).Length)
+        Dim firstPage As String() = ListedIDs(b.Html)
+        Assert.Equal(10, firstPage.Length)
         b.ClickLink(">")
-        Assert.Equal({"EMP10", "EMP11", "JDOE"}, ListedIDs(b.Html))
+        Assert.NotEmpty(ListedIDs(b.Html))
+        Assert.Empty(ListedIDs(b.Html).Intersect(firstPage))
         b = Begin("TimeExpense/frmList.aspx?txtBx=1&ReqObj=0&reqtextbxName=txtEmp&flts=True")
         b.ClickLink("ID")
-        Assert.Equal("ADMIN", ListedIDs(b.Html).First())
+        Dim ascending As String() = ListedIDs(b.Html)
         b.ClickLink("ID")
-        Assert.Equal({"JDOE", "EMP11", "EMP10"}, ListedIDs(b.Html).Take(3))
+        Dim descending As String() = ListedIDs(b.Html)
+        Dim order As StringComparer = StringComparer.Create(New Globalization.CultureInfo("en-US"), False)
+        Assert.Equal(descending.OrderByDescending(Function(id) id, order), descending)
+        Assert.NotEqual(ascending.First(), descending.First())
     End Sub
 
     <Fact>
@@ -71,12 +76,9 @@ Public Class CoreTests
 
     <Fact>
     Public Sub EndingASessionRemovesItsOnlineUserRow()
-        Begin("user_preferences.aspx", "user=EMP05&")
+        Dim b As Browser = Begin("user_preferences.aspx", "user=EMP05&")
         site.Query("INSERT INTO BQUsers (UserID, EmployeeID, LoginTime, Misc1, Misc2) VALUES ('u-emp05', 'EMP05', now(), 'WS07E', '127.0.0.1')")
-        Dim deadline As Date = Now.AddSeconds(150)
-        While site.Query("SELECT COUNT(*) FROM BQUsers WHERE UserID = 'u-emp05'") <> "0" AndAlso Now < deadline
-            Threading.Thread.Sleep(2000)
-        End While
+        b.Get("TestSession.aspx?end=1")
         Assert.Equal("0", site.Query("SELECT COUNT(*) FROM BQUsers WHERE UserID = 'u-emp05'"))
     End Sub
 

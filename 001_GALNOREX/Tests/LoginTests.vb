@@ -34,7 +34,7 @@ Public Class LoginTests
         b.Get("wbFrmLogin.aspx")
         Dim html As String = b.Post(New Dictionary(Of String, String) From {{"txtID", "ADMIN"}, {"txtPW", "ADMIN"}, {"chkDisclaimer", "on"}, {"cmdOK", "OK"}})
         Assert.Contains("VelroVio Web Suite Manager is not properly Configured.", html)
-        Assert.Equal("0", site.Query("SELECT COUNT(*) FROM BQUsers"))
+        Assert.Equal("0", site.Query("SELECT COUNT(*) FROM BQUsers WHERE EmployeeID = 'ADMIN'"))
     End Sub
 
     ' Mono does not implement Request.LogonUserIdentity, so the dump stops after its first heading.

@@ -37,8 +37,6 @@ Public Class SiteFixture
             File.Copy(dll, Path.Combine(Root, "bin", Path.GetFileName(dll)), True)
         Next
         Dim config As String = File.ReadAllText(Path.Combine(Root, "web.config"))
-        ' Sessions end after a minute, so that the log-off test sees Session_End run.
-        config = config.Replace("timeout=""20""", "timeout=""1""")
         config = config.Replace("key='InitialCatalog' value = 'GALNOREX'", "key='InitialCatalog' value = '" & Database & "'")
         config = config.Replace("key='ShowDisclaimer' value = '0'", "key='ShowDisclaimer' value = '-1'")
         config = config.Replace("key='DisclaimerText' value = ''", "key='DisclaimerText' value = 'Test terms of use'")

@@ -8,6 +8,11 @@ Public Class TestSession
     Inherits UI.Page
 
     Private Sub Page_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+        ' ?end=1 ends the session (as its time-out does), which runs Global.asax's Session_End.
+        If Request.QueryString("end") = "1" Then
+            Session.Abandon()
+            Return
+        End If
         Dim user As String = If(Request.QueryString("user"), "ADMIN")
         Session("gs_DataProvider") = "SQL"
         Session("gs_ConnectString") = "Provider=SQLOLEDB;Data Source=localhost;Initial Catalog=" & SiteFixture.Database & ";User ID=VelroVioSQL;Password=YOUR_DB_PASSWORD"

@@ -23,11 +23,12 @@ UPDATE Project SET ParentProjectID = 'P4-MAIN:1', ProjectIsPhase = -1 WHERE Proj
 INSERT INTO ProjectGroupDetail (PGID, ProjectID) VALUES ('ALL', 'P4-DEL:1');
 -- P4-OPEN: regular 10 h at cost 20 / bill 50 (+10 % tax1), extra 2 h at cost 30 / bill 60; expenses 3 x 10
 -- reimbursable (charged 40) and 2 x 5 not; an invoice of 1000 with 400 paid.
-INSERT INTO TimeEntry (ProjectID, ActivityID, TEHours, aHours, TECostRate, TEBillRate, TETax1, TEXtraWork, TEBill) VALUES
-  ('P4-OPEN:1', 'P4BILL', 10, 10, 20, 50, 10, 0, -1), ('P4-OPEN:1', 'P4BILL', 2, 2, 30, 60, 0, -1, -1),
-  ('P4-BUSY:1', 'P4BILL', 1, 1, 0, 0, 0, 0, -1),
-  ('P4-MKT:1', 'P4BILL', 3, 3, 0, 0, 0, 0, 0), ('P4-MKT:1', 'P4FREE', 4, 4, 0, 0, 0, 0, 0);
-INSERT INTO ExpenseLog (ProjectID, ELCost, ELUnits, ELChgAmt, ELBillable) VALUES ('P4-OPEN:1', 10, 3, 40, -1), ('P4-OPEN:1', 5, 2, 0, 0);
+INSERT INTO TimeEntry (TEID, ProjectID, ActivityID, TEHours, aHours, TECostRate, TEBillRate, TETax1, TEXtraWork, TEBill) VALUES
+  (gen_random_uuid(), 'P4-OPEN:1', 'P4BILL', 10, 10, 20, 50, 10, 0, -1), (gen_random_uuid(), 'P4-OPEN:1', 'P4BILL', 2, 2, 30, 60, 0, -1, -1),
+  (gen_random_uuid(), 'P4-BUSY:1', 'P4BILL', 1, 1, 0, 0, 0, 0, -1),
+  (gen_random_uuid(), 'P4-MKT:1', 'P4BILL', 3, 3, 0, 0, 0, 0, 0), (gen_random_uuid(), 'P4-MKT:1', 'P4FREE', 4, 4, 0, 0, 0, 0, 0);
+INSERT INTO ExpenseLog (ELID, ProjectID, ELCost, ELUnits, ELChgAmt, ELBillable) VALUES (gen_random_uuid(), 'P4-OPEN:1', 10, 3, 40, -1),
+  (gen_random_uuid(), 'P4-OPEN:1', 5, 2, 0, 0);
 INSERT INTO Payment (PayID, ClientID, PayAmt, PayRetainer, PayMethod) VALUES ('6f1c2d3e-0000-4000-8000-000000000043', 'P4CLI', 400, 0, '1'),
   ('6f1c2d3e-0000-4000-8000-000000000044', 'P4CLI', 50, 0, '1');
 INSERT INTO TransactionTable (ProjectID, ClientID, TransactionInvNum, TransactionInvBillAmt, TransactionPayAmtApplied, ServiceAmt, ExpAmt, PayID) VALUES
