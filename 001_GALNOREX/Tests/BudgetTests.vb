@@ -147,7 +147,7 @@ Public Class BudgetTests
     <Fact>
     Public Sub PrintOpensTheBudgetDetailsReport()
         Dim b As Browser = Open("B9-A")
-        Assert.Contains("window.open('/Report_View.aspx'", Send(b, "lnkPrint"))
+        Assert.Contains("window.open('/Reports/Report_View.aspx'", Send(b, "lnkPrint"))
     End Sub
 
     <Fact>

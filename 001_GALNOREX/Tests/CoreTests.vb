@@ -19,6 +19,17 @@ Public Class CoreTests
         Return Regex.Matches(html, "updateWin\(&#39;[^&]*&#39;[^>]*>([^<]*)</a>").Cast(Of Match)().Select(Function(m) m.Groups(1).Value).ToArray()
     End Function
 
+    <Fact>
+    Public Sub MainMenuLinksReachEveryPage()
+        Dim b As Browser = Begin("wbFrmMain.aspx")
+        Dim links As String() = Regex.Matches(b.Html, "<a href=""([^""]+)"">").Cast(Of Match)().Select(Function(m) m.Groups(1).Value).ToArray()
+        Assert.Equal(11, links.Length)
+        For Each link As String In links
+            b.Get(link)
+            Assert.True(b.Status = 200, link & " answered " & b.Status)
+        Next
+    End Sub
+
     <Theory>
     <InlineData("txtBx=1&ReqObj=0", "EMP01")>
     <InlineData("txtBx=1&ReqObj=1", "P-100")>
@@ -77,7 +88,8 @@ Public Class CoreTests
     <Fact>
     Public Sub EndingASessionRemovesItsOnlineUserRow()
         Dim b As Browser = Begin("user_preferences.aspx", "user=EMP05&")
-        site.Query("INSERT INTO BQUsers (UserID, EmployeeID, LoginTime, Misc1, Misc2) VALUES ('u-emp05', 'EMP05', now(), 'WS07E', '127.0.0.1')")
+        ' The login keeps the client's host name (Request.UserHostName: localhost here) in Misc2.
+        site.Query("INSERT INTO BQUsers (UserID, EmployeeID, LoginTime, Misc1, Misc2) VALUES ('u-emp05', 'EMP05', now(), 'WS07E', 'localhost')")
         b.Get("TestSession.aspx?end=1")
         Assert.Equal("0", site.Query("SELECT COUNT(*) FROM BQUsers WHERE UserID = 'u-emp05'"))
     End Sub

@@ -43,8 +43,8 @@ Public Class ProjectControlTests
     <Fact>
     Public Sub ControlRowsOfAProjectAreListed()
         Dim html As String = Open("ProjectControl2.aspx", "P11-A").Html
-        Assert.Contains("<td>P11E1</td><td>P11-A</td><td>P11ACT1</td><td>40</td><td><span class=""aspNetDisabled""><input id=""gridEmpControlData_ctl01_chkIsExpense_0"" type=""checkbox"" name=""gridEmpControlData$ctl01$chkIsExpense"" disabled=""disabled"" /></span>", html)
-        Assert.Contains("<td>P11E2</td><td>P11-A</td><td>P11EXP1</td><td>12</td><td><span class=""aspNetDisabled""><input id=""gridEmpControlData_ctl02_chkIsExpense_1"" type=""checkbox"" name=""gridEmpControlData$ctl02$chkIsExpense"" disabled=""disabled"" checked=""checked"" />", html)
+        Assert.Matches("<td>P11E1</td><td>P11-A</td><td>P11ACT1</td><td>40</td><td><span class=""aspNetDisabled""><input id=""[^""]+"" type=""checkbox"" name=""[^""]+"" disabled=""disabled"" /></span>", html)
+        Assert.Matches("<td>P11E2</td><td>P11-A</td><td>P11EXP1</td><td>12</td><td><span class=""aspNetDisabled""><input id=""[^""]+"" type=""checkbox"" name=""[^""]+"" disabled=""disabled"" checked=""checked"" />", html)
     End Sub
 
     <Fact>

@@ -104,6 +104,7 @@ Public Class Browser
     Private ReadOnly cookies As New CookieContainer()
     Public Html As String = ""
     Public Url As String = ""
+    Public Status As Integer
 
     Public Sub New(ByVal baseUrl As String)
         Me.baseUrl = baseUrl
@@ -155,6 +156,7 @@ Public Class Browser
             Html = reader.ReadToEnd()
         End Using
         Url = resp.ResponseUri.AbsolutePath.TrimStart("/"c)
+        Status = CInt(resp.StatusCode)
         resp.Close()
         Return Html
     End Function
