@@ -45,7 +45,9 @@ Public Class ReportsTests
     Public Sub NamedReportShowsItsRows()
         Dim html As String = OpenFromNavigator("Linkbutton50").Html
         Assert.Contains("Reports(SQL)\Project Master File (List)(sql).rpt", html)
-        Assert.Contains("<td>R10-P01</td>", html)
+        ' Page 1 holds the first rows of the Project table (every area's projects), in the order of their IDs.
+        Dim firstRows As String() = site.Query("SELECT ProjectID FROM Project ORDER BY ProjectID LIMIT 20").Split(ChrW(10))
+        Assert.Equal(firstRows, Regex.Matches(html, "<tr><td>([^<]*)</td>").Cast(Of Match)().Select(Function(m) WebUtility.HtmlDecode(m.Groups(1).Value)))
         Assert.Contains("Page 1 of ", html)
     End Sub
 

@@ -49,8 +49,17 @@ Public Class SiteFixture
         BaseUrl = "http://127.0.0.1:" & port & "/"
     End Sub
 
+    Private lastBrowser As Browser
+
+    ''' <summary>
+    ''' A new browser. Tests run one at a time: the session the last browser began ends first (as its
+    ''' time-out would), so its open connection closes; a whole run's sessions would outnumber the
+    ''' database's connections.
+    ''' </summary>
     Public Function NewBrowser() As Browser
-        Return New Browser(BaseUrl)
+        If lastBrowser IsNot Nothing Then lastBrowser.Get("TestSession.aspx?end=1")
+        lastBrowser = New Browser(BaseUrl)
+        Return lastBrowser
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

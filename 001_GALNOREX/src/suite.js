@@ -37,6 +37,7 @@ function PrintReport() {
 function chkclient() {
     var flag = document.getElementById('HiddenField1');
     if (flag) flag.value = confirm('The client of this project has changed. Move its transactions and payments to the new client too?') ? '1' : '';
+}
 // Payments: the unused part of the amount (txtrem) is the amount less what the invoices' boxes apply.
 function calculate() {
     var applied = 0, inputs = document.getElementsByTagName('input');
@@ -55,6 +56,7 @@ function CheckApplyPayment(chkId, balance, remainder, amtId, lateFeeId) {
     var rem = Math.max(parseFloat(remainder) || 0, 0);
     document.getElementById(amtId).value = document.getElementById(chkId).checked ? Math.min(parseFloat(balance), rem).toFixed(2) : '0';
     calculate();
+}
 // Invoice review: shows ('True') or hides the column chooser panel.
 function ShowPan(show) {
     document.getElementById('pnlShowTaxes').style.visibility = show == 'True' ? 'visible' : 'hidden';
