@@ -28,7 +28,7 @@ Public Class PaymentTests
     <Fact>
     Public Sub SelectingAPreviousPaymentShowsIt()
         Dim b As Browser = Open("PAYC1")
-        b.Post(Form(b, "__EVENTTARGET", "gridPreviousPayments$ctl02$ctl00"))
+        b.Post(Form(b, "__EVENTTARGET", "gridPreviousPayments$ctl03$ctl00"))
         Assert.Equal("b1000000-0000-0000-0000-000000000001", Box(b, "txtPreviousPayment"))
         Assert.Equal("200", Box(b, "txtAmount"))
         Assert.Equal("CHK-7", Box(b, "txtReference"))
@@ -39,8 +39,8 @@ Public Class PaymentTests
     <Fact>
     Public Sub PaymentReducesTheInvoiceAndKeepsTheRestAsRetainer()
         Dim b As Browser = Open("PAYC2")
-        b.Post(Form(b, "ddPayMethod", "Check", "txtAmount", "1000", "txtrem", "400", "grdApplyPayments$ctl02$chkSelInv", "on",
-                    "grdApplyPayments$ctl02$txtAmntApp", "600", "btnSave.x", "1", "btnSave.y", "1"))
+        b.Post(Form(b, "ddPayMethod", "Check", "txtAmount", "1000", "txtrem", "400", "grdApplyPayments$ctl03$chkSelInv", "on",
+                    "grdApplyPayments$ctl03$txtAmntApp", "600", "btnSave.x", "1", "btnSave.y", "1"))
         ' Both messages go under the key "Alert Message"; the first registered is the one shown.
         Assert.Contains("alert('Payment recorded successfully.')", b.Html)
         Assert.Matches("<td>P2001</td><td>1/20/2026</td><td>600</td><td>600</td><td>0</td>", b.Html)
@@ -66,8 +66,8 @@ Public Class PaymentTests
     <Fact>
     Public Sub UseRetainerBeyondWhatIsAvailableIsRefused()
         Dim b As Browser = Open("PAYC3")
-        b.Post(Form(b, "ddPayMethod", "Use Retainer", "txtAmount", "300", "txtrem", "0", "grdApplyPayments$ctl02$chkSelInv", "on",
-                    "grdApplyPayments$ctl02$txtAmntApp", "300", "btnSave.x", "1", "btnSave.y", "1"))
+        b.Post(Form(b, "ddPayMethod", "Use Retainer", "txtAmount", "300", "txtrem", "0", "grdApplyPayments$ctl03$chkSelInv", "on",
+                    "grdApplyPayments$ctl03$txtAmntApp", "300", "btnSave.x", "1", "btnSave.y", "1"))
         Assert.Contains("is 100 .You are trying to apply a retainer amount of 300.", b.Html)
         Assert.Equal("0", site.Query("SELECT COUNT(*) FROM TransactionTable WHERE TransactionInvNum = 'P3001' AND PayID IS NOT NULL"))
     End Sub
@@ -77,8 +77,8 @@ Public Class PaymentTests
     Public Sub UseRetainerTakesTheProjectRetainerFirstThenTheClients()
         Dim b As Browser = Open("PAYC4")
         b.Post(Form(b, "txtProjectID", "PAYP4"))
-        b.Post(Form(b, "ddPayMethod", "Use Retainer", "txtAmount", "200", "txtrem", "0", "grdApplyPayments$ctl02$chkSelInv", "on",
-                    "grdApplyPayments$ctl02$txtAmntApp", "200", "btnSave.x", "1", "btnSave.y", "1"))
+        b.Post(Form(b, "ddPayMethod", "Use Retainer", "txtAmount", "200", "txtrem", "0", "grdApplyPayments$ctl03$chkSelInv", "on",
+                    "grdApplyPayments$ctl03$txtAmntApp", "200", "btnSave.x", "1", "btnSave.y", "1"))
         Assert.Contains("Payment recorded successfully.", b.Html)
         Assert.Equal("0", Box(b, "txtProjectRetainerAvailable"))
         Assert.Equal("50", Box(b, "txtClientRetainerAvailable"))
@@ -90,7 +90,7 @@ Public Class PaymentTests
     Public Sub DeletingAPaymentRestoresTheBalance()
         Dim b As Browser = Open("PAYC6")
         Assert.Contains("<td>400</td><td>100</td><td>300</td>", b.Html)
-        b.Post(Form(b, "__EVENTTARGET", "gridPreviousPayments$ctl02$ctl00"))
+        b.Post(Form(b, "__EVENTTARGET", "gridPreviousPayments$ctl03$ctl00"))
         b.Post(Form(b, "__EVENTTARGET", "lnkDelete"))
         Assert.Equal("0", site.Query("SELECT COUNT(*) FROM TransactionTable WHERE PayID = 'b6000000-0000-0000-0000-000000000001'"))
         Assert.Equal("0", site.Query("SELECT COUNT(*) FROM Payment WHERE PayID = 'b6000000-0000-0000-0000-000000000001'"))
@@ -102,7 +102,7 @@ Public Class PaymentTests
     <Fact>
     Public Sub AnAppliedRetainerIsNotDeleted()
         Dim b As Browser = Open("PAYC7")
-        b.Post(Form(b, "__EVENTTARGET", "gridPreviousPayments$ctl03$ctl00"))
+        b.Post(Form(b, "__EVENTTARGET", "gridPreviousPayments$ctl04$ctl00"))
         Assert.Equal("b7000000-0000-0000-0000-000000000001", Box(b, "txtPreviousPayment"))
         b.Post(Form(b, "__EVENTTARGET", "lnkDelete"))
         Assert.Contains("This retainer has already been applied to invoices and cannot be deleted.", b.Html)

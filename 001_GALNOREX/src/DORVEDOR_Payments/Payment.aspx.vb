@@ -925,7 +925,7 @@ Public Class Payment
                 ctlcnt = i + 3
             End If
             Dim chkID As String = "grdApplyPayments" & "$ctl" & ctlcnt & "$chkSelInv"
-            Dim chk As CheckBox = CType(grdApplyPayments.Items(i).FindControl("chkSelInv"), CheckBox)
+            Dim chk As CheckBox = CType(Page.FindControl(chkID), CheckBox)
             If Not chk Is Nothing Then
                 If chk.Checked Then
                     Obj_DL_Payment.PayAmtApplied = CType(CType(grdApplyPayments.Items(i).Cells(1).Controls(1), TextBox).Text, Double)
