@@ -88,7 +88,7 @@ Public Class InvReviewTests
     <Fact>
     Public Sub SelectedInvoicePrintsThroughTheReportViewer()
         Dim b As Browser = SelectInvoice("IR902")
-        Assert.Contains("window.open('/Report_View.aspx'", Post(b, "__EVENTTARGET", "lnkPrint"))
+        Assert.Contains("window.open('/Reports/Report_View.aspx'", Post(b, "__EVENTTARGET", "lnkPrint"))
     End Sub
 
     <Fact>
@@ -106,7 +106,7 @@ Public Class InvReviewTests
         Assert.Equal({"<IR6>"}, Listed(Post(b, "chkDraftInv", "on", "chkInv", "on", "lbInvNo", "<IR6>", "__EVENTTARGET", "lnkRefresh")))
         Post(b, "chkDraftInv", "on", "__EVENTTARGET", "gridIR$ctl03$ctl00")
         Assert.DoesNotContain("<IR6>", Listed(Post(b, "chkDraftInv", "on", "__EVENTTARGET", "lnkMarkPrinted")))
-        Assert.Equal(nextNum & "|0", site.Query("SELECT TransactionInvNum || '|' || IsDraft FROM TransactionTable WHERE TransactionID = 'a7000000-0000-0000-0000-000000000009'"))
+        Assert.Equal(nextNum & "|0", site.Query("SELECT TransactionInvNum || '|' || IsDraft FROM TransactionTable WHERE TransactionID = 'f7000000-0000-0000-0000-000000000009'"))
     End Sub
 
     <Fact>
@@ -114,8 +114,8 @@ Public Class InvReviewTests
         Dim b As Browser = SelectInvoice("1000")
         Assert.Contains("Selected Invoice(s) were Reversed Successfully!", Post(b, "__EVENTTARGET", "lnkReverse"))
         Assert.Equal("0", site.Query("SELECT COUNT(*) FROM TransactionTable WHERE TransactionInvNum = '1000'"))
-        Assert.Equal("N|N|N", site.Query("SELECT string_agg(TEBillStatus, '|') FROM (SELECT TEBillStatus FROM TimeEntry WHERE TEID::text LIKE 'a7%' AND TransactionID IS NULL UNION ALL SELECT ELBilled FROM ExpenseLog WHERE ELID::text LIKE 'a7%' AND TransactionID IS NULL) t"))
-        Assert.Equal("0", site.Query("SELECT COUNT(*) FROM BillingScheduleDetail WHERE TransactionID = 'a7000000-0000-0000-0000-000000000001'"))
+        Assert.Equal("N|N|N", site.Query("SELECT string_agg(TEBillStatus, '|') FROM (SELECT TEBillStatus FROM TimeEntry WHERE TEID::text LIKE 'f7%' AND TransactionID IS NULL UNION ALL SELECT ELBilled FROM ExpenseLog WHERE ELID::text LIKE 'f7%' AND TransactionID IS NULL) t"))
+        Assert.Equal("0", site.Query("SELECT COUNT(*) FROM BillingScheduleDetail WHERE TransactionID = 'f7000000-0000-0000-0000-000000000001'"))
         Assert.Equal("{1001}", site.Query("SELECT LastInvNum FROM Miscellaneous"))
     End Sub
 
@@ -141,7 +141,7 @@ Public Class InvReviewTests
         Assert.Contains("You can not change invoice number on a printed invoice.", Post(b, "gridIR$ctl03$txtInvoiceNo", "IR950", "__EVENTTARGET", "lnkUpdateInvNo"))
         b = SelectInvoice("IR904")
         Assert.Contains("you are trying to assign is already in use", Post(b, "gridIR$ctl03$txtInvoiceNo", "IR905", "__EVENTTARGET", "lnkUpdateInvNo"))
-        Assert.Equal("IR900|IR904", site.Query("SELECT string_agg(TransactionInvNum, '|' ORDER BY TransactionInvNum) FROM TransactionTable WHERE TransactionID IN ('a7000000-0000-0000-0000-000000000002', 'a7000000-0000-0000-0000-000000000007')"))
+        Assert.Equal("IR900|IR904", site.Query("SELECT string_agg(TransactionInvNum, '|' ORDER BY TransactionInvNum) FROM TransactionTable WHERE TransactionID IN ('f7000000-0000-0000-0000-000000000002', 'f7000000-0000-0000-0000-000000000007')"))
     End Sub
 
     ' IR900: 500 billed, 200 paid; 60 days after the invoice date at 1.5: 300 x 60 x 1.5 / 3000 = 9.
@@ -150,7 +150,7 @@ Public Class InvReviewTests
         Dim b As Browser = SelectInvoice("IR900")
         Dim html As String = Post(b, "ddLFDay", "2", "ddLFMonth", "4", "ddLFYear", "2026", "chkLateFee", "on", "__EVENTTARGET", "lnkCalLateFee")
         Assert.Contains("<td>$500.00</td><td>$200.00</td><td>$300.00</td><td>$9.00</td>", html)
-        Assert.Equal("9.00|2026-04-02 00:00:00", site.Query("SELECT LateFeeAmt || '|' || LateFeeDate FROM TransactionTable WHERE TransactionID = 'a7000000-0000-0000-0000-000000000002'"))
+        Assert.Equal("9.00|2026-04-02 00:00:00", site.Query("SELECT LateFeeAmt || '|' || LateFeeDate FROM TransactionTable WHERE TransactionID = 'f7000000-0000-0000-0000-000000000002'"))
     End Sub
 
     ' IR901 (joint, 500): 120 days at 1.5 gives 30, saved on the row of the project it is listed under.
@@ -158,7 +158,7 @@ Public Class InvReviewTests
     Public Sub JointInvoiceGetsALateFee()
         Dim b As Browser = SelectInvoice("IR901")
         Post(b, "ddLFDay", "29", "ddLFMonth", "6", "ddLFYear", "2026", "chkLateFee", "on", "__EVENTTARGET", "lnkCalLateFee")
-        Assert.Equal("30.00", site.Query("SELECT LateFeeAmt FROM TransactionTable WHERE TransactionID = 'a7000000-0000-0000-0000-000000000004'"))
+        Assert.Equal("30.00", site.Query("SELECT LateFeeAmt FROM TransactionTable WHERE TransactionID = 'f7000000-0000-0000-0000-000000000004'"))
     End Sub
 
     <Fact>

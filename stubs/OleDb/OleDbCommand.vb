@@ -55,11 +55,11 @@ Namespace Global.System.Data.OleDb
 
         Public Function ExecuteReader(Optional ByVal behavior As CommandBehavior = CommandBehavior.Default) As OleDbDataReader
             Dim c As NpgsqlCommand = ToNpgsql()
-            If c.Connection IsNot Connection.Inner Then
-                c.Connection.Open()
-                behavior = behavior Or CommandBehavior.CloseConnection
-            End If
-            Return New OleDbDataReader(c.ExecuteReader(behavior))
+            ' Each command gives its server connection back to the pool when done (an open
+            ' OleDbConnection kept in a Session would else hold one of PostgreSQL's few slots);
+            ' the next command on the still open OleDbConnection takes one again.
+            If c.Connection.State = ConnectionState.Closed AndAlso (c.Connection IsNot Connection.Inner OrElse Connection.State = ConnectionState.Open) Then c.Connection.Open()
+            Return New OleDbDataReader(c.ExecuteReader(behavior Or CommandBehavior.CloseConnection))
         End Function
 
         Public Function ExecuteScalar() As Object

@@ -8,6 +8,7 @@ Namespace Global.System.Data.OleDb
     Public Class OleDbConnection
         Friend ReadOnly Inner As New NpgsqlConnection
         Friend Mapped As String
+        Private _open As Boolean
         Private _connectionString As String = ""
 
         Public Sub New()
@@ -50,7 +51,7 @@ Namespace Global.System.Data.OleDb
 
         Public ReadOnly Property State() As ConnectionState
             Get
-                Return Inner.State
+                Return If(_open, ConnectionState.Open, Inner.State)
             End Get
         End Property
 
@@ -62,10 +63,12 @@ Namespace Global.System.Data.OleDb
 
         Public Sub Open()
             Inner.Open()
+            _open = True
         End Sub
 
         Public Sub Close()
             Inner.Close()
+            _open = False
         End Sub
 
         ' Catalogs: CATALOG_NAME of each database. Tables: restrictions catalog, schema, table name,
