@@ -2,6 +2,8 @@ Imports System.IO
 Imports System.Net
 Imports System.Text.RegularExpressions
 
+<Assembly: EndSessionsAfterTest>
+
 ''' <summary>
 ''' Serves a copy of the site (nginx + fastcgi-mono-server4 on a loopback port) against the test
 ''' database galnorex_test, with the test-only page TestSession.aspx added to the copy.
@@ -16,6 +18,7 @@ Public Class SiteFixture
     Private ReadOnly runDir As String
     Private ReadOnly tmp As String
     Private ReadOnly siteScript As String
+    Private Shared ReadOnly browsers As New List(Of Browser)
 
     Public Sub New()
         Dim here As String = Path.GetDirectoryName(GetType(SiteFixture).Assembly.Location)
@@ -50,8 +53,18 @@ Public Class SiteFixture
     End Sub
 
     Public Function NewBrowser() As Browser
-        Return New Browser(BaseUrl)
+        Dim b As New Browser(BaseUrl)
+        browsers.Add(b)
+        Return b
     End Function
+
+    ''' <summary>Ends the sessions of the browsers begun since the last call (as their time-out does).</summary>
+    Friend Shared Sub EndSessions()
+        For Each b As Browser In browsers
+            b.Get("TestSession.aspx?end=1")
+        Next
+        browsers.Clear()
+    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Shell("bash", siteScript & " stop " & runDir)
@@ -91,6 +104,18 @@ Public Class SiteFixture
         l.Stop()
         Return port
     End Function
+End Class
+
+''' <summary>
+''' After each test, ends the sessions its browsers began: each session holds a database connection
+''' (cnGlobal) until it ends, and a whole run would otherwise need more than PostgreSQL allows.
+''' </summary>
+Public Class EndSessionsAfterTest
+    Inherits Sdk.BeforeAfterTestAttribute
+
+    Public Overrides Sub After(ByVal methodUnderTest As Reflection.MethodInfo)
+        SiteFixture.EndSessions()
+    End Sub
 End Class
 
 <CollectionDefinition("site")>

@@ -43,9 +43,9 @@ Public Class TimeCardTests
         Return b.Post(f)
     End Function
 
-    ''' <summary>Clicks the grid slot of a day (1 = the week's first day) in a row of the week view.</summary>
+    ''' <summary>Clicks the grid slot of a day (1 = the week's first day) in a row of the week view (rows named as ASP.NET does: the header is ctl01).</summary>
     Private Shared Function OpenSlot(ByVal b As Browser, ByVal row As Integer, ByVal slot As Integer) As String
-        Return b.Post(Fields("__EVENTTARGET", "gridTE$ctl" & row.ToString("00") & "$ctl" & (slot - 1).ToString("00")))
+        Return b.Post(Fields("__EVENTTARGET", "gridTE$ctl" & (row + 1).ToString("00") & "$ctl" & (slot - 1).ToString("00")))
     End Function
 
     Private Shared Function InputValue(ByVal html As String, ByVal name As String) As String
