@@ -73,7 +73,7 @@ CREATE TABLE Activity (ActivityID varchar(50) PRIMARY KEY, ActivityDescription v
 CREATE TABLE Expense (ExpID varchar(50) PRIMARY KEY, ExpDescription varchar(100),
   ExpBillable smallint DEFAULT -1, ExpCost numeric DEFAULT 0, ExpMarkUp numeric DEFAULT 0,
   Reimbursable smallint DEFAULT 0, IsInActive smallint DEFAULT 0, Tax1_Rate numeric DEFAULT 0,
-  Tax2_Rate numeric DEFAULT 0, Tax3_Rate numeric DEFAULT 0);
+  Tax2_Rate numeric DEFAULT 0, Tax3_Rate numeric DEFAULT 0, Exp_Memo text);
 CREATE TABLE ActivityGroup (AGID varchar(50) PRIMARY KEY, AGDesc varchar(100));
 CREATE TABLE ActivityGroupDetail (AGID varchar(50), ActivityID varchar(50));
 CREATE TABLE ExpenseGroup (XGID varchar(50) PRIMARY KEY, XGName varchar(100));
@@ -121,15 +121,21 @@ CREATE TABLE Budget (BudgetID varchar(50) PRIMARY KEY, BudgetGroupDesc varchar(1
 CREATE TABLE TimeEntry (ProjectID varchar(100), ActivityID varchar(50), TEHours numeric DEFAULT 0,
   aHours numeric DEFAULT 0, TECostRate numeric DEFAULT 0, TEBillRate numeric DEFAULT 0,
   TETax1 numeric DEFAULT 0, TETax2 numeric DEFAULT 0, TETax3 numeric DEFAULT 0,
-  TEXtraWork smallint DEFAULT 0, TEBill smallint DEFAULT 0, TEID uuid PRIMARY KEY, TEDate timestamp,
+  TEXtraWork smallint DEFAULT 0, TEBill smallint DEFAULT 0, TEID uuid PRIMARY KEY DEFAULT gen_random_uuid(), TEDate timestamp,
   EmployeeID varchar(50), ProjectName varchar(200), TEDescription varchar(50), TEMemo text,
   TEStartTime timestamp, TEStopTime timestamp, TEPosted smallint DEFAULT 0, TEOT smallint DEFAULT 0,
   TEComp smallint DEFAULT 0, ApprovalStatus smallint DEFAULT 0, ApprovedBy varchar(50),
   TEFlag1 smallint DEFAULT 0, TEFlag2 smallint DEFAULT 0, TEFlag3 smallint DEFAULT 0, TEOther1 varchar(255),
   TEBillStatus varchar(5) DEFAULT 'N', TransactionID uuid, LastUpdated timestamp);
-CREATE TABLE ExpenseLog (ProjectID varchar(100), ELCost numeric DEFAULT 0, ELUnits numeric DEFAULT 0,
-  ELChgAmt numeric DEFAULT 0, ELBillable smallint DEFAULT 0, ELID uuid PRIMARY KEY,
-  ELBilled varchar(1) DEFAULT 'N', TransactionID uuid);
+-- expense log (TimeExpense/EL1.aspx): the page reads "SELECT Project.ProjectName, *" by position,
+-- so ELID, EmployeeID, ProjectID, ExpID, ELDescription and ELCost come first and ELDate is 12th.
+CREATE TABLE ExpenseLog (ELID uuid PRIMARY KEY DEFAULT gen_random_uuid(), EmployeeID varchar(50),
+  ProjectID varchar(100), ExpID varchar(50), ELDescription varchar(50), ELCost numeric DEFAULT 0,
+  ELUnits numeric DEFAULT 0, ELMarkup numeric DEFAULT 0, ELChgAmt numeric DEFAULT 0, ApprovedBy varchar(50),
+  LastUpdated timestamp, ELDate timestamp, ELTax1 numeric DEFAULT 0, ELTax2 numeric DEFAULT 0, ELTax3 numeric DEFAULT 0,
+  ELTaxFlag smallint DEFAULT 0, ELBillable smallint DEFAULT 0, ELPosted smallint DEFAULT 0,
+  ELBilled varchar(1) DEFAULT 'N', ELMemo text, ELMemoFlag smallint DEFAULT 0, Reimbursable smallint DEFAULT 0,
+  ELPaid smallint DEFAULT 0, ApprovalStatus smallint DEFAULT 0, TransactionID uuid);
 -- PayMethod: the hex digit of DORVEDOR_PayMethod (1 Cash … 9 Other, A Use Retainer).
 CREATE TABLE Payment (PayID uuid PRIMARY KEY, ClientID varchar(50), PayAmt numeric DEFAULT 0,
   PayRetainer smallint DEFAULT 0, PayMethod varchar(10), PayDate timestamp, PayRef varchar(100),
@@ -138,7 +144,7 @@ CREATE TABLE FeeScheduleDetail (FSID varchar(50), ActivityID varchar(50), Employ
   EGID varchar(50), AGID varchar(50), FSBillRate numeric, FSMinHours numeric);
 CREATE TABLE FeeScheduleDetailExp (FSExpID varchar(50), ExpID varchar(50), EmployeeID varchar(50),
   EGID varchar(50), XGID varchar(50), ExpCost numeric, Amount numeric, FSExpMarkup numeric,
-  Tax1_Rate numeric, Tax2_Rate numeric, Tax3_Rate numeric);
+  Tax1_Rate numeric, Tax2_Rate numeric, Tax3_Rate numeric, Reimbursable smallint);
 -- The control hours (of an activity) or units (of an expense) of one employee on one project.
 CREATE TABLE EmployeeProjectData (LineID uuid PRIMARY KEY, ProjectID varchar(100), EmployeeID varchar(50),
   ActivityID varchar(50), ExpID varchar(50), ControlHours numeric DEFAULT 0, ControlUnits numeric DEFAULT 0,

@@ -61,6 +61,21 @@ Partial Public Class ExpenseLogPage2
         End If
     End Sub
 
+    'Clears the record shown in the edit panel, so no stale record stays loaded
+    Private Sub HideRecord()
+        txtELID.Text = ""
+        txtExpense.Text = ""
+        txtELDescription.Text = ""
+        txtUnits.Text = ""
+        txtCost.Text = ""
+        txtMU.Text = ""
+        txtchgAmt.Text = ""
+        txtELTax1.Text = ""
+        txtELTax2.Text = ""
+        txtELTax3.Text = ""
+        txtELMemo.Text = ""
+    End Sub
+
     Private Sub fp_NewEL()
         Dim lib_CalledFromSave As Boolean = False
 

@@ -99,7 +99,7 @@ Partial Public Class ExpenseLogPage2
         'Do not load record if it is older than permitted.
 
         Dim iDateFlag As Integer = DateInterval.Day
-        Dim iAge As Integer = DateDiff(iDateFlag, strDateFormat, Now().ToShortDateString)
+        Dim iAge As Integer = DateDiff(CType(iDateFlag, DateInterval), CDate(strDateFormat), CDate(Now().ToShortDateString))
 
         If Session("giTEAdjustDateBeyondSystemSettings") = False Then
 

@@ -56,7 +56,7 @@ Partial Public Class ExpenseLogPage2
        ElseIf tmp = "MONTH" Then	'Monthly
            tmpStartDate = pDate
            tmpEndDate = pDate
-           intNumDays = Val(DatePart(DateInterval.Day, tmpStartDate))
+           intNumDays = Val(DatePart(DateInterval.Day, CDate(tmpStartDate)))
            intAdjustMonth = intNumDays - 1
            ' This subtracts day-1 to land on the 1st. Adding a month and taking off a day gives
            ' the last day. Example: 14 Mar goes to 1 Mar, then 1 Apr, then 31 Mar.

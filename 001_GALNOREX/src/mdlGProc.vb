@@ -268,4 +268,51 @@ Public Module mdlGProc
         End Select
     End Sub
 
+    ''' <summary>
+    ''' The control units (pIsExpense -1: an expense, ExpenseLog units) or control hours (0: an
+    ''' activity, TimeEntry hours) that project control (EmployeeProjectData) gives one employee
+    ''' for one item on one project, and what the employee has recorded of it so far, leaving out
+    ''' the entry pExcludeID that is being edited. pFound: whether a control row exists.
+    ''' </summary>
+    Public Sub gp_CheckControlHoursUnits(ByVal pSession As SessionState.HttpSessionState, ByVal pProjectID As String, ByVal pEmployeeID As String, ByVal pItemID As String, ByVal pIsExpense As Integer, ByRef pUsed As Double, ByRef pAssigned As Double, ByRef pFound As Boolean, ByVal pExcludeID As String)
+        Dim cmd As New OleDbCommand(IIf(pIsExpense <> 0, "SELECT ControlUnits FROM EmployeeProjectData WHERE ProjectID = ? AND EmployeeID = ? AND ExpID = ?", _
+            "SELECT ControlHours FROM EmployeeProjectData WHERE ProjectID = ? AND EmployeeID = ? AND ActivityID = ?"), pSession("cnGlobal"))
+        cmd.Parameters.AddWithValue("@ProjectID", pProjectID)
+        cmd.Parameters.AddWithValue("@EmployeeID", pEmployeeID)
+        cmd.Parameters.AddWithValue("@ItemID", pItemID)
+        Dim value As Object = cmd.ExecuteScalar()
+        pFound = value IsNot Nothing
+        pAssigned = IIf(pFound AndAlso Not IsDBNull(value), value, 0)
+        cmd.CommandText = IIf(pIsExpense <> 0, "SELECT isnull(SUM(ELUnits), 0) FROM ExpenseLog WHERE ProjectID = ? AND EmployeeID = ? AND ExpID = ?", _
+            "SELECT isnull(SUM(aHours), 0) FROM TimeEntry WHERE ProjectID = ? AND EmployeeID = ? AND ActivityID = ?")
+        If (pExcludeID & "").Trim <> "" Then
+            cmd.CommandText &= IIf(pIsExpense <> 0, " AND ELID <> ?", " AND TEID <> ?")
+            cmd.Parameters.AddWithValue("@ID", pExcludeID.Trim)
+        End If
+        pUsed = cmd.ExecuteScalar()
+        cmd.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Whether a project that stops at its limit (Project.StopatLimit) has reached its contract
+    ''' amount (ProjectConAmt) with the billable amounts recorded on it (expenses' charge amounts,
+    ''' time entries' hours at their bill rates), so that a billable entry (pBillable -1) may not be
+    ''' recorded; pMessage then says so. pFSExpID: the project's expense fee schedule.
+    ''' </summary>
+    Public Function gp_CheckLockContractAmount(ByVal pSession As SessionState.HttpSessionState, ByVal pProjectID As String, ByVal pCN As OleDbConnection, ByRef pBillable As Short, ByRef pMessage As String, ByRef pFSExpID As String) As Boolean
+        Dim t As New DataTable
+        Dim da As New OleDbDataAdapter("SELECT FSExpID, StopatLimit, ProjectConAmt, (SELECT isnull(SUM(ELChgAmt), 0) FROM ExpenseLog WHERE ExpenseLog.ProjectID = Project.ProjectID AND ELBillable = -1) + " & _
+            "(SELECT isnull(SUM(TEHours * TEBillRate), 0) FROM TimeEntry WHERE TimeEntry.ProjectID = Project.ProjectID AND TEBill = -1) AS Recorded FROM Project WHERE ProjectID = ?", pCN)
+        da.SelectCommand.Parameters.AddWithValue("@ProjectID", pProjectID)
+        da.Fill(t)
+        da.Dispose()
+        If t.Rows.Count = 0 Then Return False
+        pFSExpID = t.Rows(0)("FSExpID") & ""
+        If pBillable <> -1 OrElse t.Rows(0)("StopatLimit") & "" <> "-1" OrElse Val(t.Rows(0)("ProjectConAmt") & "") <= 0 Then Return False
+        If CDec(t.Rows(0)("Recorded")) < CDec(t.Rows(0)("ProjectConAmt")) Then Return False
+        pMessage = "The contract amount of " & CDec(t.Rows(0)("ProjectConAmt")) & " for this project has been reached (" & CDec(t.Rows(0)("Recorded")) & " recorded).\n" & _
+            "The settings for this project prevent recording billable entries beyond it."
+        Return True
+    End Function
+
 End Module
