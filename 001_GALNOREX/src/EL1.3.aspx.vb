@@ -511,7 +511,7 @@ Partial Public Class ExpenseLogPage2
 
         Dim sKey As String
 
-        sKey = gf_GetSettings(Session("cnGlobal"), "EL_GRID_SORTFLD", "ELDate", True, "EL" & CStr(UCase(Session("gs_UserID"))))
+        sKey = gf_GetSettings(Session("cnGlobal"), "ELGRID_SORTFLD", "ELDate", True, CStr(UCase(Session("gs_UserID"))))
         Session("EL_OrderByEL") = "ORDER BY " & sKey & " "
 
         Session("EL_EmployeeListSortField") = gf_GetSettings(Session("cnGlobal"), "EL_EMP_SORTFLD", "EmployeeID", True, CStr(UCase(Session("gs_UserID"))))

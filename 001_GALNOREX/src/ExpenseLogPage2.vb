@@ -101,7 +101,7 @@ Partial Public Class ExpenseLogPage2
         Dim iDateFlag As Integer = DateInterval.Day
         Dim iAge As Integer = DateDiff(CType(iDateFlag, DateInterval), CDate(strDateFormat), CDate(Now().ToShortDateString))
 
-        If Session("giTEAdjustDateBeyondSystemSettings") = False Then
+        If Session("giELAllowAdjustDate") = False Then
 
             Dim strOlderThanXDays As Integer = Session("DATE_ENT_OLDER_EXP")
             Dim strGreaterThanXDays As Integer = Session("DATE_ENT_GREATER_EXP")
@@ -754,7 +754,7 @@ Partial Public Class ExpenseLogPage2
 
                         If tsReur = -1 Then
 
-                            chkPaid.Checked = True
+                            chkReimb.Checked = True
                         Else
                             tsPaid = 0
                             chkPaid.Checked = False
