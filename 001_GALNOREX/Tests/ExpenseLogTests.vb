@@ -72,6 +72,11 @@ Public Class ExpenseLogTests
         Assert.Matches("<tr style=""color:Red;"">\s*<td>[^\n]*000000000002</td><td>6/2/2026</td><td>E6P2</td><td>E6MEA</td><td>1</td><td>20</td><td>Meal 2</td><td>20</td><td>No</td>", b.Html)
         b.ClickLink("2")
         Assert.Equal({"011"}, Rows(b.Html))
+        ' By project: the rows show the employee in place of the project.
+        b.Post(Fields("cmbViewBy", "Project", "__EVENTTARGET", "cmbViewBy"))
+        b.Post(Fields("txtEmpProj", "E6P2", "__EVENTTARGET", "lnkRefresh"))
+        Assert.Equal(10, Rows(b.Html).Length)
+        Assert.Contains("<td>6/1/2026</td><td>E6EMP</td><td>E6MEA</td>", b.Html)
     End Sub
 
     <Fact>
