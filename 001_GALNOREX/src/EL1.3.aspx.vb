@@ -61,6 +61,21 @@ Partial Public Class ExpenseLogPage2
         End If
     End Sub
 
+    'Clears the record shown in the edit panel, so no stale record stays loaded
+    Private Sub HideRecord()
+        txtELID.Text = ""
+        txtExpense.Text = ""
+        txtELDescription.Text = ""
+        txtUnits.Text = ""
+        txtCost.Text = ""
+        txtMU.Text = ""
+        txtchgAmt.Text = ""
+        txtELTax1.Text = ""
+        txtELTax2.Text = ""
+        txtELTax3.Text = ""
+        txtELMemo.Text = ""
+    End Sub
+
     Private Sub fp_NewEL()
         Dim lib_CalledFromSave As Boolean = False
 
@@ -496,7 +511,7 @@ Partial Public Class ExpenseLogPage2
 
         Dim sKey As String
 
-        sKey = gf_GetSettings(Session("cnGlobal"), "EL_GRID_SORTFLD", "ELDate", True, "EL" & CStr(UCase(Session("gs_UserID"))))
+        sKey = gf_GetSettings(Session("cnGlobal"), "ELGRID_SORTFLD", "ELDate", True, CStr(UCase(Session("gs_UserID"))))
         Session("EL_OrderByEL") = "ORDER BY " & sKey & " "
 
         Session("EL_EmployeeListSortField") = gf_GetSettings(Session("cnGlobal"), "EL_EMP_SORTFLD", "EmployeeID", True, CStr(UCase(Session("gs_UserID"))))
