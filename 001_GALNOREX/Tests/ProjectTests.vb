@@ -14,13 +14,13 @@ Public Class ProjectTests
     Public Sub ListPagesSortsAndTakesRowsPerPage()
         Dim b As Browser = Open("P4SORT")
         Dim total As Integer = CInt(site.Query("SELECT COUNT(*) FROM Project"))
+        Find(b, "P4-L")
         Assert.Equal(10, Rows(b).Count)
-        Click(b, PagerLink(b, "2"))
-        Assert.Equal(Math.Min(total - 10, 10), Rows(b).Count)
-        Assert.Equal(site.Query("SELECT ProjectID FROM Project ORDER BY ProjectID LIMIT 1 OFFSET 10"), Rows(b)(0))
-        Click(b, "gridProject$ctl01$ctl01")
-        ' Sorting keeps the page the grid is on.
-        Assert.Equal(site.Query("SELECT ProjectID FROM Project ORDER BY ProjectName LIMIT 1 OFFSET 10"), Rows(b)(0))
+        Click(b, GridLink(b, "2"))
+        Assert.Equal({"P4-L11:1", "P4-L12:1"}, Rows(b).ToArray())
+        Click(b, GridLink(b, "Name"))
+        ' Sorting keeps the page the grid is on (names sort as text: List project 1, 10, 11, 12, 2 ... 9).
+        Assert.Equal({"P4-L08:1", "P4-L09:1"}, Rows(b).ToArray())
         Assert.Equal("ProjectName ASC", site.Query("SELECT SettingValue FROM WebSettings WHERE EmployeeID = 'P4SORT' AND SettingName = 'PROJ_GRID_SORTFLD'"))
         Post(b, New Dictionary(Of String, String) From {{"ddRows", "20"}, {"__EVENTTARGET", "ddRows"}})
         Assert.Equal(Math.Min(total, 20), Rows(b).Count)
@@ -37,7 +37,7 @@ Public Class ProjectTests
     Public Sub OpenFillsTheFormAndComputesTheTotals()
         Dim b As Browser = Open()
         Find(b, "P4-OPEN")
-        Click(b, "gridProject$ctl02$ctl00")
+        Click(b, GridLink(b, "Select"))
         Assert.Equal("P4-OPEN:1", Field(b, "IdTextBox"))
         Assert.Equal("Open me", Field(b, "txtName"))
         Assert.Equal("Fixed", Field(b, "cmbContractType"))
@@ -59,7 +59,7 @@ Public Class ProjectTests
         Dim last As String = site.Query("SELECT SettingValue FROM WebSettings WHERE EmployeeID = '' AND SettingName = 'MODULE_LAST_PROJECTID'")
         Dim b As Browser = Open("P4AUTO")
         Find(b, "P4-OPEN")
-        Click(b, "gridProject$ctl02$ctl00")
+        Click(b, GridLink(b, "Select"))
         Post(b, New Dictionary(Of String, String) From {{"cmdNew.x", "1"}, {"cmdNew.y", "1"}})
         Assert.Equal("", Field(b, "txtName"))
         Assert.Equal("PROJ" & (CInt(last.Trim("{"c, "}"c).Substring(4)) + 1), Field(b, "txtCode"))
@@ -78,9 +78,9 @@ Public Class ProjectTests
 
     <Fact>
     Public Sub UpdateWritesTheFormBack()
-        Dim b As Browser = OpenProject("P4-L05")
+        Dim b As Browser = OpenProject("P4-UPD")
         Post(b, New Dictionary(Of String, String) From {{"txtName", "Renamed"}, {"cmbStatus", "InActive"}, {"__EVENTTARGET", "lnkUpdate"}})
-        Assert.Equal("Renamed|InActive|P4-L05", site.Query("SELECT ProjectName || '|' || ProjectStatus || '|' || ProjectCode FROM Project WHERE ProjectID = 'P4-L05:1'"))
+        Assert.Equal("Renamed|InActive|P4-UPD", site.Query("SELECT ProjectName || '|' || ProjectStatus || '|' || ProjectCode FROM Project WHERE ProjectID = 'P4-UPD:1'"))
     End Sub
 
     <Fact>
@@ -177,7 +177,7 @@ Public Class ProjectTests
     Private Function OpenProject(ByVal find As String) As Browser
         Dim b As Browser = Open()
         Me.Find(b, find)
-        Click(b, "gridProject$ctl02$ctl00")
+        Click(b, GridLink(b, "Select"))
         Return b
     End Function
 
@@ -233,7 +233,8 @@ Public Class ProjectTests
         Return Regex.Matches(b.Html, ">Select</a></td><td>([^<]*)</td>").Cast(Of Match)().Select(Function(m) WebUtility.HtmlDecode(m.Groups(1).Value)).ToList()
     End Function
 
-    Private Shared Function PagerLink(ByVal b As Browser, ByVal page As String) As String
-        Return Regex.Match(b.Html, "__doPostBack\(&#39;(gridProject\$[^&]+)&#39;,&#39;&#39;\)"">" & page & "</a>").Groups(1).Value
+    ''' <summary>The name of the grid's first link with this text (a page number, a column header, Select).</summary>
+    Private Shared Function GridLink(ByVal b As Browser, ByVal text As String) As String
+        Return Regex.Match(b.Html, "__doPostBack\(&#39;(gridProject\$[^&]+)&#39;,&#39;&#39;\)"">" & text & "</a>").Groups(1).Value
     End Function
 End Class

@@ -15,6 +15,7 @@ INSERT INTO Project (ProjectID, ProjectCode, ProjectPhase, ProjectName, ClientID
    '6f1c2d3e-0000-4000-8000-000000000041', '6f1c2d3e-0000-4000-8000-000000000042', 'Springfield', '2026-01-01'),
   ('P4-MKT:1', 'P4-MKT', '1', 'Marketing push', 'P4CLI', 'P4MGR', 'Active', 'Marketing', 0, '2025-03-04', NULL, NULL, '', '2026-01-01'),
   ('P4-MOVE:1', 'P4-MOVE', '1', 'Changes client', 'P4CLI', 'P4MGR', 'Active', 'Hourly', 0, '2025-03-04', NULL, NULL, '', '2026-01-01'),
+  ('P4-UPD:1', 'P4-UPD', '1', 'Update me', 'P4CLI', 'P4MGR', 'Active', 'Hourly', 0, '2025-03-04', NULL, NULL, '', '2026-01-01'),
   ('P4-DEL:1', 'P4-DEL', '1', 'Delete me', 'P4CLI', 'P4MGR', 'Active', 'Hourly', 0, '2025-03-04', NULL, NULL, '', '2026-01-01'),
   ('P4-BUSY:1', 'P4-BUSY', '1', 'Has time', 'P4CLI', 'P4MGR', 'Active', 'Hourly', 0, '2025-03-04', NULL, NULL, '', '2026-01-01'),
   ('P4-MAIN:1', 'P4-MAIN', '1', 'Has a phase', 'P4CLI', 'P4MGR', 'Main', 'Hourly', 0, '2025-03-04', NULL, NULL, '', '2026-01-01'),
