@@ -16,6 +16,7 @@ Public Class SiteFixture
     Private ReadOnly runDir As String
     Private ReadOnly tmp As String
     Private ReadOnly siteScript As String
+    Private ReadOnly browsers As New List(Of Browser)
 
     Public Sub New()
         Dim here As String = Path.GetDirectoryName(GetType(SiteFixture).Assembly.Location)
@@ -49,8 +50,18 @@ Public Class SiteFixture
         BaseUrl = "http://127.0.0.1:" & port & "/"
     End Sub
 
+    ''' <summary>
+    ''' A new browser. Each session holds its database connection until it ends, and the whole suite
+    ''' begins more sessions than PostgreSQL takes connections: once ten browsers are open, the oldest
+    ''' one's session ends, as its time-out would.
+    ''' </summary>
     Public Function NewBrowser() As Browser
-        Return New Browser(BaseUrl)
+        If browsers.Count = 10 Then
+            browsers(0).Get("TestSession.aspx?end=1")
+            browsers.RemoveAt(0)
+        End If
+        browsers.Add(New Browser(BaseUrl))
+        Return browsers(browsers.Count - 1)
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
