@@ -2,7 +2,7 @@
 INSERT INTO Employee (EmployeeID, EmpFName, EmpLName, Status, IsSub) VALUES ('P4MGR', 'Pam', 'Manager', 'Active', 0);
 INSERT INTO Client (ClientID, ClientCompany, EmployeeID, Status, ClientCity) VALUES
   ('P4CLI', 'P4 Builders', 'P4MGR', 'Active', 'Rockford'), ('P4CLI2', 'P4 Movers', 'P4MGR', 'Active', 'Peoria');
-INSERT INTO TermsTable (TermID, Name) VALUES ('6f1c2d3e-0000-4000-8000-000000000041', 'P4 Net 30');
+INSERT INTO TermsTable (TermID, Name, GraceDays) VALUES ('6f1c2d3e-0000-4000-8000-000000000041', 'P4 Net 30', 30);
 INSERT INTO CurrencyMultiplier (CurrencyID, Country) VALUES ('6f1c2d3e-0000-4000-8000-000000000042', 'P4 Land');
 INSERT INTO Activity (ActivityID, ActivityBillable) VALUES ('P4BILL', -1), ('P4FREE', 0);
 -- A dozen plain projects, so the list has more than one page.
@@ -32,8 +32,8 @@ INSERT INTO ExpenseLog (ELID, ProjectID, ELCost, ELUnits, ELChgAmt, ELBillable) 
   (gen_random_uuid(), 'P4-OPEN:1', 5, 2, 0, 0);
 INSERT INTO Payment (PayID, ClientID, PayAmt, PayRetainer, PayMethod) VALUES ('6f1c2d3e-0000-4000-8000-000000000043', 'P4CLI', 400, 0, '1'),
   ('6f1c2d3e-0000-4000-8000-000000000044', 'P4CLI', 50, 0, '1');
-INSERT INTO TransactionTable (ProjectID, ClientID, TransactionInvNum, TransactionInvBillAmt, TransactionPayAmtApplied, ServiceAmt, ExpAmt, PayID) VALUES
-  ('P4-OPEN:1', 'P4CLI', 'P4INV1', 1000, 400, 900, 100, '6f1c2d3e-0000-4000-8000-000000000043'),
-  ('P4-MOVE:1', 'P4CLI', 'P4INV2', 50, 50, 50, 0, '6f1c2d3e-0000-4000-8000-000000000044');
+INSERT INTO TransactionTable (ProjectID, ClientID, TransactionInvNum, InvoiceDate, TransactionInvBillAmt, TransactionPayAmtApplied, ServiceAmt, ExpAmt, PayID) VALUES
+  ('P4-OPEN:1', 'P4CLI', 'P4INV1', '2026-01-15', 1000, 400, 900, 100, '6f1c2d3e-0000-4000-8000-000000000043'),
+  ('P4-MOVE:1', 'P4CLI', 'P4INV2', '2026-01-15', 50, 50, 50, 0, '6f1c2d3e-0000-4000-8000-000000000044');
 -- P4AUTO numbers new project codes automatically; the last code handed out is PROJ1001.
 INSERT INTO WebSettings (EmployeeID, SettingName, SettingValue) VALUES ('P4AUTO', 'AUTO_INCR_PROJ_CODE', '-1'), ('', 'MODULE_LAST_PROJECTID', '{PROJ1001}');
