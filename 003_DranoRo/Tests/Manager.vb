@@ -105,6 +105,31 @@ Public Module Ui
         Return d
     End Function
 
+    ' Runs a bash command line and returns what it printed.
+    Public Function RunBash(ByVal args As String) As String
+        Dim p As Process = Process.Start(New ProcessStartInfo("bash", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim output As String = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        Return output
+    End Function
+
+    ' Copies the site's folder (without obj/) into a folder of the test's.
+    Public Sub CopySite(ByVal source As String, ByVal target As String)
+        For Each f As String In Directory.GetFiles(source, "*", SearchOption.AllDirectories)
+            Dim rel As String = f.Substring(source.Length + 1)
+            If rel.StartsWith("obj" & Path.DirectorySeparatorChar) Then Continue For
+            Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(target, rel)))
+            File.Copy(f, Path.Combine(target, rel))
+        Next
+    End Sub
+
+    Public Function FreePort() As Integer
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        FreePort = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+    End Function
+
     ' Step 1 as a user fills it: SQL Server mode, this machine's PostgreSQL, the test database.
     Public Sub EnterServer(ByVal f As frmWebiServer)
         If Not f.chkSQLServer.Checked Then Raise(f.chkSQLServer, "OnClick", EventArgs.Empty)
@@ -128,3 +153,38 @@ Public Module Ui
         Raise(l, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(l.Links(0)))
     End Sub
 End Module
+
+' The site's login page as a browser uses it: GET, then post the form back with its hidden fields.
+Public Class WebLogin
+    Private ReadOnly cookies As New Net.CookieContainer()
+    Private html As String
+    Public Url As String
+
+    Public Sub New(ByVal pageUrl As String)
+        Send(pageUrl, Nothing)
+    End Sub
+
+    Public Sub Post(ByVal fields As String)
+        For Each m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(html, "<input type=""hidden"" name=""([^""]+)"" id=""[^""]*"" value=""([^""]*)""")
+            fields &= "&" & m.Groups(1).Value & "=" & Uri.EscapeDataString(Net.WebUtility.HtmlDecode(m.Groups(2).Value))
+        Next
+        Send(Url, fields)
+    End Sub
+
+    Private Sub Send(ByVal pageUrl As String, ByVal body As String)
+        Dim req As Net.HttpWebRequest = CType(Net.WebRequest.Create(pageUrl), Net.HttpWebRequest)
+        req.CookieContainer = cookies
+        req.Timeout = 120000
+        If body IsNot Nothing Then
+            req.Method = "POST"
+            req.ContentType = "application/x-www-form-urlencoded"
+            Using w As New StreamWriter(req.GetRequestStream())
+                w.Write(body)
+            End Using
+        End If
+        Using resp As Net.WebResponse = req.GetResponse(), r As New StreamReader(resp.GetResponseStream())
+            html = r.ReadToEnd()
+            Url = resp.ResponseUri.ToString()
+        End Using
+    End Sub
+End Class

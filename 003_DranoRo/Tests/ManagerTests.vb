@@ -161,8 +161,9 @@ Public Class ManagerTests
 
     <Fact>
     Public Sub UpdateWebConfig_WritesTheSiteKeysForTheChosenDatabase()
+        ' A copy of the site (its pages, web.config and the built bin/) that the manager configures.
         Dim site As String = NewFolder()
-        File.Copy(Path.Combine(ManagerDb.Root, "001_GALNOREX/src/web.config"), Path.Combine(site, "web.config"))
+        CopySite(Path.Combine(ManagerDb.Root, "001_GALNOREX/src"), site)
         Using m As New Modal("OK")
             Dim f As frmWebiServer = OpenManager(NewFolder())
             Verify(f)
@@ -188,6 +189,20 @@ Public Class ManagerTests
         Assert.NotEqual("YOUR_DB_PASSWORD", key("Password"))
         Assert.NotEqual("", key("ProdCode"))
         Assert.Equal("30", cfg.SelectSingleNode("//sessionState/@timeout").Value)
+
+        ' The site's login then runs its own licence logic on these keys: with no registration the
+        ' manager wrote an evaluation expiry, so the web user E1 logs in (evaluation mode) and is online.
+        Dim run As String = NewFolder()
+        Dim siteScript As String = Path.Combine(ManagerDb.Root, "001_GALNOREX/site.sh")
+        Dim url As String = RunBash(siteScript & " start " & site & " " & FreePort() & " " & run).Trim()
+        Try
+            Dim login As New WebLogin(url)
+            login.Post("txtID=E1&txtPW=E1&cmdOK=OK")
+            Assert.EndsWith("/wbFrmMain.aspx", login.Url)
+            Assert.Equal(1L, ManagerDb.Scalar("SELECT COUNT(*) FROM BQUsers WHERE EmployeeID = 'E1'"))
+        Finally
+            RunBash(siteScript & " stop " & run)
+        End Try
     End Sub
 
     <Fact>
