@@ -55,11 +55,10 @@ CREATE TABLE Project (ProjectID varchar(100) PRIMARY KEY, ProjectCode varchar(50
   StopatLimit smallint DEFAULT 0, UseProjectMemoOnInv smallint DEFAULT 0, AlwaysInBR smallint DEFAULT 0,
   ACRateSwitch smallint DEFAULT 0, Email_Invoice smallint DEFAULT 0, Joint_Invoice smallint DEFAULT 0,
   NoTax smallint DEFAULT 0, StopatCtrlHrs smallint DEFAULT 0, StopatCtrlExp smallint DEFAULT 0);
--- user management (002_ValleNex)
--- Employee groups, for the "Employee Groups" / "Vendor Groups" views of frmUserManagment.
+-- Groups of employees, activities, expenses, projects and clients; a client or project is put into
+-- group 'ALL' when it is added.
 CREATE TABLE EmployeeGroup (EGID varchar(50) PRIMARY KEY, EGName varchar(100));
 CREATE TABLE EmployeeGroupDetail (EGID varchar(50), EmployeeID varchar(50));
--- The lookup list (frmList) and the pages that share these tables.
 CREATE TABLE Client (ClientID varchar(50) PRIMARY KEY, ClientCompany varchar(100), ClientLName varchar(50),
   ClientFName varchar(50), EmployeeID varchar(50), Status varchar(10) DEFAULT 'Active',
   ClientStreet varchar(100), ClientStreet2 varchar(100), ClientCity varchar(50), ClientState varchar(50),
@@ -82,9 +81,7 @@ CREATE TABLE ProjectGroup (PGID varchar(50) PRIMARY KEY, PGName varchar(100));
 CREATE TABLE ProjectGroupDetail (PGID varchar(50), ProjectID varchar(100));
 CREATE TABLE ClientGroup (CGID varchar(50) PRIMARY KEY, CGName varchar(100));
 CREATE TABLE ClientGroupDetail (CGDetailID varchar(50), ClientID varchar(50), CGID varchar(50));
--- project control (ProjectControl2, projectcontrol.aspx, Project/ProjectClone.aspx): the employees
--- (ControlType 1), activities (2) and expenses (3) a project allows, one row each; project groups
--- that a project's control rows are cloned onto.
+-- Project control: the employees (ControlType 1), activities (2) and expenses (3) a project allows.
 CREATE TABLE ProjectControl (ProjectControlID varchar(50), ProjectID varchar(100), ControlType integer,
   ControlID varchar(50), LastUpdated timestamp);
 CREATE TABLE BudgetActivity (BAID uuid PRIMARY KEY, BudgetID varchar(50), EmployeeID varchar(50),
@@ -94,7 +91,7 @@ CREATE TABLE BudgetExpense (BEID uuid PRIMARY KEY, BudgetID varchar(50), Employe
   EGID varchar(50), XGID varchar(50), ExpID varchar(50), BEDescription varchar(255),
   BEUnits numeric DEFAULT 0, BECost numeric DEFAULT 0, BEMarkup numeric DEFAULT 0, BETax1 numeric DEFAULT 0,
   BETax2 numeric DEFAULT 0, BETax3 numeric DEFAULT 0, BEDone numeric DEFAULT 0);
--- reports (Report_View): printing an invoice reads the rows of its number (the invoice review owns this table)
+-- Invoices (a number per invoice, isDraft for drafts), payments applied to them and retainers.
 CREATE TABLE TransactionTable (TransactionInvNum varchar(50), isDraft smallint, ProjectID varchar(100),
   ClientID varchar(50), TransactionID uuid, EmployeeID varchar(50), TransactionDate timestamp,
   InvoiceDate timestamp, PayID uuid, TransactionPayAmtApplied numeric DEFAULT 0,
@@ -108,11 +105,9 @@ CREATE TABLE ClientContact (CliConID varchar(50), CliConLName varchar(50), CliCo
   ClientID varchar(50));
 CREATE TABLE TermsTable (TermID uuid PRIMARY KEY, Name varchar(50), GraceDays integer);
 CREATE TABLE CurrencyMultiplier (CurrencyID uuid PRIMARY KEY, Country varchar(50));
--- Service fee schedules (Project.FSID): a line for an employee and/or activity (empty = any).
+-- Fee schedules (Project.FSID, FSExpID): their lines are FeeScheduleDetail(Exp) below.
 CREATE TABLE FeeSchedule (FSID varchar(50) PRIMARY KEY, FSName varchar(100), status varchar(10));
 CREATE TABLE FeeScheduleExp (FSExpID varchar(50) PRIMARY KEY, FSName varchar(100), status varchar(10));
--- budget (Budget page): budgets, their activity and expense lines, the groups and fee schedules
--- that fill a line's rates.
 CREATE TABLE Budget (BudgetID varchar(50) PRIMARY KEY, BudgetGroupDesc varchar(100),
   IsEstimate smallint DEFAULT 0, status varchar(10), CreatedBy varchar(50));
 -- time cards (TimeExpense/TC2.aspx, TimeExpense/SimpleTE.aspx, TimeExpense/SubmitForm.aspx; GALNOREX_TimeEntry)
