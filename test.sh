@@ -3,7 +3,7 @@
 # runner; prints "N passed, N failed". Needs PostgreSQL 15, nginx, fastcgi-mono-server4 and Xvfb.
 set -uo pipefail
 cd "$(dirname "$0")"
-export MONO_IOMAP=all
+export MONO_IOMAP=all PATH="$PATH:/usr/sbin:/sbin"
 pg_lsclusters -h 2>/dev/null | grep -q online || pg_ctlcluster 15 main start
 if [ -z "${DISPLAY:-}" ]; then
   pgrep -f "Xvfb :99" >/dev/null || { Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 1; }
