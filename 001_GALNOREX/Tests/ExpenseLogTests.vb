@@ -14,14 +14,6 @@ Public Class ExpenseLogTests
         Me.site = site
     End Sub
 
-    Private Shared Function Fields(ByVal ParamArray pairs As String()) As Dictionary(Of String, String)
-        Dim d As New Dictionary(Of String, String)
-        For i As Integer = 0 To pairs.Length - 1 Step 2
-            d(pairs(i)) = pairs(i + 1)
-        Next
-        Return d
-    End Function
-
     ''' <summary>Opens the expense log behind the licence check as a user and lists E6EMP's expenses of a period.</summary>
     Private Function List(ByVal user As String, ByVal period As String, ByVal day As Date) As Browser
         Dim b As Browser = site.NewBrowser()

@@ -161,3 +161,14 @@ Public Class Browser
         Return Html
     End Function
 End Class
+
+Public Module FormFields
+    ''' <summary>Form fields from name, value pairs.</summary>
+    Public Function Fields(ByVal ParamArray pairs As String()) As Dictionary(Of String, String)
+        Dim d As New Dictionary(Of String, String)
+        For i As Integer = 0 To pairs.Length - 1 Step 2
+            d(pairs(i)) = pairs(i + 1)
+        Next
+        Return d
+    End Function
+End Module

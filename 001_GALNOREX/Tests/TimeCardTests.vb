@@ -13,14 +13,6 @@ Public Class TimeCardTests
         Me.site = site
     End Sub
 
-    Private Shared Function Fields(ByVal ParamArray pairs As String()) As Dictionary(Of String, String)
-        Dim d As New Dictionary(Of String, String)
-        For i As Integer = 0 To pairs.Length - 1 Step 2
-            d(pairs(i)) = pairs(i + 1)
-        Next
-        Return d
-    End Function
-
     ''' <summary>Opens a time card page behind the licence check and shows the week of a date for an ID.</summary>
     Private Function ShowWeek(ByVal page As String, ByVal id As String, ByVal day As Date, Optional ByVal viewBy As String = "Employee") As Browser
         Dim b As Browser = site.NewBrowser()
