@@ -92,6 +92,13 @@ Public Class InvReviewTests
     End Sub
 
     <Fact>
+    Public Sub ManualInvoicePrintsOnTheManualTemplate()
+        Dim b As Browser = SelectInvoice("IR906")
+        Post(b, "__EVENTTARGET", "lnkPrint")
+        Assert.Contains("Reports(SQL)\Manual Invoices\Manual Invoice(sql).rpc</div>", b.Get("Reports/Report_View.aspx"))
+    End Sub
+
+    <Fact>
     Public Sub PostMarksJointInvoicePrinted()
         Dim b As Browser = SelectInvoice("IR901")
         Assert.Contains("Selected Invoice(s) were successfully Posted!", Post(b, "__EVENTTARGET", "lnkMarkPrinted"))

@@ -22,6 +22,9 @@ INSERT INTO TransactionTable (TransactionID, TransactionInvNum, IsDraft, Transac
   ('f7000000-0000-0000-0000-000000000018', 'IR905', 0, 'B', 'f7000000-0000-0000-0000-0000000000e2', 'IR-P2', 'ADMIN', '2026-05-01', 0, 0, 0, 100, 0),
   ('f7000000-0000-0000-0000-000000000009', '<IR6>', -1, 'Y', NULL, 'IR-P1', 'ADMIN', '2026-05-02', 50, 50, 0, NULL, 0),
   ('f7000000-0000-0000-0000-000000000010', '<IR5>', -1, 'Y', NULL, 'IR-P1', 'ADMIN', '2026-05-02', 60, 60, 0, NULL, 0);
+-- IR906 is a manual invoice on the hourly project IR-P1, which has no invoice file of its own.
+INSERT INTO TransactionTable (TransactionID, TransactionInvNum, IsDraft, TransactionInvSendBillFlag, ProjectID, EmployeeID, InvoiceDate,
+  TransactionInvBillAmt, ServiceAmt, TransactionManInv) VALUES ('f7000000-0000-0000-0000-000000000011', 'IR906', 0, 'Y', 'IR-P1', 'ADMIN', '2026-05-03', 70, 70, -1);
 -- Payments are rows of their own under the invoice's number (IR900 part paid, IR905 paid).
 -- Time, expenses and billing schedule posted on invoice 1000.
 INSERT INTO TimeEntry (TEID, TEBillStatus, TransactionID) VALUES ('f7000000-0000-0000-0000-000000000101', 'B', 'f7000000-0000-0000-0000-000000000001'),

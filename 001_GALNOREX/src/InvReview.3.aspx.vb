@@ -169,6 +169,7 @@ Partial Public Class InvReview
         cols.Add("Total Tax", Type.GetType("System.Decimal"))
         cols.Add("Due Date", Type.GetType("System.DateTime"))
         cols.Add("OverDue")
+        cols.Add("TransactionManInv")
         cols = Nothing
         Session("dtIR") = dt
     End Sub

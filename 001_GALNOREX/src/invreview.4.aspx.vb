@@ -459,6 +459,7 @@ Partial Public Class InvReview
             drInv(7) = rsInvoices("cTransactionID").ToString
             drInv(8) = rsInvoices("cTransactionInvSendBillFlag") & ""
             drInv(9) = rsInvoices("cTransactionJointInv") & ""
+            drInv("TransactionManInv") = rsInvoices("cTransactionManInv") & ""
 
             drInv(11) = ""
 
