@@ -8,6 +8,7 @@ if [ "$1" = stop ]; then
 fi
 root=$(cd "$2" && pwd); port=$3; run=$(mkdir -p "$4" && cd "$4" && pwd)
 cat > "$run/nginx.conf" <<CONF
+user $(id -un);  # workers read the site's static files wherever the checkout is
 worker_processes 1;
 pid $run/nginx.pid;
 error_log $run/nginx-error.log;

@@ -24,7 +24,7 @@ Public Class SiteFixture
         Shell("bash", Path.Combine(galnorex, "db", "setup.sh") & " " & Database)
         ' Each part of the suite keeps its own test data in a testdata*.sql file.
         For Each data As String In Directory.GetFiles(here, "testdata*.sql").OrderBy(Function(f) f)
-            Shell("su", "postgres -c ""psql -q -v ON_ERROR_STOP=1 -d " & Database & " -c 'SET ROLE \""VelroVioSQL\""' -f " & data & """")
+            Shell("su", "postgres -c ""psql -q -v ON_ERROR_STOP=1 -d " & Database & " -c 'SET ROLE \""VelroVioSQL\""' -f -""", File.ReadAllText(data))
         Next
 
         tmp = Path.Combine(Path.GetTempPath(), "galnorex-test-" & Guid.NewGuid().ToString("N"))
@@ -63,9 +63,13 @@ Public Class SiteFixture
         Return Shell("su", "postgres -c ""psql -tA -d " & Database & " -c \""" & sql.Replace("""", "\\\""") & "\""""").Trim()
     End Function
 
-    Private Shared Function Shell(ByVal exe As String, ByVal args As String) As String
-        Dim psi As New ProcessStartInfo(exe, args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+    Private Shared Function Shell(ByVal exe As String, ByVal args As String, Optional ByVal input As String = Nothing) As String
+        Dim psi As New ProcessStartInfo(exe, args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True, .RedirectStandardInput = input IsNot Nothing}
         Using p As Process = Process.Start(psi)
+            If input IsNot Nothing Then
+                p.StandardInput.Write(input)
+                p.StandardInput.Close()
+            End If
             Dim output As String = p.StandardOutput.ReadToEnd()
             Dim err As String = p.StandardError.ReadToEnd()
             p.WaitForExit()
