@@ -84,6 +84,22 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub ListsOfferTheirRowsTextAndStoreTheirID()
+        Assert.Contains("<option value=""P4BUD"">P4BUD || P4 budget</option>", Open().Html)
+        Dim b As Browser = OpenProject("P4-CON")
+        Post(b, New Dictionary(Of String, String) From {{"cmbBudget", "P4BUD"}, {"__EVENTTARGET", "lnkUpdate"}})
+        Assert.Equal("P4BUD", site.Query("SELECT BudgetID FROM Project WHERE ProjectID = 'P4-CON:1'"))
+    End Sub
+
+    <Fact>
+    Public Sub OpenAndUpdateKeepTheProjectsContact()
+        Dim b As Browser = OpenProject("P4-CON")
+        Assert.Equal("P4CON2", Field(b, "cmbContact2"))
+        Post(b, New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkUpdate"}})
+        Assert.Equal("P4CON2", site.Query("SELECT CliConID FROM Project WHERE ProjectID = 'P4-CON:1'"))
+    End Sub
+
+    <Fact>
     Public Sub UpdateWithANewClientMovesTransactionsAndPayments()
         Dim b As Browser = OpenProject("P4-MOVE")
         ' A post-back with another client in the box (e.g. RefreshOpener after the quick client)

@@ -37,3 +37,8 @@ INSERT INTO TransactionTable (ProjectID, ClientID, TransactionInvNum, Transactio
   ('P4-MOVE:1', 'P4CLI', 'P4INV2', 50, 50, 50, 0, '6f1c2d3e-0000-4000-8000-000000000044', '2026-03-01');
 -- P4AUTO numbers new project codes automatically; the last code handed out is PROJ1001.
 INSERT INTO WebSettings (EmployeeID, SettingName, SettingValue) VALUES ('P4AUTO', 'AUTO_INCR_PROJ_CODE', '-1'), ('', 'MODULE_LAST_PROJECTID', '{PROJ1001}');
+-- P4-CON's saved contact is the second of its client's two; P4BUD is a budget the lists offer.
+INSERT INTO ClientContact (CliConID, CliConLName, CliConFName, ClientID) VALUES ('P4CON1', 'First', 'Ann', 'P4CLI2'), ('P4CON2', 'Second', 'Bob', 'P4CLI2');
+INSERT INTO Project (ProjectID, ProjectCode, ProjectPhase, ProjectName, ClientID, EmployeeID, ProjectStatus, ProjectConType, CliConID, LastUpdated)
+  VALUES ('P4-CON:1', 'P4-CON', '1', 'Has a contact', 'P4CLI2', 'P4MGR', 'Active', 'Hourly', 'P4CON2', '2026-01-01');
+INSERT INTO Budget (BudgetID, BudgetGroupDesc, IsEstimate, status) VALUES ('P4BUD', 'P4 budget', 0, 'Active');

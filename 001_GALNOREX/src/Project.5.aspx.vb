@@ -239,6 +239,7 @@ Partial Class Project
             cmbContact2.DataValueField = "CliConID"
             cmbContact2.DataTextField = "myText"
             cmbContact2.Items.Add("")
+            gf_HandleMissingComboItem(cmbContact2, Session("CliConID"))
 
         Catch ex As Exception
 

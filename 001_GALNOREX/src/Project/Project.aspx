@@ -157,21 +157,21 @@
   <asp:Label ID="Label40" runat="server" />
   <asp:Label ID="Label41" runat="server" />
   <asp:Label ID="Label42" runat="server" />
-  <asp:DropDownList ID="cmbBudget" runat="server"></asp:DropDownList>
-  <asp:DropDownList ID="FsDropDown2" runat="server"></asp:DropDownList>
-  <asp:DropDownList ID="cmbFSExp2" runat="server"></asp:DropDownList>
+  <asp:DropDownList ID="cmbBudget" runat="server" DataValueField="BudgetID" DataTextField="myText"></asp:DropDownList>
+  <asp:DropDownList ID="FsDropDown2" runat="server" DataValueField="FSID" DataTextField="myText"></asp:DropDownList>
+  <asp:DropDownList ID="cmbFSExp2" runat="server" DataValueField="FSExpID" DataTextField="myText"></asp:DropDownList>
   <asp:Label ID="Label43" runat="server" />
   <asp:Label ID="Label44" runat="server" />
   <asp:Label ID="Label45" runat="server" />
   <asp:TextBox ID="txtProfileCode" runat="server" />
-  <asp:DropDownList ID="cmbContact2" runat="server"></asp:DropDownList>
+  <asp:DropDownList ID="cmbContact2" runat="server" DataValueField="CliConID" DataTextField="myText"></asp:DropDownList>
   <asp:TextBox ID="mskRetainerAmt" runat="server" />
   <asp:TextBox ID="lblJointType" runat="server" />
   <asp:TextBox ID="lblStatType" runat="server" />
   <asp:TextBox ID="lblMIType" runat="server" />
   <asp:TextBox ID="lblInvType" runat="server" />
   <asp:Label ID="Label46" runat="server" />
-  <asp:DropDownList ID="DueFsDropDown2" runat="server"></asp:DropDownList>
+  <asp:DropDownList ID="DueFsDropDown2" runat="server" DataValueField="FSID" DataTextField="myText"></asp:DropDownList>
   <asp:Panel ID="Panel2" runat="server" />
   <asp:Label ID="Label47" runat="server" />
   <asp:TextBox ID="lblTotAmtBilled" runat="server" />
