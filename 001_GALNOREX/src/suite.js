@@ -10,17 +10,28 @@ function LogoutNavigator() {
     window.location.href = suiteRoot + 'wbFrmMain.aspx';
 }
 
-// The lookup list's pick: puts the value into the opener's box and lets the box post back.
+// The lookup list's pick: puts the picked ID (the value up to its first ';.', which goes before the
+// name) into the opener's box and lets the box post back as a typed change does.
 function updateWin(value, txtBx, viewBy, boxName, link) {
     var opener = window.opener;
     if (opener) {
         var box = opener.document.getElementById(boxName) || opener.document.getElementsByName(boxName)[0];
         if (box) {
-            box.value = value;
+            box.value = value.split(';.')[0];
             if (box.onchange) box.onchange();
         }
     }
     window.close();
+}
+
+// Time card, simple time card and expense log: their List links open the lookup list this way.
+function OpenCustomizedPage(url, name, features) {
+    var wnd = window.open(url, name, features);
+    if (wnd) wnd.focus();
+}
+
+// Time card: the employee/project box's change; the post-back that follows it does the work.
+function cmbEmpProj_onchange() {
 }
 
 // Called by a popup that changed what this page shows: posts the page back.
@@ -60,4 +71,10 @@ function CheckApplyPayment(chkId, balance, remainder, amtId, lateFeeId) {
 // Invoice review: shows ('True') or hides the column chooser panel.
 function ShowPan(show) {
     document.getElementById('pnlShowTaxes').style.visibility = show == 'True' ? 'visible' : 'hidden';
+}
+// Payments: the Previous payments image shows the previous payments grid, as its page change does.
+function ShowPreviousPayments() {
+    var grid = document.getElementById('gridPreviousPayments');
+    if (grid) grid.style.visibility = 'visible';
+    return false;
 }

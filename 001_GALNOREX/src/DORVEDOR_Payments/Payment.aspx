@@ -44,7 +44,7 @@
   <asp:Label ID="lblUnUsedPayment" runat="server" Text="Unused payment" /> <asp:TextBox ID="txtrem" runat="server" />
   <asp:TextBox ID="lblJsRtn" runat="server" /><br />
   <asp:Label ID="lblPreviousPayments" runat="server" Text="Previous payment" /> <asp:TextBox ID="txtPreviousPayment" runat="server" ReadOnly="true" />
-  <asp:ImageButton ID="imgcover" runat="server" AlternateText="Previous payments" /><br />
+  <asp:ImageButton ID="imgcover" runat="server" AlternateText="Previous payments" OnClientClick="return ShowPreviousPayments();" /><br />
   <asp:ImageButton ID="cmdRefresh" runat="server" AlternateText="Refresh" /><asp:LinkButton ID="lnkRefresh" runat="server" Text="Refresh" />
   <asp:CheckBox ID="chkHidePaidInvoices" runat="server" Text="Hide paid invoices" AutoPostBack="true" />
   <asp:Label ID="lblRows" runat="server" Text="Rows" /> <asp:DropDownList ID="ddRows" runat="server" AutoPostBack="true">
