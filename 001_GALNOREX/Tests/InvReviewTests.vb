@@ -121,7 +121,7 @@ Public Class InvReviewTests
         Dim b As Browser = SelectInvoice("1000")
         Assert.Contains("Selected Invoice(s) were Reversed Successfully!", Post(b, "__EVENTTARGET", "lnkReverse"))
         Assert.Equal("0", site.Query("SELECT COUNT(*) FROM TransactionTable WHERE TransactionInvNum = '1000'"))
-        Assert.Equal("N|N|N", site.Query("SELECT string_agg(TEBillStatus, '|') FROM (SELECT TEBillStatus FROM TimeEntry WHERE TEID::text LIKE 'f7%' AND TransactionID IS NULL UNION ALL SELECT ELBilled FROM ExpenseLog WHERE ELID::text LIKE 'f7%' AND TransactionID IS NULL) t"))
+        Assert.Equal("N|N|N", site.Query("SELECT string_agg(TEBillStatus, '|') FROM (SELECT TEBillStatus FROM TimeEntry WHERE TEID IN ('f7000000-0000-0000-0000-000000000101', 'f7000000-0000-0000-0000-000000000102') AND TransactionID IS NULL UNION ALL SELECT ELBilled FROM ExpenseLog WHERE ELID = 'f7000000-0000-0000-0000-000000000103' AND TransactionID IS NULL) t"))
         Assert.Equal("0", site.Query("SELECT COUNT(*) FROM BillingScheduleDetail WHERE TransactionID = 'f7000000-0000-0000-0000-000000000001'"))
         Assert.Equal("{1001}", site.Query("SELECT LastInvNum FROM Miscellaneous"))
     End Sub
