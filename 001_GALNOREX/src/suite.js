@@ -78,3 +78,45 @@ function ShowPreviousPayments() {
     if (grid) grid.style.visibility = 'visible';
     return false;
 }
+// Today / < / > beside a date: the day, month and year lists show today, or the day after or before
+// the date they show (a month's or year's end rolls over).
+function ChangeDate2(dayId, monthId, yearId, change) {
+    var day = document.getElementById(dayId), month = document.getElementById(monthId), year = document.getElementById(yearId);
+    var date = change == 'today' ? new Date() : new Date(year.value, month.value - 1, parseInt(day.value) + (change == 'next' ? 1 : -1));
+    day.value = date.getDate();
+    month.value = date.getMonth() + 1;
+    year.value = date.getFullYear();
+}
+
+// Time card and simple time card: Print prints the page as shown.
+function PrintTEReport(view, page) {
+    PrintReport();
+}
+
+// Expense log: Print prints the page as shown; false keeps its links from posting back.
+function PrintELReport() {
+    PrintReport();
+    return false;
+}
+
+// Expense log: the header box ticks or unticks every row's box in the grid.
+function selectAllChk(headerId, boxId, gridId) {
+    var checked = document.getElementById(headerId).checked, inputs = document.getElementById(gridId).getElementsByTagName('input');
+    for (var i = 0; i < inputs.length; i++) {
+        if (inputs[i].type == 'checkbox' && inputs[i].id.indexOf('_' + boxId) >= 0) inputs[i].checked = checked;
+    }
+}
+
+// Payments: Auto apply ticked applies the amount to the listed invoices in the grid's order, each its
+// balance while some is left, by ticking their boxes; unticked, every invoice box goes back to 0.
+function AutoApply() {
+    var auto = document.getElementById('chkAutoApply').checked, inputs = document.getElementsByTagName('input');
+    for (var i = 0; i < inputs.length; i++) {
+        if (/chkSelInv/.test(inputs[i].id)) inputs[i].checked = false;
+        if (/txtAmntApp/.test(inputs[i].id)) inputs[i].value = '0';
+    }
+    calculate();
+    for (i = 0; auto && i < inputs.length; i++) {
+        if (/chkSelInv/.test(inputs[i].id) && parseFloat(document.getElementById('txtrem').value) > 0) inputs[i].click();
+    }
+}
