@@ -30,6 +30,11 @@ function OpenCustomizedPage(url, name, features) {
     if (wnd) wnd.focus();
 }
 
+// Expense log's Record Time Entry and the Last 50 links: open the page in a window of that name.
+function OpenPage(url, name) {
+    OpenCustomizedPage(url, name);
+}
+
 // Time card: the employee/project box's change; the post-back that follows it does the work.
 function cmbEmpProj_onchange() {
 }
