@@ -119,8 +119,8 @@ namespace ValleNex {
 
 			try {
 
-				// This throws if no cell is active. The exception is swallowed, so nothing
-				// happens.
+				// This throws if no cell is active. The exception is caught below and its
+				// message is shown.
 				sAppCode = grdDetails.ActiveCell.Column.Key; //Active Column Key 
 				sAppCds = mdlGProc.gp_GetProductFlavorCodes(sAppCode);
 				//grdDetails.ActiveRow.Cells("ProductsEmployees").Value gives the EmpID
@@ -140,8 +140,8 @@ namespace ValleNex {
 								sUpdate = Conversions.ToString("Update Employee Set BQUser=-1 where EmployeeID='" + fs_SqlText(grdDetails.ActiveRow.Cells["ProductsEmployees"].Value) + "';");
 								mdlGProc.gf_GenericNonQueryExecute(sUpdate);
 							} else {
-								// As in the overload above, an empty licence table throws, and the
-								// exception is swallowed.
+								// An empty licence table throws, and the exception's message is shown
+								// below.
 								sCode = Conversions.ToString(ff_GetLicTable(grdDetails.ActiveCell.Column.Key).Rows[0]["AppCode"]);
 								sUpdate = Conversions.ToString("Insert INTO WebUsers (EmployeeID,Misc1) Values ('" + fs_SqlText(grdDetails.ActiveRow.Cells["ProductsEmployees"].Value) + "','" + fs_SqlText(sCode) + "');");
 								mdlGProc.gf_GenericNonQueryExecute(sUpdate);
@@ -184,6 +184,7 @@ namespace ValleNex {
 				}
 
 			} catch (Exception ex) {
+				MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error);
 			}
 		}
 
