@@ -105,19 +105,32 @@ namespace ValleNex.Tests {
 			Assert.Equal(0L, Query("SELECT COUNT(*) FROM WebUsers WHERE EmployeeID = 'E02'"));
 		}
 
-		[Fact]
-		public void SeatLimit_RefusesPastTheLicensedUsers() {
-			string shown = null;
+		/// <summary>Clicks a module's check box and closes the message box titled title that the
+		/// click shows; false when none was shown.</summary>
+		private bool ClickShowsBox(string empID, string module, string title) {
+			bool shown = false;
 			Timer closer = new Timer { Interval = 200 };
 			closer.Tick += (s, e) => {
 				foreach (Form f in Application.OpenForms)
-					if (f.Text == "Information") { shown = f.Text; f.Close(); break; }
+					if (f.Text == title) { shown = true; f.Close(); break; }
 			};
 			closer.Start();
-			Click("E02", "WS");
+			Click(empID, module);
 			closer.Stop();
-			Assert.Equal("Information", shown);
+			return shown;
+		}
+
+		[Fact]
+		public void SeatLimit_RefusesPastTheLicensedUsers() {
+			Assert.True(ClickShowsBox("E02", "WS", "Information"));
 			Assert.Equal(0L, Query("SELECT COUNT(*) FROM WebUsers WHERE EmployeeID = 'E02'"));
+		}
+
+		[Fact]
+		public void FailedUpdate_ShowsTheError() {
+			Query("DELETE FROM BQLicense WHERE ProductCode = 'ET07E'");
+			Assert.True(ClickShowsBox("E03", "ET", "Error"));
+			Assert.Equal(1L, Query("SELECT COUNT(*) FROM WebUsers WHERE EmployeeID = 'E03'"));
 		}
 
 		[Fact]
