@@ -2,7 +2,7 @@ Imports System.Data.OleDb
 
 ''' <summary>
 ''' The bill review page class of the larger program: here only the invoice counter that the
-''' invoice review calls when the latest numbered invoice is reversed (InvReview.5).
+''' invoice review calls when the latest numbered invoice is reversed (InvReview.InvoiceUpdates).
 ''' </summary>
 Public Class BReview
 
