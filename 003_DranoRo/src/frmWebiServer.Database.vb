@@ -15,9 +15,8 @@ Partial Public Class frmWebiServer
 	''' </summary>
 	Private Function ff_GetSettings(ByVal AppName As String, ByVal KeyName As String, ByVal filename As String) As String
 		Dim Ret As String = New String(Chr(0), 255)
-		Dim dums As String = ""
 
-		GetPrivateProfileString(AppName, KeyName, dums, Ret, Len(Ret), filename)
+		GetPrivateProfileString(AppName, KeyName, "", Ret, Len(Ret), filename)
 		ff_GetSettings = mdlGProc.MyTrim(Ret)
 	End Function
 
@@ -103,8 +102,7 @@ Partial Public Class frmWebiServer
 		If ff_GetSettings("USERSETTING", "SHOWDISCLAIMER", fs_SettingsPath) <> "" Then
 			chkDisclaimer.Checked = ff_GetSettings("USERSETTING", "SHOWDISCLAIMER", fs_SettingsPath)
 		End If
-		' A CheckState of 0 is Unchecked.
-		If chkDisclaimer.CheckState = 0 Then
+		If chkDisclaimer.CheckState = CheckState.Unchecked Then
 			txtDisclaimer.Enabled = False
 		Else
 			txtDisclaimer.Enabled = True
@@ -261,7 +259,7 @@ Partial Public Class frmWebiServer
 		fp_populateDBNames()
 	End Sub
 	Private Sub fp_populateDBNames()
-		Dim l_RowCount As Short
+		Dim l_Row As Short
 		Dim ls_DBname As String
 		Dim Conn As New OleDb.OleDbConnection
 		Dim dtSchema, dtSchem As DataTable
@@ -317,8 +315,8 @@ Partial Public Class frmWebiServer
 		' Get the list of databases in SQL server
 		dtSchema = Conn.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Catalogs, New Object() {Nothing})
 
-		For l_RowCount = 0 To (dtSchema.Rows.Count - 1)
-			ls_DBname = dtSchema.Rows(CInt(l_RowCount))("CATALOG_NAME").ToString()
+		For l_Row = 0 To (dtSchema.Rows.Count - 1)
+			ls_DBname = dtSchema.Rows(l_Row)("CATALOG_NAME").ToString()
 			ls_DBname = ls_DBname.ToUpper
 			' Names ending in "ARK" and the listed system and sample databases are skipped. A
 			' database is listed only when it holds a table named BQSTable, and it is added in its
@@ -327,11 +325,11 @@ Partial Public Class frmWebiServer
 				' The restriction order is catalog, schema, table name, table type.
 				dtSchem = Conn.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Tables, New Object() {ls_DBname, Nothing, "BQSTable", Nothing})
 				If dtSchem.Rows.Count > 0 Then
-					cmbDatabaseNames.Items.Add(dtSchema.Rows(CInt(l_RowCount))("CATALOG_NAME").ToString())
+					cmbDatabaseNames.Items.Add(dtSchema.Rows(l_Row)("CATALOG_NAME").ToString())
 				End If
 				dtSchem = Nothing
 			End If
-		Next l_RowCount
+		Next l_Row
 		dtSchema = Nothing
 		Conn.Close()
 		Conn = Nothing
@@ -441,7 +439,7 @@ Partial Public Class frmWebiServer
 				If ls_CryptTmp <> ls_tmp Then
 					li_LoopCtrl = li_LoopCtrl + 1
 					If li_LoopCtrl > 100 Then
-						MsgBox("Error encrypting Password", 16, "Error")
+						MsgBox("Error encrypting Password", MsgBoxStyle.Critical, "Error")
 						Exit Do
 					End If
 				Else

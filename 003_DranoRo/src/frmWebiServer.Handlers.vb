@@ -75,9 +75,9 @@ Partial Public Class frmWebiServer
     ''' Writes one key into the given section of the INI file at path. Any result other than 1
     ''' counts as a failure.
     ''' </summary>
-    Private Function ff_WriteSettings(ByRef Form_Renamed As String, ByRef item As String, ByRef value As String, ByRef path As String)
+    Private Function ff_WriteSettings(ByRef sSection As String, ByRef item As String, ByRef value As String, ByRef path As String)
         Dim result As Object
-        result = WritePrivateProfileString(Form_Renamed, item, value, path)
+        result = WritePrivateProfileString(sSection, item, value, path)
         ' A warning is shown for each key that fails. An unwritable path can therefore raise up to
         ' 24 boxes in one fp_SetDisplayVars call.
         If result <> 1 Then

@@ -287,11 +287,9 @@ Partial Public Class frmWebiServer
             End If
 
             If Dir(txtWebFolder.Text.Trim) = "" Or txtWebFolder.Text.Trim = "" Then
-                Dim lsAppPath, tempregstring, regBQKey As String
-                lsAppPath = ""
-                tempregstring = "Software\Microsoft\Windows\CurrentVersion\App Paths\WebSuiteSetup2007.exe\" : regBQKey = "Path"
+                Dim lsAppPath As String
 
-                lsAppPath = gf_GetfromRegLocalMachine(tempregstring, regBQKey, "C:\Program Files\VelroVio Web Suite\Web Suite 2007\")
+                lsAppPath = gf_GetfromRegLocalMachine("Software\Microsoft\Windows\CurrentVersion\App Paths\WebSuiteSetup2007.exe\", "Path", "C:\Program Files\VelroVio Web Suite\Web Suite 2007\")
                 If Dir(lsAppPath) = "" Then
                     MessageBox.Show("Invalid web folder path. Please specify the correct one." & vbCrLf & vbCrLf & "Thank You!", "Message", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Exit Sub
@@ -300,10 +298,8 @@ Partial Public Class frmWebiServer
                 End If
             End If
             If Dir(txtWebFolder.Text.Trim & "web.config") = "" Then
-                Dim lsAppPath, tempregstring, regBQKey As String
-                lsAppPath = ""
-                tempregstring = "Software\Microsoft\Windows\CurrentVersion\App Paths\WebSuiteSetup2007.exe\" : regBQKey = "Path"
-                lsAppPath = gf_GetfromRegLocalMachine(tempregstring, regBQKey, "C:\Program Files\VelroVio Web Suite\Web Suite 2007\")
+                Dim lsAppPath As String
+                lsAppPath = gf_GetfromRegLocalMachine("Software\Microsoft\Windows\CurrentVersion\App Paths\WebSuiteSetup2007.exe\", "Path", "C:\Program Files\VelroVio Web Suite\Web Suite 2007\")
                 If Dir(lsAppPath & "Web.Config") = "" Then
                     MessageBox.Show("Web.config file doesn't exist in the current web folder." & vbCrLf & "Please specify the correct path." & vbCrLf & vbCrLf & "Thank You!", "Message", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Exit Sub
@@ -321,10 +317,10 @@ Partial Public Class frmWebiServer
                 inFile.Close()
             End Try
 
-            Dim SessionTimeOut As String = CStr(20)
+            Dim SessionTimeOut As String = "20"
             If txtSessionTimeOut.Text <> "" Then
 
-                If txtSessionTimeOut.Text.ToString() < 1 Then
+                If txtSessionTimeOut.Text < 1 Then
                     MessageBox.Show("Session Time out cannot be less than or equal to Zero. Please specify more than Zero minutes. Thankyou!", "VelroVio Webi Suite Manager. ", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     cmdCS_Click(Nothing, Nothing)
                     Exit Sub
