@@ -137,13 +137,13 @@ namespace ValleNex {
 							if (string.Compare(grdDetails.ActiveCell.Column.Key, "BQ") == 0) {
 								// Unlike the other modules, the BQ branch does not set the cell
 								// value. The grid shows whatever value the edit itself left.
-								sUpdate = Conversions.ToString("Update Employee Set BQUser=-1 where EmployeeID='" + fs_SqlText(grdDetails.ActiveRow.Cells["ProductsEmployees"].Value) + "';");
+								sUpdate = "Update Employee Set BQUser=-1 where EmployeeID='" + fs_SqlText(grdDetails.ActiveRow.Cells["ProductsEmployees"].Value) + "';";
 								mdlGProc.gf_GenericNonQueryExecute(sUpdate);
 							} else {
 								// An empty licence table throws, and the exception's message is shown
 								// below.
 								sCode = Conversions.ToString(ff_GetLicTable(grdDetails.ActiveCell.Column.Key).Rows[0]["AppCode"]);
-								sUpdate = Conversions.ToString("Insert INTO WebUsers (EmployeeID,Misc1) Values ('" + fs_SqlText(grdDetails.ActiveRow.Cells["ProductsEmployees"].Value) + "','" + fs_SqlText(sCode) + "');");
+								sUpdate = "Insert INTO WebUsers (EmployeeID,Misc1) Values ('" + fs_SqlText(grdDetails.ActiveRow.Cells["ProductsEmployees"].Value) + "','" + fs_SqlText(sCode) + "');";
 								mdlGProc.gf_GenericNonQueryExecute(sUpdate);
 								//This part has been added to give the UI Checkbox as check
 								grdDetails.ActiveCell.Value = true;
@@ -166,11 +166,11 @@ namespace ValleNex {
 					} else {
 						if (string.Compare(grdDetails.ActiveCell.Column.Key, "BQ") == 0) {
 							// For BQ removal the flag goes back to 0.
-							sUpdate = Conversions.ToString("Update Employee Set BQUser=0 where EmployeeID='" + fs_SqlText(grdDetails.ActiveRow.Cells["ProductsEmployees"].Value) + "';");
+							sUpdate = "Update Employee Set BQUser=0 where EmployeeID='" + fs_SqlText(grdDetails.ActiveRow.Cells["ProductsEmployees"].Value) + "';";
 							mdlGProc.gf_GenericNonQueryExecute(sUpdate);
 						} else {
 							sWebAppCode = Conversions.ToString(ff_GetLicTable(grdDetails.ActiveCell.Column.Key).Rows[0]["AppCode"]);
-							sUpdate = Conversions.ToString("Delete From  WebUsers where EmployeeID='" + fs_SqlText(grdDetails.ActiveRow.Cells["ProductsEmployees"].Value) + "' AND Misc1='" + fs_SqlText(sWebAppCode) + "';");
+							sUpdate = "Delete From  WebUsers where EmployeeID='" + fs_SqlText(grdDetails.ActiveRow.Cells["ProductsEmployees"].Value) + "' AND Misc1='" + fs_SqlText(sWebAppCode) + "';";
 							mdlGProc.gf_GenericNonQueryExecute(sUpdate);
 						}
 
@@ -249,7 +249,7 @@ namespace ValleNex {
 				sForm = "FRMUSERMANAGMENT";
 				sCol = "AG";
 				// Appending "" turns a null result into an empty string before the comparison.
-				sReg = Conversions.ToString(GetRegistrySettings.gf_GetRegistryPrefs(ref sForm, ref sCol) + "");
+				sReg = GetRegistrySettings.gf_GetRegistryPrefs(ref sForm, ref sCol) + "";
 				if (string.Compare(sReg, "") != 0) {
 					string strReVal = sReg.ToUpper();
 					if (string.Compare(strReVal, "TRUE") == 0) {
@@ -261,7 +261,7 @@ namespace ValleNex {
 				}
 				sForm = "FRMUSERMANAGMENT";
 				sCol = "AS";
-				sReg = Conversions.ToString(GetRegistrySettings.gf_GetRegistryPrefs(ref sForm, ref sCol) + "");
+				sReg = GetRegistrySettings.gf_GetRegistryPrefs(ref sForm, ref sCol) + "";
 				if (string.Compare(sReg, "") != 0) {
 					string strReVal = sReg.ToUpper();
 					if (string.Compare(strReVal, "TRUE") == 0) {
@@ -273,7 +273,7 @@ namespace ValleNex {
 
 				sForm = "FRMUSERMANAGMENT";
 				sCol = "BQ";
-				sReg = Conversions.ToString(GetRegistrySettings.gf_GetRegistryPrefs(ref sForm, ref sCol) + "");
+				sReg = GetRegistrySettings.gf_GetRegistryPrefs(ref sForm, ref sCol) + "";
 				if (string.Compare(sReg, "") != 0) {
 					string strReVal = sReg.ToUpper();
 					if (string.Compare(strReVal, "TRUE") == 0) {
@@ -285,7 +285,7 @@ namespace ValleNex {
 
 				sForm = "FRMUSERMANAGMENT";
 				sCol = "CE";
-				sReg = Conversions.ToString(GetRegistrySettings.gf_GetRegistryPrefs(ref sForm, ref sCol) + "");
+				sReg = GetRegistrySettings.gf_GetRegistryPrefs(ref sForm, ref sCol) + "";
 				if (string.Compare(sReg, "") != 0) {
 					string strReVal = sReg.ToUpper();
 					if (string.Compare(strReVal, "TRUE") == 0) {
@@ -297,7 +297,7 @@ namespace ValleNex {
 
 				sForm = "FRMUSERMANAGMENT";
 				sCol = "ET";
-				sReg = Conversions.ToString(GetRegistrySettings.gf_GetRegistryPrefs(ref sForm, ref sCol) + "");
+				sReg = GetRegistrySettings.gf_GetRegistryPrefs(ref sForm, ref sCol) + "";
 				if (string.Compare(sReg, "") != 0) {
 					string strReVal = sReg.ToUpper();
 					if (string.Compare(strReVal, "TRUE") == 0) {
@@ -309,7 +309,7 @@ namespace ValleNex {
 
 				sForm = "FRMUSERMANAGMENT";
 				sCol = "PM";
-				sReg = Conversions.ToString(GetRegistrySettings.gf_GetRegistryPrefs(ref sForm, ref sCol) + "");
+				sReg = GetRegistrySettings.gf_GetRegistryPrefs(ref sForm, ref sCol) + "";
 				if (string.Compare(sReg, "") != 0) {
 					string strReVal = sReg.ToUpper();
 					if (string.Compare(strReVal, "TRUE") == 0) {
@@ -320,7 +320,7 @@ namespace ValleNex {
 				}
 				sForm = "FRMUSERMANAGMENT";
 				sCol = "WS";
-				sReg = Conversions.ToString(GetRegistrySettings.gf_GetRegistryPrefs(ref sForm, ref sCol) + "");
+				sReg = GetRegistrySettings.gf_GetRegistryPrefs(ref sForm, ref sCol) + "";
 				if (string.Compare(sReg, "") != 0) {
 					string strReVal = sReg.ToUpper();
 					if (string.Compare(strReVal, "TRUE") == 0) {
@@ -382,17 +382,17 @@ namespace ValleNex {
 				this.TB.Toolbars[0].DockedPosition = (DockedPosition)Conversions.ToInteger(ff_SaveRegSetting("DockedPosition", this.TB.Toolbars[0].DockedPosition));
 
 				//Save Column Widths and hidden Cols
-				UltraGridBand _with2 = this.grdDetails.DisplayLayout.Bands[0];
+				UltraGridBand detailsBand = this.grdDetails.DisplayLayout.Bands[0];
 				//Save the Hidden Status of the Columns
-				_with2.Columns["BQ"].Hidden = Conversions.ToBoolean(ff_SaveRegSetting("BQ", _with2.Columns["BQ"].Hidden));
+				detailsBand.Columns["BQ"].Hidden = Conversions.ToBoolean(ff_SaveRegSetting("BQ", detailsBand.Columns["BQ"].Hidden));
 				// The keys match the ones fp_GetHiddenCols reads. Boolean values are stored as
 				// text, which that method compares against TRUE and FALSE.
-				_with2.Columns["WS"].Hidden = Conversions.ToBoolean(ff_SaveRegSetting("WS", _with2.Columns["WS"].Hidden));
-				_with2.Columns["ET"].Hidden = Conversions.ToBoolean(ff_SaveRegSetting("ET", _with2.Columns["ET"].Hidden));
-				_with2.Columns["AG"].Hidden = Conversions.ToBoolean(ff_SaveRegSetting("AG", _with2.Columns["AG"].Hidden));
-				_with2.Columns["CE"].Hidden = Conversions.ToBoolean(ff_SaveRegSetting("CE", _with2.Columns["CE"].Hidden));
-				_with2.Columns["PM"].Hidden = Conversions.ToBoolean(ff_SaveRegSetting("PM", _with2.Columns["PM"].Hidden));
-				_with2.Columns["AS"].Hidden = Conversions.ToBoolean(ff_SaveRegSetting("AS", _with2.Columns["AS"].Hidden));
+				detailsBand.Columns["WS"].Hidden = Conversions.ToBoolean(ff_SaveRegSetting("WS", detailsBand.Columns["WS"].Hidden));
+				detailsBand.Columns["ET"].Hidden = Conversions.ToBoolean(ff_SaveRegSetting("ET", detailsBand.Columns["ET"].Hidden));
+				detailsBand.Columns["AG"].Hidden = Conversions.ToBoolean(ff_SaveRegSetting("AG", detailsBand.Columns["AG"].Hidden));
+				detailsBand.Columns["CE"].Hidden = Conversions.ToBoolean(ff_SaveRegSetting("CE", detailsBand.Columns["CE"].Hidden));
+				detailsBand.Columns["PM"].Hidden = Conversions.ToBoolean(ff_SaveRegSetting("PM", detailsBand.Columns["PM"].Hidden));
+				detailsBand.Columns["AS"].Hidden = Conversions.ToBoolean(ff_SaveRegSetting("AS", detailsBand.Columns["AS"].Hidden));
 
 				//Save Column Widths and Positions
 				Form frmThis = this;
