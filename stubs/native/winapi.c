@@ -94,7 +94,7 @@ int WritePrivateProfileStringA(const char *app, const char *key, const char *val
 {
     static char lines[MAXLINES][LINELEN];
     char buf[LINELEN], path[LINELEN], *value;
-    int n = read_lines(file, lines), i, in = 0, any, sec_end = -1, done = 0;
+    int n = read_lines(file, lines), i, in = 0, any, sec_line = -1, done = 0;
     FILE *f;
     unix_path(file, path, sizeof path);
     f = fopen(path, "w");
@@ -104,7 +104,7 @@ int WritePrivateProfileStringA(const char *app, const char *key, const char *val
         if (any) {
             if (in && !done) { fprintf(f, "%s=%s\n", key, val ? val : ""); done = 1; }
             in = sec;
-            if (in) sec_end = i;
+            if (in) sec_line = i;
         } else if (in && !done && is_key(lines[i], key, buf, &value)) {
             fprintf(f, "%s=%s\n", key, val ? val : "");
             done = 1;
@@ -113,7 +113,7 @@ int WritePrivateProfileStringA(const char *app, const char *key, const char *val
         fprintf(f, "%s\n", lines[i]);
     }
     if (!done) {
-        if (sec_end < 0) fprintf(f, "[%s]\n", app);
+        if (sec_line < 0) fprintf(f, "[%s]\n", app);
         fprintf(f, "%s=%s\n", key, val ? val : "");
     }
     fclose(f);
