@@ -1,7 +1,7 @@
 Imports System.Net
 Imports System.Text.RegularExpressions
 
-''' <summary>The budget page (job W18) behind the licence check.</summary>
+''' <summary>The budget page behind the licence check.</summary>
 <Collection("site")>
 Public Class BudgetTests
     Private ReadOnly site As SiteFixture

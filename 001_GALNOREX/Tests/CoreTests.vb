@@ -1,6 +1,6 @@
 Imports System.Text.RegularExpressions
 
-''' <summary>The lookup list (W8), preferences (W6/W7) and log off (W4), begun behind the licence check.</summary>
+''' <summary>The lookup list, preferences and log off, begun behind the licence check.</summary>
 <Collection("site")>
 Public Class CoreTests
     Private ReadOnly site As SiteFixture

@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' The expense log (job W22): TimeExpense/EL1.aspx lists, opens, saves, updates, deletes and
+''' The expense log: TimeExpense/EL1.aspx lists, opens, saves, updates, deletes and
 ''' submits expenses, with the date, control-unit and contract refusals of a save.
 ''' Test data: testdata-expenselog.sql (one month per changing test); each test is its own user,
 ''' so that the display and sort settings a test leaves behind reach no other.

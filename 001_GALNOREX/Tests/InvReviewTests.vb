@@ -1,6 +1,6 @@
 Imports System.Text.RegularExpressions
 
-''' <summary>The invoice review page (job W23) behind the licence check, on testdata-invreview.sql.</summary>
+''' <summary>The invoice review page behind the licence check, on testdata-invreview.sql.</summary>
 <Collection("site")>
 Public Class InvReviewTests
     Private ReadOnly site As SiteFixture

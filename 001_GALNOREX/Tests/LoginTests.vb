@@ -1,4 +1,4 @@
-''' <summary>The login page (jobs W1–W3) on the shipped, unconfigured site.</summary>
+''' <summary>The login page on the shipped, unconfigured site.</summary>
 <Collection("site")>
 Public Class LoginTests
     Private ReadOnly site As SiteFixture

@@ -1,7 +1,7 @@
 Imports System.Net
 Imports System.Text.RegularExpressions
 
-''' <summary>The payment page (job W15, notes J18–J26), on the test data of testdata-payments.sql.</summary>
+''' <summary>The payment page, on the test data of testdata-payments.sql.</summary>
 <Collection("site")>
 Public Class PaymentTests
     Private ReadOnly site As SiteFixture
@@ -10,7 +10,7 @@ Public Class PaymentTests
         Me.site = site
     End Sub
 
-    ' J18: a client's invoices with what is left of each (drafts left out), and by invoice number.
+    ' A client's invoices with what is left of each (drafts left out), and by invoice number.
     <Fact>
     Public Sub LoadsTheInvoicesOfAClientAndOfAnInvoiceNumber()
         Dim b As Browser = Open("PAYC1")
@@ -24,7 +24,7 @@ Public Class PaymentTests
         Assert.DoesNotContain("<td>P1001</td>", b.Html)
     End Sub
 
-    ' J19: picking an earlier payment fills the form with it.
+    ' Picking an earlier payment fills the form with it.
     <Fact>
     Public Sub SelectingAPreviousPaymentShowsIt()
         Dim b As Browser = Open("PAYC1")
@@ -35,7 +35,7 @@ Public Class PaymentTests
         Assert.Contains("<option selected=""selected"" value=""Check"">", b.Html)
     End Sub
 
-    ' J20: 1000 paid, 600 applied to the invoice, the unused 400 kept as the client's retainer.
+    ' 1000 paid, 600 applied to the invoice, the unused 400 kept as the client's retainer.
     <Fact>
     Public Sub PaymentReducesTheInvoiceAndKeepsTheRestAsRetainer()
         Dim b As Browser = Open("PAYC2")
@@ -51,7 +51,7 @@ Public Class PaymentTests
         Assert.DoesNotContain("<td>PAYP2</td><td>P2001</td>", b.Html)
     End Sub
 
-    ' J21: a retainer recorded for a project.
+    ' A retainer recorded for a project.
     <Fact>
     Public Sub RecordsAProjectRetainer()
         Dim b As Browser = Open("PAYC5")
@@ -85,7 +85,7 @@ Public Class PaymentTests
         Assert.Equal("200|200|50|A", site.Query("SELECT TransactionPayAmtApplied || '|' || InvRetainerAmtApplied || '|' || CRA || '|' || PayMethod FROM TransactionTable JOIN Payment ON Payment.PayID = TransactionTable.PayID WHERE TransactionInvNum = 'P4001'"))
     End Sub
 
-    ' J22: deleting the selected payment gives the invoice its balance back.
+    ' Deleting the selected payment gives the invoice its balance back.
     <Fact>
     Public Sub DeletingAPaymentRestoresTheBalance()
         Dim b As Browser = Open("PAYC6")
@@ -109,7 +109,7 @@ Public Class PaymentTests
         Assert.Equal("1", site.Query("SELECT COUNT(*) FROM Payment WHERE PayID = 'b7000000-0000-0000-0000-000000000001'"))
     End Sub
 
-    ' J23: cancel clears the selection and hides the invoices.
+    ' Cancel clears the selection and hides the invoices.
     <Fact>
     Public Sub CancelClearsTheForm()
         Dim b As Browser = Open("PAYC1")
@@ -119,7 +119,7 @@ Public Class PaymentTests
         Assert.DoesNotContain("grdApplyPayments", b.Html)
     End Sub
 
-    ' J24: print opens the report viewer.
+    ' Print opens the report viewer.
     <Fact>
     Public Sub PrintOpensTheReportViewer()
         Dim b As Browser = Open("PAYC1")
@@ -127,7 +127,7 @@ Public Class PaymentTests
         Assert.Contains("Report_View.aspx", b.Html)
     End Sub
 
-    ' J25: close goes back to the main menu.
+    ' Close goes back to the main menu.
     <Fact>
     Public Sub CloseGoesBackToTheMenu()
         Dim b As Browser = Open("PAYC1")

@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 Imports GALNOREX.BQENUMS
 
-''' <summary>Project control (jobs W16, W17) behind the licence check.</summary>
+''' <summary>Project control behind the licence check.</summary>
 <Collection("site")>
 Public Class ProjectControlTests
     Private ReadOnly site As SiteFixture

@@ -1,7 +1,7 @@
 Imports System.Net
 Imports System.Text.RegularExpressions
 
-''' <summary>The Projects page (Project/Project.aspx) and its quick-client popup (jobs W14, W19).</summary>
+''' <summary>The Projects page (Project/Project.aspx) and its quick-client popup.</summary>
 <Collection("site")>
 Public Class ProjectTests
     Private ReadOnly site As SiteFixture

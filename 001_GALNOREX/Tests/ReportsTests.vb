@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Net
 Imports System.Text.RegularExpressions
 
-''' <summary>The reports navigator and the report viewer (jobs W9–W13).</summary>
+''' <summary>The reports navigator and the report viewer.</summary>
 <Collection("site")>
 Public Class ReportsTests
     Private ReadOnly site As SiteFixture

@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' The time cards (jobs W20, W21): the week view TimeExpense/TC2.aspx, the simple time card
+''' The time cards: the week view TimeExpense/TC2.aspx, the simple time card
 ''' TimeExpense/SimpleTE.aspx and the submit page, with the overtime/comp-time split and the
 ''' date and hour refusals of a save. Test data: testdata-timecard.sql (one week per changing test).
 ''' </summary>

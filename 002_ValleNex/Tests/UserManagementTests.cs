@@ -86,7 +86,7 @@ namespace ValleNex.Tests {
 		}
 
 		[Fact]
-		public void U1_OpensWithEmployeesByModules() {
+		public void OpensWithEmployeesByModules() {
 			Assert.Equal(5, Details.Rows.Count);
 			Assert.Equal(new object[] { false, true, true, false, false, false, true },
 				new[] { "AG", "AS", "BQ", "CE", "ET", "PM", "WS" }.Select(m => Cell("E01", m).Value));
@@ -96,7 +96,7 @@ namespace ValleNex.Tests {
 		}
 
 		[Fact]
-		public void U2_GrantAndRevokeModules() {
+		public void GrantAndRevokeModules() {
 			Click("E02", "AS");
 			Click("E01", "BQ");
 			Assert.Equal(1L, Query("SELECT COUNT(*) FROM WebUsers WHERE EmployeeID = 'E02' AND Misc1 = 'AS07E'"));
@@ -134,7 +134,7 @@ namespace ValleNex.Tests {
 		}
 
 		[Fact]
-		public void U3_ViewByAndActiveOnly() {
+		public void ViewByAndActiveOnly() {
 			Control<ComboBox>("cmbViewBy").SelectedIndex = 2;
 			Assert.Equal(new[] { "V01", "V02" }, Details.Rows.Cast<DataGridViewRow>().Select(r => (string)r.Cells["ProductsEmployees"].Value));
 			Control<CheckBox>("chkActiveOnly").Checked = true;
@@ -142,7 +142,7 @@ namespace ValleNex.Tests {
 		}
 
 		[Fact]
-		public void U4_HiddenColumnsKeptAcrossOpenings() {
+		public void HiddenColumnsKeptAcrossOpenings() {
 			Details.Columns["AS"].Visible = false;
 			form.Close();
 			form = Open();
