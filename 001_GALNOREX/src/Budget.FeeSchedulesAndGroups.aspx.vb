@@ -113,7 +113,7 @@ Partial Class Budget
         End If
     End Sub
     Protected Sub ddXGID_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ddXGID.SelectedIndexChanged
-        '#198 getting Cost,Markup,Tax1,Tax2 and Tax3 when select Expense group
+        'getting Cost,Markup,Tax1,Tax2 and Tax3 when select Expense group
         fp_EFSExpGrp()
     End Sub
 
@@ -191,7 +191,7 @@ Partial Class Budget
     End Sub
 
     Protected Sub ddAGID_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ddAGID.SelectedIndexChanged
-        '#133 getting description when select activity group
+        'getting description when select activity group
         fp_SFS_ActGrp()
     End Sub
 
@@ -304,7 +304,6 @@ Partial Class Budget
     End Sub
 
     Protected Sub ddSFS_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
-        '#247
         If txtEmp.Text <> "" Then
             ' ddEmpGroupId must contain an item whose value is empty, or this assignment throws
             ' outside the Try.

@@ -86,7 +86,6 @@ Partial Public Class ExpenseLogPage2
         End If
 
 
-        '#15843
         Dim strDateFormat As String = String.Empty
         If CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern <> "M/d/yyyy" Then
             strDateFormat = ddDay2.SelectedValue & "/" & ddMonth2.SelectedValue & "/" & ddYear2.SelectedValue

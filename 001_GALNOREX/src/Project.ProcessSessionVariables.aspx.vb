@@ -173,7 +173,7 @@ Partial Public Class Project
                         Session("ProjectOther4") = xdrProject.Item("ProjectOther4") & ""
                         Session("pClientID") = xdrProject.Item("ClientID") & ""
                         Session("ProjectConType") = xdrProject.Item("ProjectConType") & ""
-                        '9/29/2005  Issue #192
+                        '9/29/2005
                         If xdrProject.Item("ProjectConAmt") & "" = "" Then
                             Session("ProjectConAmt") = "0"
                         Else
@@ -317,7 +317,6 @@ Partial Public Class Project
                         End If
 
                         Session("ProjectIsPhase") = xdrProject.Item("ProjectIsPhase") & ""
-                        'Issue # .036
                         Session("ProjectIsPhase") = Trim(Session("ProjectIsPhase"))
                         Session("ParentProjectID") = xdrProject.Item("ParentProjectID") & ""
                         Session("ParentProjectID") = Trim(Session("ParentProjectID"))
@@ -329,7 +328,7 @@ Partial Public Class Project
                         Session("SkipELEval") = xdrProject.Item("SkipELEval") & ""
                         Session("StopatLimit") = xdrProject.Item("StopatLimit") & ""
                         Session("PreventTEEL") = xdrProject.Item("PreventTEEL") & ""
-                        Session("UseProjectMemoOnInvoices") = xdrProject.Item("UseProjectMemoOnInv") & "" 'Issue 260
+                        Session("UseProjectMemoOnInvoices") = xdrProject.Item("UseProjectMemoOnInv") & ""
 
                         Session("AlwaysShowinBR") = xdrProject.Item("AlwaysInBR") & ""
 

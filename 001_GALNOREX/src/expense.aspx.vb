@@ -328,7 +328,6 @@ Partial Public Class ExpenseLogPage2
            ' again without rebuilding the filter.
            Session("EL_sSQL") = Session("EL_Select") & Session("EL_Where") & Session("gs_EmpFilter") & Session("EL_OrderByEL") & ";"
 
-           'Fixed Bug Number 8747
            Dim tmpCMD As OleDbCommand
            Dim iRows As Integer
            Dim strSQL As String
@@ -350,7 +349,6 @@ Partial Public Class ExpenseLogPage2
                gridEL.Visible = False
                txtMsg.Visible = True
            End If
-           'Fixed Bug Number 8747
            _dataTable = gf_GetDataTable(CType(Session("cnGlobal"), OleDbConnection), Session("EL_sSQL"), PageNumber, ddRows.SelectedValue, Session("MaximumRecords"), False)
            BindGrid(gridEL, _dataTable)
 
@@ -380,7 +378,6 @@ Partial Public Class ExpenseLogPage2
        ' fp_Refresh below rebuilds the query and binds the first page again with the new page
        ' size.
        gridEL.PageSize = ddRows.SelectedValue
-       'Fixed Bug Number 8747
        _dataTable = gf_GetDataTable(CType(Session("cnGlobal"), OleDbConnection), Session("EL_sSQL"), 0, ddRows.SelectedValue, Session("MaximumRecords"), False)
        BindGrid(gridEL, _dataTable)
 
