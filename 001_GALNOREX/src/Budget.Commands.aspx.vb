@@ -15,7 +15,7 @@ Partial Public Class Budget
     ''' </summary>
     Private Sub fp_ActivityCode()
         'get details for typed activity and populate the text boxes
-        Dim MyActRate As Integer  'task 139
+        Dim MyActRate As Integer
         If txtact.Text.Trim <> "" Then
             ' Typing a specific activity clears the activity group choice.
             ddAGID.SelectedValue = ""
@@ -29,7 +29,7 @@ Partial Public Class Budget
                 While dreader.Read()
                     txtDesc.Text = dreader.Item("ActivityDescription") & ""
                     txtHrs.Text = dreader.Item("AC_MinHours") & ""
-                    'taskID#139 Standard Billing Rate on Project Estimate
+                    'Standard Billing Rate on Project Estimate
                     MyActRate = dreader.Item("AC_BillRate") & ""
                 End While
 
@@ -39,7 +39,6 @@ Partial Public Class Budget
                 dreader.Close()
                 dreader = Nothing
 
-                'task 139
                 If Not IsDBNull(MyActRate) Then
                  If MyActRate <> 0 Then
                     'standard billing rate of activity is present
@@ -47,7 +46,7 @@ Partial Public Class Budget
                  End If
                 End If
 
-                '#2044 - Setting rate and hours from FSB with higher priority than that on activity and employee
+                'Setting rate and hours from FSB with higher priority than that on activity and employee
                 If ddSFS.SelectedValue <> "" Then
                     'Check if activity is present in FSB. If not use the FSB rate used
 
@@ -114,8 +113,6 @@ Partial Public Class Budget
 
                     End If
                 End If
-                'end of #2044
-                ''End Task 139
             Catch ex As Exception
                 ' Errors are swallowed. Boxes keep whatever was filled before the failure.
                 Exit Sub
@@ -379,7 +376,7 @@ Partial Public Class Budget
     Private Sub fp_DeleteBudget()
         ' The ID is captured before fp_FillCombos runs between the deletes, so all three deletes
         ' use the same budget.
-        Dim bActID As String = ddBudgetId.SelectedValue
+        Dim budgetID As String = ddBudgetId.SelectedValue
 
         Try
             'Delete budget
@@ -387,7 +384,7 @@ Partial Public Class Budget
             cmd = New OleDbCommand(sSql, Session("cnGlobal"))
             ' OLE DB binds ? placeholders by position. The parameter name is ignored, so the order
             ' of AddWithValue calls must follow the placeholders.
-            cmd.Parameters.AddWithValue("@BudgetID", bActID)
+            cmd.Parameters.AddWithValue("@BudgetID", budgetID)
             cmd.ExecuteNonQuery()
 
             ' Runs after the budget row is gone so the list no longer offers it.
@@ -396,7 +393,7 @@ Partial Public Class Budget
             'Delete all budget activities
             sSql = "Delete from BudgetActivity where BudgetID=?"
             cmd = New OleDbCommand(sSql, Session("cnGlobal"))
-            cmd.Parameters.AddWithValue("@BudgetID", bActID)
+            cmd.Parameters.AddWithValue("@BudgetID", budgetID)
             cmd.ExecuteNonQuery()
 
             gridService.CurrentPageIndex = 0
@@ -406,7 +403,7 @@ Partial Public Class Budget
             'Delete all budget expense
             sSql = "Delete from BudgetExpense where BudgetID=?"
             cmd = New OleDbCommand(sSql, Session("cnGlobal"))
-            cmd.Parameters.AddWithValue("@BudgetID", bActID)
+            cmd.Parameters.AddWithValue("@BudgetID", budgetID)
             cmd.ExecuteNonQuery()
 
             GridExpense.CurrentPageIndex = 0

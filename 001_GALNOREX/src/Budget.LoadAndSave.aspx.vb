@@ -27,10 +27,10 @@ Partial Public Class Budget
         fp_GetBudgetSecurity(Session("gs_UserID").ToString)
 
         If Not Page.IsPostBack Then
-            Dim s3 As String = UCase(Session("gs_UserID"))
+            Dim sUserID As String = UCase(Session("gs_UserID"))
             Session("BudgetMode") = ""
-            Session("fs_BudgServOrderBy") = " ORDER BY " & gf_GetSettings(Session("cnGlobal"), "BUDGSERV_GRID_SORTFLD", "EmployeeID ASC", True, s3)
-            Session("fs_BudgExpOrderBy") = " ORDER BY " & gf_GetSettings(Session("cnGlobal"), "BUDGEXP_GRID_SORTFLD", "EmployeeID ASC", True, s3)
+            Session("fs_BudgServOrderBy") = " ORDER BY " & gf_GetSettings(Session("cnGlobal"), "BUDGSERV_GRID_SORTFLD", "EmployeeID ASC", True, sUserID)
+            Session("fs_BudgExpOrderBy") = " ORDER BY " & gf_GetSettings(Session("cnGlobal"), "BUDGEXP_GRID_SORTFLD", "EmployeeID ASC", True, sUserID)
             fp_FillCombos()
             fp_FillEmpCombo()
             fp_SelectBudgetDetails()

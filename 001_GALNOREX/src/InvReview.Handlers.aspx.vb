@@ -420,7 +420,7 @@ Partial Public Class InvReview
     End Sub
     Private Function ff_CalcLateFee(ByVal balance As String, ByVal iratedays As String, ByVal irate As String, ByVal invdate As Date, Optional ByVal UseApplyDate As Boolean = False) As String
         Dim iCalcOverdueDays As Integer
-        Dim daysdev As Double
+        Dim lateFee As Double
         If UseApplyDate Then
             Dim strApplyDate As String
             ' The day, month and year dropdowns are joined in the order the current culture
@@ -441,8 +441,8 @@ Partial Public Class InvReview
             ' Fee = Amount × overdue days × rate / 3000, e.g. 1000 × 40 days × 1.5 / 3000 = 20. A
             ' fee is charged only when overdue days strictly exceed the threshold days, so 30
             ' threshold days and 30 overdue days give "0".
-            daysdev = CDbl(CStr((CDbl(balance) * (iCalcOverdueDays * CDbl(irate))) / 3000))
-            ff_CalcLateFee = CStr(daysdev)
+            lateFee = CDbl(CStr((CDbl(balance) * (iCalcOverdueDays * CDbl(irate))) / 3000))
+            ff_CalcLateFee = CStr(lateFee)
         Else
             ff_CalcLateFee = "0"
         End If

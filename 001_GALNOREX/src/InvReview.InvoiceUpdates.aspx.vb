@@ -300,12 +300,12 @@ ErrTag:
 
         Dim dtTemp As DataTable
         Dim dtRows() As DataRow
-        Dim intInvCount As Boolean
+        Dim blnUpdated As Boolean
 
         Dim strTransactionInvSendBill As String
         Dim strTransactionInvNum As String
         Dim strTransactionID As String
-        Dim strTransactionJointInv As Boolean
+        Dim blnJointInv As Boolean
         Dim objCon As OleDb.OleDbConnection
 
         If gridIR.SelectedIndex < 0 Then
@@ -313,7 +313,7 @@ ErrTag:
             Exit Sub
         End If
         'Reaching this point means we have a selection
-        intInvCount = False
+        blnUpdated = False
         dtTemp = Session("dtIR")
 
         '*************************************************
@@ -322,7 +322,7 @@ ErrTag:
         strTransactionInvSendBill = dtRows(0).Item("TransactionInvSendBill") & ""
         strTransactionInvNum = dtRows(0).Item("Inv#") & ""
         strTransactionID = dtRows(0).Item("TransactionID") & ""
-        strTransactionJointInv = dtRows(0).Item("TransactionJointInv") & ""
+        blnJointInv = dtRows(0).Item("TransactionJointInv") & ""
         '**************************************************
         Dim blnInvoiceExists As Boolean
         ' A leading "<" marks a draft number. Drafts get the next free number and IsDraft = 0;
@@ -335,10 +335,10 @@ ErrTag:
 
         If blnInvoiceExists = False Then
             '****** Prepare the where clause
-            If strTransactionJointInv = False Then
+            If blnJointInv = False Then
                 '******** Not joint
                 strSelectWhereClause = " WHERE (TransactionTable.TransactionID = '{" & Replace(strTransactionID, "'", "''") & "}') "
-            ElseIf strTransactionJointInv = recExist Then
+            ElseIf blnJointInv = recExist Then
                 '******** Joint
                 strSelectWhereClause = " WHERE (TransactionTable.TransactionInvNum = '" & Replace(strTransactionInvNum.Trim, "'", "''") & "' "
                 strSelectWhereClause = strSelectWhereClause + " AND (TransactionTable.PayID is Null or TransactionTable.PayID =''))"
@@ -347,7 +347,7 @@ ErrTag:
             strSQL += "SET TransactionTable.TransactionInvSendBillFlag = 'B' "
             strSQL = strSQL & strSelectWhereClause & ";"
 
-            intInvCount = True
+            blnUpdated = True
             GlobalProcedures.gf_ExecuteQuery(CType(Session("cnGlobal"), OleDb.OleDbConnection), strSQL)
         Else
             Dim strNextInvNo As String = ff_funGetNextInvNo()
@@ -364,7 +364,7 @@ ErrTag:
 
         ' Only the non-draft path shows the posted alert. Only the draft path reloads the grid,
         ' since only it changes the number shown.
-        If intInvCount Then
+        If blnUpdated Then
             Page.ClientScript.RegisterClientScriptBlock(GetType(InvReview), "Alert Message", "<script language=Javascript> alert('Selected Invoice(s) were successfully Posted!'); </script>")
         End If
         If blnInvoiceExists Then
@@ -442,8 +442,8 @@ ErrTag:
     ''' </summary>
     Private Function ff_funGetNextInvNo() As String
         Dim strPrefix As String = String.Empty
+        Dim strNumber As String = String.Empty
         Dim strSuffix As String = String.Empty
-        Dim strOVer As String = String.Empty
         Dim strNewInvNo As String = String.Empty
         Dim strTranNo As String = String.Empty
         Dim strNxtInvNo As String = String.Empty
@@ -453,22 +453,22 @@ ErrTag:
 
 
         Try
-            Dim nNO As Integer = strNextNo.IndexOf("{")
-            If nNO >= 0 Then
-                Dim nEnd As Integer = strNextNo.IndexOf("}", nNO)
-                If nEnd > 0 And nEnd > nNO Then
-                    strPrefix = strNextNo.Substring(0, nNO)          'Gets Prefix
-                    strSuffix = strNextNo.Substring(nNO + 1, nEnd - nNO - 1)    'Gets Suffix
-                    strOVer = strNextNo.Substring(nEnd + 1)   'Gets OVer
+            Dim openBrace As Integer = strNextNo.IndexOf("{")
+            If openBrace >= 0 Then
+                Dim nEnd As Integer = strNextNo.IndexOf("}", openBrace)
+                If nEnd > 0 And nEnd > openBrace Then
+                    strPrefix = strNextNo.Substring(0, openBrace)          'Gets Prefix
+                    strNumber = strNextNo.Substring(openBrace + 1, nEnd - openBrace - 1)    'Gets Number
+                    strSuffix = strNextNo.Substring(nEnd + 1)   'Gets Suffix
 
                     Dim bContinue As Boolean
                     Do
                         bContinue = False
-                        strSuffix = (CInt(strSuffix) + 1).ToString
-                        strNewInvNo = strPrefix & strSuffix & strOVer
+                        strNumber = (CInt(strNumber) + 1).ToString
+                        strNewInvNo = strPrefix & strNumber & strSuffix
                         strNxtInvNo = GlobalProcedures.gf_ExecuteQueryScalar("SELECT TransactionInvNum FROM TransactionTable WHERE TransactionInvNum ='" & Replace(strNewInvNo, "'", "''") & "';", CType(Session("cnGlobal"), OleDb.OleDbConnection))
                         If strNxtInvNo = "" Then
-                            strTranNo = strPrefix & "{" & strSuffix & "}" & strOVer
+                            strTranNo = strPrefix & "{" & strNumber & "}" & strSuffix
                         Else
                             bContinue = True
                         End If

@@ -2,7 +2,7 @@ Imports System.Web.UI
 Imports System.Web.SessionState
 Imports System.Web.UI.WebControls
 Imports System.Web.UI.HtmlControls
-Imports Cystal = CrystalDecisions.CrystalReports.Engine
+Imports Crystal = CrystalDecisions.CrystalReports.Engine
 Imports CrystalDecisions.ReportSource
 Imports CrystalDecisions.CrystalReports
 Imports CrystalDecisions.Shared

@@ -169,22 +169,22 @@ Partial Public Class Project
                     Session("Proj_TaxExempted") = "0"
                 End If
 
-                Dim ApprovaTE As Int32
-                ApprovaTE = System.Configuration.ConfigurationManager.AppSettings("AutoApproveTE")
+                Dim autoApproveTE As Int32
+                autoApproveTE = System.Configuration.ConfigurationManager.AppSettings("AutoApproveTE")
                 ' AutoApproveTE is compared with True, which VB treats as -1 here, so only a
                 ' setting of -1 turns it on. A setting of 1 leaves it off, while AutoApproveExpE
                 ' and SkipEval below treat any nonzero number as on. A missing key reads as 0, and
                 ' non-numeric text throws into the inner Catch.
-                If ApprovaTE = True Then
+                If autoApproveTE = True Then
 
                     Session("AutoApproveTE") = -1
                 Else
                     Session("AutoApproveTE") = 0
                 End If
 
-                Dim ApprovaELX As Int32
-                ApprovaELX = System.Configuration.ConfigurationManager.AppSettings("AutoApproveExpE")
-                If ApprovaELX <> False Then
+                Dim autoApproveEL As Int32
+                autoApproveEL = System.Configuration.ConfigurationManager.AppSettings("AutoApproveExpE")
+                If autoApproveEL <> False Then
 
                     Session("AutoApproveEL") = -1
                 Else
@@ -194,9 +194,9 @@ Partial Public Class Project
 
                 ' This overwrites the SkipTEEval and SkipELEval values converted above, so the
                 ' config setting always decides both flags on a new project.
-                Dim SkipValX As Int32
-                SkipValX = System.Configuration.ConfigurationManager.AppSettings("SkipEval")
-                If SkipValX <> False Then
+                Dim skipEval As Int32
+                skipEval = System.Configuration.ConfigurationManager.AppSettings("SkipEval")
+                If skipEval <> False Then
 
                     Session("SkipTEEval") = -1
                     Session("SkipELEval") = -1

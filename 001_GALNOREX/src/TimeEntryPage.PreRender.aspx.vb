@@ -53,7 +53,7 @@ Partial Public Class TimeEntryPage
 
         obj_GetDataTable.CurrentUserLoggedIn = CStr(Session("gs_UserID"))
         obj_GetDataTable.EmpFilter = CStr(Session("gs_EmpFilter"))
-        obj_GetDataTable.FiltersONOFF = CBool(chkFilters.Checked)
+        obj_GetDataTable.FiltersONOFF = chkFilters.Checked
         obj_GetDataTable.ProjectFieldNames = "ProjectID + ';.' + ProjectName"
 
         ' A missing MaximumRecords setting falls back to 1000, and a missing UseProjectCtrl
@@ -116,19 +116,19 @@ Partial Public Class TimeEntryPage
             End If
         End If
 
-        Dim lbl_Id, lbl_names As String
+        Dim sEmpQuery, sProjQuery As String
 
-        lbl_Id = ""
-        lbl_names = ""
+        sEmpQuery = ""
+        sProjQuery = ""
 
-        ' lbl_Id always takes the employee or vendor box and lbl_names the project box, whichever
+        ' sEmpQuery always takes the employee or vendor box and sProjQuery the project box, whichever
         ' text box holds them in this view.
         If cmbViewBy.SelectedIndex = 0 Or cmbViewBy.SelectedIndex = 2 Then
-            lbl_Id = fp_HrefQueryValue(CStr(txtEmpProj.Text))
-            lbl_names = fp_HrefQueryValue(CStr(txtEmpProj2.Text))
+            sEmpQuery = fp_HrefQueryValue(txtEmpProj.Text)
+            sProjQuery = fp_HrefQueryValue(txtEmpProj2.Text)
         Else
-            lbl_Id = fp_HrefQueryValue(CStr(txtEmpProj2.Text))
-            lbl_names = fp_HrefQueryValue(CStr(txtEmpProj.Text))
+            sEmpQuery = fp_HrefQueryValue(txtEmpProj2.Text)
+            sProjQuery = fp_HrefQueryValue(txtEmpProj.Text)
         End If
 
         ' A view index outside 0 to 2 leaves both labels and both box links unchanged.
@@ -138,25 +138,25 @@ Partial Public Class TimeEntryPage
 
             ' ReqObj carries the view index, and txtBx and reqtextbxName name the box the popup
             ' fills. Only cEID and cPID go through fp_HrefQueryValue.
-            lstcmbEmp1.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=tc2&txtBx=1&ReqObj=0&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & lbl_Id & "&CRul=True" & "&cPID=" & lbl_names & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=txtEmpProj&flts=" & chkFilters.Checked & "','List_Form','status=1,top=20,left=70,toolbar=0,width=590,height=610,scrollbars=1,resizable=0')")
-            lstcmbEmp2.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=tc2&txtBx=2&ReqObj=0&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & lbl_Id & "&CRul=True" & "&cPID=" & lbl_names & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=txtEmpProj2&flts=" & chkFilters.Checked & "','List_Form','status=1,top=20,left=70,toolbar=0,width=590,height=610,scrollbars=1,resizable=0')")
+            lstcmbEmp1.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=tc2&txtBx=1&ReqObj=0&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & sEmpQuery & "&CRul=True" & "&cPID=" & sProjQuery & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=txtEmpProj&flts=" & chkFilters.Checked & "','List_Form','status=1,top=20,left=70,toolbar=0,width=590,height=610,scrollbars=1,resizable=0')")
+            lstcmbEmp2.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=tc2&txtBx=2&ReqObj=0&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & sEmpQuery & "&CRul=True" & "&cPID=" & sProjQuery & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=txtEmpProj2&flts=" & chkFilters.Checked & "','List_Form','status=1,top=20,left=70,toolbar=0,width=590,height=610,scrollbars=1,resizable=0')")
         ElseIf cmbViewBy.SelectedIndex = 1 Then
             lblEmpProj.Text = CStr(Session("gs_Project_CusLabels_0") & ":")
             lblEmpProj2.Text = CStr(Session("gs_Employee_CusLabels_0") & "/" & Session("VNDRCustonLabel") & ":")
 
-            lstcmbEmp1.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=tc2&txtBx=1&ReqObj=1&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & lbl_Id & "&CRul=True" & "&cPID=" & lbl_names & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=txtEmpProj&flts=" & chkFilters.Checked & "','List_Form','status=1,top=20,left=70,toolbar=0,width=590,height=610,scrollbars=1,resizable=0')")
-            lstcmbEmp2.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=tc2&txtBx=2&ReqObj=1&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & lbl_Id & "&CRul=True" & "&cPID=" & lbl_names & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=txtEmpProj2&flts=" & chkFilters.Checked & "','List_Form','status=1,top=20,left=70,toolbar=0,width=590,height=610,scrollbars=1,resizable=0')")
+            lstcmbEmp1.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=tc2&txtBx=1&ReqObj=1&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & sEmpQuery & "&CRul=True" & "&cPID=" & sProjQuery & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=txtEmpProj&flts=" & chkFilters.Checked & "','List_Form','status=1,top=20,left=70,toolbar=0,width=590,height=610,scrollbars=1,resizable=0')")
+            lstcmbEmp2.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=tc2&txtBx=2&ReqObj=1&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & sEmpQuery & "&CRul=True" & "&cPID=" & sProjQuery & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=txtEmpProj2&flts=" & chkFilters.Checked & "','List_Form','status=1,top=20,left=70,toolbar=0,width=590,height=610,scrollbars=1,resizable=0')")
         ElseIf cmbViewBy.SelectedIndex = 2 Then
             lblEmpProj.Text = CStr(Session("VNDRCustonLabel") & ":")
             lblEmpProj2.Text = CStr(Session("gs_Project_CusLabels_0") & ":")
 
-            lstcmbEmp1.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=tc2&txtBx=1&ReqObj=2&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & lbl_Id & "&CRul=True" & "&cPID=" & lbl_names & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=txtEmpProj&flts=" & chkFilters.Checked & "' ,'List_Form','status=1,top=20,left=70,toolbar=0,width=590,height=610,scrollbars=1,resizable=0')")
-            lstcmbEmp2.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=tc2&txtBx=2&ReqObj=2&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & lbl_Id & "&CRul=True" & "&cPID=" & lbl_names & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=txtEmpProj2&flts=" & chkFilters.Checked & "','List_Form','status=1,top=20,left=70,toolbar=0,width=590,height=610,scrollbars=1,resizable=0')")
+            lstcmbEmp1.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=tc2&txtBx=1&ReqObj=2&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & sEmpQuery & "&CRul=True" & "&cPID=" & sProjQuery & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=txtEmpProj&flts=" & chkFilters.Checked & "' ,'List_Form','status=1,top=20,left=70,toolbar=0,width=590,height=610,scrollbars=1,resizable=0')")
+            lstcmbEmp2.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=tc2&txtBx=2&ReqObj=2&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & sEmpQuery & "&CRul=True" & "&cPID=" & sProjQuery & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=txtEmpProj2&flts=" & chkFilters.Checked & "','List_Form','status=1,top=20,left=70,toolbar=0,width=590,height=610,scrollbars=1,resizable=0')")
         End If
 
         ' Unlike the box links, this link takes ReqObj straight from the view index, so it is
         ' rebuilt for every view.
-        lstActivity.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=tc2&txtBx=3&ReqObj=" & cmbViewBy.SelectedIndex & "&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & lbl_Id & "&CRul=True" & "&cPID=" & lbl_names & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=txtActivity&flts=" & chkFilters.Checked & "','List_Form','status=1,top=20,left=70,toolbar=0,width=590,height=610,scrollbars=1,resizable=0')")
+        lstActivity.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=tc2&txtBx=3&ReqObj=" & cmbViewBy.SelectedIndex & "&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & sEmpQuery & "&CRul=True" & "&cPID=" & sProjQuery & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=txtActivity&flts=" & chkFilters.Checked & "','List_Form','status=1,top=20,left=70,toolbar=0,width=590,height=610,scrollbars=1,resizable=0')")
 
         '-- START TIME & Stop  Dropdown Start
         If CObj(Session("SHOW_START_STOP")) = CObj(True) Then

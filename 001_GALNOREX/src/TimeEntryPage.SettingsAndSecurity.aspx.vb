@@ -216,27 +216,27 @@ Partial Public Class TimeEntryPage
         ' keep whatever it held before.
         On Error Resume Next
 
-        Dim s3 As String
+        Dim sUserID As String
 
-        s3 = UCase(Session("gs_UserID"))
+        sUserID = UCase(Session("gs_UserID"))
         Dim tdelim As String() = Nothing
         Dim s As String = String.Empty
 
-        Session("TCWV_EmployeeListSortField") = gf_GetSettings(Session("cnGlobal"), "TCWV_EMP_SORTFLD", "EmployeeID", True, s3)
+        Session("TCWV_EmployeeListSortField") = gf_GetSettings(Session("cnGlobal"), "TCWV_EMP_SORTFLD", "EmployeeID", True, sUserID)
         s = gf_GetSettings(Session("cnGlobal"), "TCWV_GRD_SORTFLD", "ASC", True, Session(""))
 
         Session("TCWV_GridSortOrder") = s
-        Session("TCWV_ProjectListSortField") = gf_GetSettings(Session("cnGlobal"), "TCWV_PROJ_SORTFLD", "ProjectID", True, s3)
-        Session("TCWV_ActivityListSortField") = gf_GetSettings(Session("cnGlobal"), "TCWV_ACTIVITY_SORTFLD", "ActivityID", True, s3)
-        Session("ShowVendors") = CBool(gf_GetSettings(Session("cnGlobal"), "TCWV_SHOW_VENDORS", "True", True, s3))
-        Session("RBAddNewModeTE") = CBool(gf_GetSettings(Session("cnGlobal"), "RETURN_NEW_MODE_TE", "True", True, s3))
+        Session("TCWV_ProjectListSortField") = gf_GetSettings(Session("cnGlobal"), "TCWV_PROJ_SORTFLD", "ProjectID", True, sUserID)
+        Session("TCWV_ActivityListSortField") = gf_GetSettings(Session("cnGlobal"), "TCWV_ACTIVITY_SORTFLD", "ActivityID", True, sUserID)
+        Session("ShowVendors") = CBool(gf_GetSettings(Session("cnGlobal"), "TCWV_SHOW_VENDORS", "True", True, sUserID))
+        Session("RBAddNewModeTE") = CBool(gf_GetSettings(Session("cnGlobal"), "RETURN_NEW_MODE_TE", "True", True, sUserID))
 
         'Checks setting for Tax1 field.
         If System.Configuration.ConfigurationManager.AppSettings("SHOWTIMETAX1") = -1 Then
             ' The per-user setting is read only when the application setting is -1. Otherwise the
             ' field is hidden whatever the user chose, and a missing key compares as 0 and hides
             ' it.
-            Session("ShowTax1FieldforTE") = CBool(gf_GetSettings(Session("cnGlobal"), "SHOW_TAX1_FLD_TE", "False", True, s3))
+            Session("ShowTax1FieldforTE") = CBool(gf_GetSettings(Session("cnGlobal"), "SHOW_TAX1_FLD_TE", "False", True, sUserID))
             If Session("ShowTax1FieldforTE") = True Then
                 txtTETax1.Visible = True
                 lblTETax1.Visible = True
@@ -252,7 +252,7 @@ Partial Public Class TimeEntryPage
 
         'Checks setting for Tax2 field.
         If System.Configuration.ConfigurationManager.AppSettings("SHOWTIMETAX2") = -1 Then
-            Session("ShowTax2FieldforTE") = CBool(gf_GetSettings(Session("cnGlobal"), "SHOW_TAX2_FLD_TE", "False", True, s3))
+            Session("ShowTax2FieldforTE") = CBool(gf_GetSettings(Session("cnGlobal"), "SHOW_TAX2_FLD_TE", "False", True, sUserID))
 
             If Session("ShowTax2FieldforTE") = True Then
                 txtTETax2.Visible = True
@@ -270,7 +270,7 @@ Partial Public Class TimeEntryPage
 
         'Checks setting for Tax3 field.
         If System.Configuration.ConfigurationManager.AppSettings("SHOWTIMETAX3") = -1 Then
-            Session("ShowTax3FieldforTE") = CBool(gf_GetSettings(Session("cnGlobal"), "SHOW_TAX3_FLD_TE", "False", True, s3))
+            Session("ShowTax3FieldforTE") = CBool(gf_GetSettings(Session("cnGlobal"), "SHOW_TAX3_FLD_TE", "False", True, sUserID))
 
             If Session("ShowTax3FieldforTE") = True Then
                 txtTETax3.Visible = True
@@ -327,11 +327,11 @@ Partial Public Class TimeEntryPage
         Session("DATE_ENT_GREATER") = gf_GetSettings(Session("cnGlobal"), "DATE_ENT_GREATER", "365", False, "")
         Session("ShowWeekEnds") = CBool(gf_GetSettings(Session("cnGlobal"), "SHOW_WEEKENDS", "0", True, Session("gs_UserID").ToUpper))
 
-        Session("SHOW_START_STOP") = CBool(gf_GetSettings(Session("cnGlobal"), "SHOW_START_STOP", "0", True, s3))
+        Session("SHOW_START_STOP") = CBool(gf_GetSettings(Session("cnGlobal"), "SHOW_START_STOP", "0", True, sUserID))
 
         Session("AllowNegTE") = CBool(gf_GetSettings(Session("cnGlobal"), "ALLOW_NEG_TE", "0", False, ""))
 
-        s = gf_GetSettings(Session("cnGlobal"), "TCWV_DisplaySettings", "0", True, s3)
+        s = gf_GetSettings(Session("cnGlobal"), "TCWV_DisplaySettings", "0", True, sUserID)
         tdelim = Split(s, ",")
         ' The guard needs at least four items, but index 7 is also read. With fewer than eight
         ' items that line raises an error, which On Error Resume Next skips. The default "0" gives
