@@ -438,8 +438,8 @@ Partial Public Class ExpenseLogPage2
 
         Else 'Security is turned off
 
-            cmdPrint.Enabled = True 'Print EL -- Bug: 2754 - PROD FM3 - Security check on Printing must exists on Web
-            lnkPrint.Enabled = True 'Print EL -- Bug: 2754 - PROD FM3 - Security check on Printing must exists on Web
+            cmdPrint.Enabled = True 'Print EL
+            lnkPrint.Enabled = True 'Print EL
 
             cmdSubmit.Enabled = True
             lnkSubmit.Enabled = True
@@ -615,13 +615,13 @@ Partial Public Class ExpenseLogPage2
         For iRowCount = 0 To iCount - 1
 
             ' shows un-approved rows in tran date column in red, regardless of other settings
-            bilablestatus = CType(gridEL.Items(iRowCount).Cells(11).Text, String)
+            bilablestatus = gridEL.Items(iRowCount).Cells(11).Text
 
 
             If bilablestatus = "No" Then
                 gridEL.Items(iRowCount).ForeColor = Color.Red
             Else
-                bilablestatus = CType(gridEL.Items(iRowCount).Cells(13).Text, String)
+                bilablestatus = gridEL.Items(iRowCount).Cells(13).Text
                 If bilablestatus = "N" Or bilablestatus = "L" Or bilablestatus = "&nbsp;" Then
                     gridEL.Items(iRowCount).ForeColor = Color.Black
                 Else

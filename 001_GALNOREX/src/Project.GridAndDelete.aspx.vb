@@ -94,7 +94,7 @@ Partial Class Project
     Protected Sub gridProject_ItemDataBound(ByVal sender As Object, ByVal e As DataGridItemEventArgs) Handles gridProject.ItemDataBound
         Dim stts As String
 
-        stts = CType(e.Item.Cells(5).Text, String)
+        stts = e.Item.Cells(5).Text
         If stts = "InActive" Then
             e.Item.ToolTip = "InActive"
             e.Item.ForeColor = System.Drawing.Color.FromArgb(0, 128, 128, 128)

@@ -107,8 +107,8 @@ Partial Public Class Project
                 Session("ProjectBillSchedRecurrAmt") = 0
             End If
             Session("ProjectBillSchedFreq") = cmbFreq.SelectedValue
-            Session("TermName") = ddProjectTerm.SelectedValue.ToString
-            Session("CurrencyCountry") = ddProjectCurrency.SelectedValue.ToString
+            Session("TermName") = ddProjectTerm.SelectedValue
+            Session("CurrencyCountry") = ddProjectCurrency.SelectedValue
             Dim strSQL As String
             Dim RunSQL As OleDbCommand
             ' With no term selected, Proj_TermID is not touched and keeps whatever an earlier pass

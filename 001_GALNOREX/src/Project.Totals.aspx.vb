@@ -354,11 +354,11 @@ Partial Public Class Project
 
                 ' Refresh labor and overhead cost totals on form.
 
-                psum1 = CDbl(qTotLaborCost) + CDbl(qTotExtraLaborCost)
+                psum1 = qTotLaborCost + qTotExtraLaborCost
 
                 drs(0)("calc_TotalLaborCostAmt") = CType(psum1, Decimal)
 
-                psum2 = CDbl(qTotNonReimburseableExpCost) + CDbl(qTotReimburseableExpCost)
+                psum2 = qTotNonReimburseableExpCost + qTotReimburseableExpCost
 
                 drs(0)("calc_TotalExpCostAmt") = CType(psum2, Decimal)
 
@@ -369,7 +369,7 @@ Partial Public Class Project
                 psum4 = qTotalExtraLaborBillAmt + qTotalLaborBillAmt
                 drs(0)("calc_TotalLaborBillAmt") = CType(psum4, Decimal)
 
-                psum5 = CDbl(psum4) + CDbl(qTotalExpBillAmt)
+                psum5 = psum4 + qTotalExpBillAmt
 
                 drs(0)("calc_TotalAmtBillable") = CType(psum5, Decimal)
 

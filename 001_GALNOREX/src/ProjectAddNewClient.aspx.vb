@@ -178,12 +178,12 @@ Partial Class ProjectAddNewClient
             ' MakeUSDATE.
             If UCase(Session("gs_DataProvider")) = "JET" Then
                 strFields = strFields + "ClientSince,"
-                strValues = strValues + "#" & CDate(Date.Today) & "#,"
+                strValues = strValues + "#" & Date.Today & "#,"
                 strFields = strFields + "LastUpdated,"
                 strValues = strValues + "#" & MakeUSDATE(TimeZone.CurrentTimeZone.ToUniversalTime(Now)) & "#,"
             Else
                 strFields = strFields + "ClientSince,"
-                strValues = strValues + "'" & CDate(Date.Today) & "',"
+                strValues = strValues + "'" & Date.Today & "',"
                 strFields = strFields + "LastUpdated,"
                 strValues = strValues + "'" & MakeUSDATE(TimeZone.CurrentTimeZone.ToUniversalTime(Now)) & "',"
             End If
@@ -235,7 +235,7 @@ Partial Class ProjectAddNewClient
             ' Client row already exists and only the error alert shows.
             l_MySql = "INSERT INTO ClientGroupDetail(CGDetailID, ClientID, CGID) VALUES('" & System.Guid.NewGuid.ToString & "' , ?,'ALL');"
             Dim l_MyCommand As New OleDb.OleDbCommand(l_MySql, Session("cnGlobal"))
-            l_MyCommand.Parameters.AddWithValue("@ClientID", txtCliID.Text.ToString)
+            l_MyCommand.Parameters.AddWithValue("@ClientID", txtCliID.Text)
             l_MyCommand.ExecuteNonQuery()
             l_MyCommand.Dispose()
 

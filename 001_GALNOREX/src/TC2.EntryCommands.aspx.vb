@@ -310,7 +310,7 @@ Partial Public Class TimeEntryPage
         If Not Session("UseProjectCtrl") Is Nothing Then
             obj_GetDataTable.ProjectControl = CBool(Session("UseProjectCtrl"))
         Else
-            obj_GetDataTable.ProjectControl = CBool(False)
+            obj_GetDataTable.ProjectControl = False
         End If
         'VSS 4.0.66 - have all employee data be passed so that alerts can be send properly
         obj_GetDataTable.GetAllEmployeeData = CType(Session("giTERUDNUrTEs"), Boolean)

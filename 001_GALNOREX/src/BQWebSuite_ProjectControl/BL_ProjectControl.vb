@@ -48,11 +48,11 @@ Namespace BQWebSuite_ProjectControl
         Public WriteOnly Property ControlType() As BQENUMS.DORVEDOR_ProjectControlType
             Set(ByVal value As BQENUMS.DORVEDOR_ProjectControlType)
                 If value = BQENUMS.DORVEDOR_ProjectControlType.Employee Then
-                    _ControlType = 1
+                    _ControlType = Parameters.ControlType.Employees
                 ElseIf value = BQENUMS.DORVEDOR_ProjectControlType.Activity Then
-                    _ControlType = 2
+                    _ControlType = Parameters.ControlType.Activities
                 ElseIf value = BQENUMS.DORVEDOR_ProjectControlType.Expense Then
-                    _ControlType = 3
+                    _ControlType = Parameters.ControlType.Expenses
                 End If
             End Set
         End Property

@@ -53,8 +53,8 @@ Public Class CalculateCompTimeOverTime
             _PerWeekHours = IIf(_EmpDataTable.Rows(0).Item("StandardHours").ToString = "", 0, _EmpDataTable.Rows(0).Item("StandardHours"))
             _CompTimeHours = IIf(_EmpDataTable.Rows(0).Item("CompTimeHours").ToString = "", 0, _EmpDataTable.Rows(0).Item("CompTimeHours"))
             _IsOTChecked = IIf(_EmpDataTable.Rows(0).Item("AutoOTCheck") Is DBNull.Value, 0, _EmpDataTable.Rows(0).Item("AutoOTCheck"))
-            ' A null frequency falls back to enum value 1.
-            _CompTimeFrequency = IIf(IsDBNull(_EmpDataTable.Rows(0).Item("CompTimeFreq")), 1, _EmpDataTable.Rows(0).Item("CompTimeFreq"))
+            ' A null frequency falls back to Weekly.
+            _CompTimeFrequency = IIf(IsDBNull(_EmpDataTable.Rows(0).Item("CompTimeFreq")), BQENUMS.DORVEDOR_CompTimeFrequency.Weekly, _EmpDataTable.Rows(0).Item("CompTimeFreq"))
         End Set
     End Property
     Public WriteOnly Property ActivityCode() As String
