@@ -51,11 +51,11 @@ Partial Public Class Project
             Dim LabelServiceAmtBilledToDt As Double
 
             ' GET sum of total cost costs
-            Dim psum1 As Double
-            Dim psum2 As Double
-            Dim psum3 As Double
-            Dim psum4 As Double
-            Dim psum5 As Double
+            Dim sumLaborCost As Double
+            Dim sumExpCost As Double
+            Dim sumProjectCost As Double
+            Dim sumLaborBill As Double
+            Dim sumAmtBillable As Double
 
             ' GET sum of total amount paid, amount billed, and amount unbilled
             Dim qTotalAmtPaid As Double
@@ -354,32 +354,32 @@ Partial Public Class Project
 
                 ' Refresh labor and overhead cost totals on form.
 
-                psum1 = qTotLaborCost + qTotExtraLaborCost
+                sumLaborCost = qTotLaborCost + qTotExtraLaborCost
 
-                drs(0)("calc_TotalLaborCostAmt") = CType(psum1, Decimal)
+                drs(0)("calc_TotalLaborCostAmt") = CType(sumLaborCost, Decimal)
 
-                psum2 = qTotNonReimburseableExpCost + qTotReimburseableExpCost
+                sumExpCost = qTotNonReimburseableExpCost + qTotReimburseableExpCost
 
-                drs(0)("calc_TotalExpCostAmt") = CType(psum2, Decimal)
+                drs(0)("calc_TotalExpCostAmt") = CType(sumExpCost, Decimal)
 
-                psum3 = psum1 + psum2
+                sumProjectCost = sumLaborCost + sumExpCost
 
-                drs(0)("ProjectCost") = CType(psum3, Decimal)
+                drs(0)("ProjectCost") = CType(sumProjectCost, Decimal)
                 ' refresh labor and service charge totals on form.
-                psum4 = qTotalExtraLaborBillAmt + qTotalLaborBillAmt
-                drs(0)("calc_TotalLaborBillAmt") = CType(psum4, Decimal)
+                sumLaborBill = qTotalExtraLaborBillAmt + qTotalLaborBillAmt
+                drs(0)("calc_TotalLaborBillAmt") = CType(sumLaborBill, Decimal)
 
-                psum5 = psum4 + qTotalExpBillAmt
+                sumAmtBillable = sumLaborBill + qTotalExpBillAmt
 
-                drs(0)("calc_TotalAmtBillable") = CType(psum5, Decimal)
+                drs(0)("calc_TotalAmtBillable") = CType(sumAmtBillable, Decimal)
 
-                lblEarnedValue.Text = FormatCurrency(CDec(psum5), Session("Decimal_Places"))
+                lblEarnedValue.Text = FormatCurrency(CDec(sumAmtBillable), Session("Decimal_Places"))
                 If Not IsDBNull(drs(0)("ProjectConAmt")) Then
                     ' When ProjectConAmt is zero or negative, the label shows 0% instead of
                     ' dividing. When it is NULL, the label is left as it was. For example, 2500
                     ' billable against a 10000 contract shows 25%.
                     If drs(0)("ProjectConAmt") > 0 Then
-                        lblEarnedValuePercent.Text = FormatNumber(CDec(psum5 * 100) / drs(0)("ProjectConAmt"), Session("Decimal_Places")) & "%"
+                        lblEarnedValuePercent.Text = FormatNumber(CDec(sumAmtBillable * 100) / drs(0)("ProjectConAmt"), Session("Decimal_Places")) & "%"
                     Else
                         lblEarnedValuePercent.Text = FormatNumber(0D, Session("Decimal_Places")) & "%"
                     End If
@@ -389,17 +389,17 @@ Partial Public Class Project
                 lblGrossBilled.Text = FormatCurrency(CDec(qTotalAmtBilled + qRetainerUsed - dblProjRetainer), Session("Decimal_Places"))
                 lblNetLaborCost.Text = FormatCurrency(CDec(qTotLaborCost), Session("Decimal_Places"))
                 lblExtraLaborCost.Text = FormatCurrency(CDec(qTotExtraLaborCost), Session("Decimal_Places"))
-                lblTotLbrCostAmt.Text = FormatCurrency(CDec(psum1), Session("Decimal_Places"))
+                lblTotLbrCostAmt.Text = FormatCurrency(CDec(sumLaborCost), Session("Decimal_Places"))
 
                 lblNetLaborBillAmt.Text = FormatCurrency(CDec(qTotalLaborBillAmt), Session("Decimal_Places"))
                 lblExtraLaborAmt.Text = FormatCurrency(CDec(qTotalExtraLaborBillAmt), Session("Decimal_Places"))
-                lblTotLbrBillAmt.Text = FormatCurrency(CDec(psum4), Session("Decimal_Places"))
+                lblTotLbrBillAmt.Text = FormatCurrency(CDec(sumLaborBill), Session("Decimal_Places"))
                 lblNonReimbExpCost.Text = FormatCurrency(CDec(qTotNonReimburseableExpCost), Session("Decimal_Places"))
                 lblReimbExpCost.Text = FormatCurrency(CDec(qTotReimburseableExpCost), Session("Decimal_Places"))
-                lblTotExpCostAmt.Text = FormatCurrency(CDec(psum2), Session("Decimal_Places"))
-                lblTotalCost.Text = FormatCurrency(CDec(psum3), Session("Decimal_Places"))
+                lblTotExpCostAmt.Text = FormatCurrency(CDec(sumExpCost), Session("Decimal_Places"))
+                lblTotalCost.Text = FormatCurrency(CDec(sumProjectCost), Session("Decimal_Places"))
                 lblTotExpBillAmt.Text = FormatCurrency(CDec(qTotalExpBillAmt), Session("Decimal_Places"))
-                lblTotAmtBillable.Text = FormatCurrency(CDec(psum5), Session("Decimal_Places"))
+                lblTotAmtBillable.Text = FormatCurrency(CDec(sumAmtBillable), Session("Decimal_Places"))
                 lblTotAmtBilled.Text = FormatCurrency(CDec(qTotalAmtBilled), Session("Decimal_Places"))
                 LblTotalAHours.Text = FormatCurrency(CDec(LabelTA), Session("Decimal_Places"))
                 LblTotalBHours.Text = FormatCurrency(CDec(LabelTE), Session("Decimal_Places"))
@@ -423,16 +423,16 @@ Partial Public Class Project
                 strTemp = Nothing
                 qTotLaborCost = Nothing
                 qTotExtraLaborCost = Nothing
-                psum1 = Nothing
+                sumLaborCost = Nothing
                 qTotalLaborBillAmt = Nothing
                 qTotalExtraLaborBillAmt = Nothing
-                psum4 = Nothing
+                sumLaborBill = Nothing
                 qTotNonReimburseableExpCost = Nothing
                 qTotReimburseableExpCost = Nothing
-                psum2 = Nothing
-                psum3 = Nothing
+                sumExpCost = Nothing
+                sumProjectCost = Nothing
                 qTotalExpBillAmt = Nothing
-                psum5 = Nothing
+                sumAmtBillable = Nothing
                 qTotalAmtPaid = Nothing
                 qRetainerPaid = Nothing
                 qTotalAmtBilled = Nothing
