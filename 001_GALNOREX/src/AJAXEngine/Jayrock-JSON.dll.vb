@@ -221,11 +221,11 @@ Public Class GetDataTables
             ElseIf pStrBudgetID.Length <> 0 And pUseEmpFromBudget Then
                 Dim strFilter As String
                 If pCallingPage = GALNOREX.BQENUMS.DORVEDOR_CallingPage.TimeCardPage Then
-                    strFilter = " AND (EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetActivity WHERE BudgetID = '" & SqlText(pStrBudgetID) & "')) " & _
-                    "OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetActivity INNER JOIN EmployeeGroupDetail ON BudgetActivity.EGID = EmployeeGroupDetail.EGID WHERE BudgetActivity.BudgetID = '" & SqlText(pStrBudgetID) & "')) "
+                    strFilter = " AND ((EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetActivity WHERE BudgetID = '" & SqlText(pStrBudgetID) & "')) " & _
+                    "OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetActivity INNER JOIN EmployeeGroupDetail ON BudgetActivity.EGID = EmployeeGroupDetail.EGID WHERE BudgetActivity.BudgetID = '" & SqlText(pStrBudgetID) & "'))) "
                 Else
-                    strFilter = " AND (EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetExpense WHERE BudgetID = '" & SqlText(pStrBudgetID) & "')) " & _
-                    "OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetExpense INNER JOIN EmployeeGroupDetail ON BudgetExpense.EGID = EmployeeGroupDetail.EGID WHERE BudgetExpense.BudgetID = '" & SqlText(pStrBudgetID) & "')) "
+                    strFilter = " AND ((EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetExpense WHERE BudgetID = '" & SqlText(pStrBudgetID) & "')) " & _
+                    "OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetExpense INNER JOIN EmployeeGroupDetail ON BudgetExpense.EGID = EmployeeGroupDetail.EGID WHERE BudgetExpense.BudgetID = '" & SqlText(pStrBudgetID) & "'))) "
                 End If
                 _ssql = _ssql & strFilter
             End If
@@ -262,6 +262,8 @@ Public Class GetDataTables
                 query = query & " (ProjectStatus = 'Active')  AND (PreventTEEL <> -1)"
             ElseIf _Status = BQENUMS.DORVEDOR_Status.All Then
                 query = query & " (PreventTEEL <> -1)"
+            ElseIf _Status = BQENUMS.DORVEDOR_Status.InActive Then
+                query = query & "  (ProjectStatus = 'InActive') AND (PreventTEEL <> -1)"
             End If
             query = query & " AND ( EmployeeID ='" & SqlText(_CurrentUserLoggedIn) & "')"
             Return query.ToString()
@@ -343,8 +345,8 @@ Public Class GetDataTables
         End If
         If CType(lsCount, Double) = 0 And pStrBudgetID.Length <> 0 And pUseExpFromBudget = True Then
             Dim strFilter As String = _
-            "AND (ExpID IN (SELECT DISTINCT ExpID FROM BudgetExpense WHERE BudgetID = '" & SqlText(pStrBudgetID) & "')) " _
-            & "OR (ExpID IN(SELECT ExpenseGroupDetail.ExpID FROM BudgetExpense INNER JOIN ExpenseGroupDetail ON BudgetExpense.ExpID = ExpenseGroupDetail.ExpID WHERE BudgetExpense.BudgetID = '" & SqlText(pStrBudgetID) & "'))"
+            "AND ((ExpID IN (SELECT DISTINCT ExpID FROM BudgetExpense WHERE BudgetID = '" & SqlText(pStrBudgetID) & "')) " _
+            & "OR (ExpID IN(SELECT ExpenseGroupDetail.ExpID FROM BudgetExpense INNER JOIN ExpenseGroupDetail ON BudgetExpense.XGID = ExpenseGroupDetail.XGID WHERE BudgetExpense.BudgetID = '" & SqlText(pStrBudgetID) & "')))"
             _ssql = _ssql & strFilter
         ElseIf CType(lsCount, Double) = 0 And _FiltersONOFF = True Then 'Checks array filters to see if no filters.. if there are filters it restricts all other filtering
             _FilterList = gf_GetSettings(_Connection, "EXPENSE_FILTERS", "", True, _CurrentUserLoggedIn)
@@ -387,8 +389,8 @@ Public Class GetDataTables
         If lsCount = "0" And pStrBudgetID IsNot String.Empty And pUseActFromBudget = True Then
             'Checks both individual and groups
             Dim strFilter As String = _
-            " AND (ActivityID IN(SELECT DISTINCT ActivityID FROM BudgetActivity WHERE BudgetID = '" & SqlText(pStrBudgetID) & "')) " _
-             & "OR (ActivityID IN(SELECT ActivityGroupDetail.ActivityID FROM BudgetActivity INNER JOIN ActivityGroupDetail ON BudgetActivity.AGID = ActivityGroupDetail.AGID WHERE BudgetActivity.BudgetID = '" & SqlText(pStrBudgetID) & "'))"
+            " AND ((ActivityID IN(SELECT DISTINCT ActivityID FROM BudgetActivity WHERE BudgetID = '" & SqlText(pStrBudgetID) & "')) " _
+             & "OR (ActivityID IN(SELECT ActivityGroupDetail.ActivityID FROM BudgetActivity INNER JOIN ActivityGroupDetail ON BudgetActivity.AGID = ActivityGroupDetail.AGID WHERE BudgetActivity.BudgetID = '" & SqlText(pStrBudgetID) & "')))"
             _ssql = _ssql & strFilter
 
         ElseIf lsCount = "0" And _FiltersONOFF = True Then 'Checks array filters to see if no filters.. if there are filters it restricts all other filtering
