@@ -56,11 +56,14 @@ Public Class global_asax
             ' Bound by position: ProdCode goes to Misc1 and the IP address goes to Misc2.
             cmd.Parameters.AddWithValue("@ProdCode", Convert.ToString(Session("ProdCode")))
             cmd.Parameters.AddWithValue("@ClientIPAddress", strClientIPAddress)
-            cmd.ExecuteNonQuery()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                Conn.Close()
+            End Try
 
 
             cmd = Nothing
-            Conn.Close()
             Conn = Nothing
         End If
 
