@@ -137,11 +137,12 @@ Namespace BQWebSuite_ProjectControl
                 oledbCmd.CommandText = Nothing
             End Try
 
-            ' Errors are swallowed here, so the caller gets no sign that a row was not written.
+            ' Errors are passed on to the caller, so a row that was not written is reported.
             Try
                 oledbCmd.CommandText = str_Query.ToString
                 oledbCmd.ExecuteNonQuery()
             Catch ex As Exception
+                Throw
             Finally
                 str_Query = Nothing
                 oledbCmd.CommandText = Nothing
@@ -206,6 +207,7 @@ Namespace BQWebSuite_ProjectControl
                 End If
                 oledbCmd.ExecuteScalar()
             Catch err As Exception
+                Throw
             Finally
                 str_Query = Nothing
             End Try
@@ -348,6 +350,7 @@ Namespace BQWebSuite_ProjectControl
             ElseIf ControlType = BQENUMS.DORVEDOR_ProjectControlType.Expense Then
                 SaveExpensesIntoProjectControl(strAssignedItems, strUnAssignedItmes)
             End If
+            Return True
         End Function
 
 #End Region
@@ -434,9 +437,8 @@ Namespace BQWebSuite_ProjectControl
             ' the match loop.
             ReDim strItemToRemove(UnAssignedEmp.Length - 1)
             Dim intCount As Integer
-            ' Unless GetAllRows is set, only the CurrentPage slice of existing links is read. Only
-            ' unchecked IDs found in that slice are deleted.
-            dtContent = _obj_DL_ProjCtrl.GetDataTable(GetConnection(), "SELECT * FROM ProjectControl WHERE (ControlType=1 AND ProjectID='" & DL_ProjectControl.SqlText(_ProjectID) & "')", CurrentPage, PageSize, GetAllRows)
+            ' All existing links are read, so every unchecked ID that is linked is deleted.
+            dtContent = _obj_DL_ProjCtrl.GetDataTable(GetConnection(), "SELECT * FROM ProjectControl WHERE (ControlType=1 AND ProjectID='" & DL_ProjectControl.SqlText(_ProjectID) & "')", CurrentPage, PageSize, True)
             Dim objRow As DataRow
             For Each objRow In dtContent.Rows
                 Dim j As Integer
@@ -476,7 +478,7 @@ Namespace BQWebSuite_ProjectControl
                 Next
             End If
             ' Each insert is its own statement, with no shared transaction. A failure part way
-            ' through leaves the earlier deletes and inserts in place, and it is not reported.
+            ' through leaves the earlier deletes and inserts in place.
             For Count As Integer = 0 To AssignedEmp.Length - 1
                 objProjCtrl.ControlID = AssignedEmp(Count)
                 objProjCtrl.InsertPCItem()
@@ -493,9 +495,8 @@ Namespace BQWebSuite_ProjectControl
             Dim dtContent As New DataTable
             ReDim strItemToRemove(UnAssignedActivities.Length - 1)
             Dim intCount As Integer
-            ' As with employees, only one page of existing links is compared unless GetAllRows is
-            ' set.
-            dtContent = _obj_DL_ProjCtrl.GetDataTable(GetConnection(), "SELECT * FROM ProjectControl WHERE (ControlType=2 AND ProjectID='" & DL_ProjectControl.SqlText(_ProjectID) & "')", CurrentPage, PageSize, GetAllRows)
+            ' As with employees, all existing links are compared.
+            dtContent = _obj_DL_ProjCtrl.GetDataTable(GetConnection(), "SELECT * FROM ProjectControl WHERE (ControlType=2 AND ProjectID='" & DL_ProjectControl.SqlText(_ProjectID) & "')", CurrentPage, PageSize, True)
             Dim objRow As DataRow
             For Each objRow In dtContent.Rows
                 Dim j As Integer
@@ -543,7 +544,7 @@ Namespace BQWebSuite_ProjectControl
             Dim dtContent As New DataTable
             ReDim strItemToRemove(UnAssignedExp.Length - 1)
             Dim intCount As Integer
-            dtContent = _obj_DL_ProjCtrl.GetDataTable(GetConnection(), "SELECT * FROM ProjectControl WHERE (ControlType=3 AND ProjectID='" & DL_ProjectControl.SqlText(_ProjectID) & "')", CurrentPage, PageSize, GetAllRows)
+            dtContent = _obj_DL_ProjCtrl.GetDataTable(GetConnection(), "SELECT * FROM ProjectControl WHERE (ControlType=3 AND ProjectID='" & DL_ProjectControl.SqlText(_ProjectID) & "')", CurrentPage, PageSize, True)
             Dim objRow As DataRow
             For Each objRow In dtContent.Rows
                 Dim j As Integer
