@@ -108,9 +108,10 @@ Namespace BQWebSuite_ProjectControl
                         arrCount += 1
                     End While
 
-                    ' Returns the counted length, not the number of rows read.
-                    Return arrLen
+                    ' Returns the number of rows read, not the counted length.
+                    Return arrCount
                 Catch ex As Exception
+                    Throw
                     '
                     ' DO NOT RETURN anything from the catch block
                     ' end of try block
@@ -177,6 +178,7 @@ Namespace BQWebSuite_ProjectControl
 
                     Return True
                 Catch ex As Exception
+                    Throw
                     '
                     ' DO NOT RETURN anything from the catch block
                     ' end of try block
@@ -224,6 +226,7 @@ Namespace BQWebSuite_ProjectControl
 
                     Return True
                 Catch ex As Exception
+                    Throw
                     '
                     ' DO NOT RETURN anything from the catch block
                     ' end of try block
@@ -270,6 +273,7 @@ Namespace BQWebSuite_ProjectControl
 
                     Return True
                 Catch ex As Exception
+                    Throw
                     '
                     ' DO NOT RETURN anything from the catch block
                     ' end of try block
