@@ -75,7 +75,7 @@ Namespace BQWebSuite_ProjectControl
             Me.SetQueryParameters(MyBase._ProjectID)
 
             Try
-                Me.m_BudgetID = CStr(Me.oledbCmd.ExecuteScalar())
+                Me.m_BudgetID = Convert.ToString(Me.oledbCmd.ExecuteScalar())
 
                 If Me.m_BudgetID = String.Empty Then
                     Return False
@@ -83,6 +83,7 @@ Namespace BQWebSuite_ProjectControl
                     Return True
                 End If
             Catch ex As Exception
+                Throw
             Finally
                 Me.oledbCmd.Parameters.Clear()
                 Me.oledbCmd.CommandText = Nothing
@@ -102,12 +103,14 @@ Namespace BQWebSuite_ProjectControl
             Me.SetQueryParameters(Me.m_BudgetID)
 
             Try
-                If Me.oledbCmd.ExecuteScalar() = String.Empty Or Me.oledbCmd.ExecuteScalar() Is Nothing Then
+                Dim result As Object = Me.oledbCmd.ExecuteScalar()
+                If result Is Nothing OrElse Convert.ToString(result) = String.Empty Then
                     Return False
                 Else
                     Return True
                 End If
             Catch ex As Exception
+                Throw
             Finally
                 Me.oledbCmd.Parameters.Clear()
                 Me.oledbCmd.CommandText = Nothing
@@ -182,7 +185,7 @@ Namespace BQWebSuite_ProjectControl
                     Return arrStaffID
                 Catch ex As Exception
 
-                    Return Nothing
+                    Throw
                 Finally
                     '
                     ' clean up
@@ -252,7 +255,7 @@ Namespace BQWebSuite_ProjectControl
                     Return arrStaffID
                 Catch ex As Exception
 
-                    Return Nothing
+                    Throw
                 Finally
                     '
                     ' clean up
@@ -320,7 +323,7 @@ Namespace BQWebSuite_ProjectControl
                     Return arrStaffID
                 Catch ex As Exception
 
-                    Return Nothing
+                    Throw
                 Finally
                     '
                     ' clean up
