@@ -115,7 +115,7 @@ Namespace BQWebSuite_ProjectControl
                 End If
                 Return oledbConn
             Catch ex As Exception
-                Return Nothing
+                Throw
             End Try
         End Function
 
