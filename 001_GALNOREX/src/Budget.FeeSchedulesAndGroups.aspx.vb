@@ -96,7 +96,9 @@ Partial Class Budget
                     txtUnit.Text = 1
                     txtDone.Text = 0
                 End If
+            Catch ex As OverflowException
             Catch ex As Exception
+                Page.ClientScript.RegisterClientScriptBlock(GetType(Budget), "Fee Schedule Error", "<script language=Javascript> alert('The fee schedule values could not be loaded.'); </script>")
             Finally
                 ' The reader is normally closed and cleared in the Try. This only runs for it when
                 ' an exception came before that point.
@@ -175,7 +177,9 @@ Partial Class Budget
                 End If
 
 
+            Catch ex As OverflowException
             Catch ex As Exception
+                Page.ClientScript.RegisterClientScriptBlock(GetType(Budget), "Fee Schedule Error", "<script language=Javascript> alert('The fee schedule values could not be loaded.'); </script>")
             Finally
                 If Not (cmd Is Nothing) Then
                     cmd.Dispose()
@@ -280,6 +284,8 @@ Partial Class Budget
                     fp_ExpenseCode()
                 End If
             Catch ex As Exception
+                Page.ClientScript.RegisterClientScriptBlock(GetType(Budget), "Fee Schedule Error", "<script language=Javascript> alert('The fee schedule values could not be loaded.'); </script>")
+                Exit Sub
             Finally
                 If Not (cmd Is Nothing) Then
                     cmd.Dispose()
@@ -327,6 +333,8 @@ Partial Class Budget
                     fp_ExpenseCode()
                 End If
             Catch ex As Exception
+                Page.ClientScript.RegisterClientScriptBlock(GetType(Budget), "Fee Schedule Error", "<script language=Javascript> alert('The fee schedule values could not be loaded.'); </script>")
+                Exit Sub
             Finally
                 If Not (cmd Is Nothing) Then
                     cmd.Dispose()
