@@ -51,7 +51,7 @@ Public Class Payment
         End If
         'Data Preservation
         If Not Request.Form("lblprojname") Is Nothing Then
-            lblprojname.Text = Request.Form("lblprojname")
+            lblprojname.Text = Server.HtmlEncode(Request.Form("lblprojname"))
         End If
         If Not Request.Form("txtrem") Is Nothing Then
             txtrem.Text = Request.Form("txtrem")
@@ -476,7 +476,7 @@ Public Class Payment
         Return sb.ToString()
     End Function
     Private Sub ddRows_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ddRows.SelectedIndexChanged
-        gridPreviousPayments.CurrentPageIndex = 0
+        grdApplyPayments.CurrentPageIndex = 0
         RefreshGridP()
         InitializeLayoutGridInvoices()
     End Sub
@@ -771,6 +771,7 @@ Public Class Payment
             txtClientRetainerAvailable.Text = FormatCurrency(Obj_BL_Payment.ClientRetainerAvailable, 2)
             txtBalance.Text = FormatCurrency(Obj_BL_Payment.NetBalance, 2)
         Catch ex As Exception
+            Me.Page.ClientScript.RegisterStartupScript(GetType(Payment), "Load Invoices Error", "<script language=Javascript> alert('Unable to load invoice payment details.'); </script>")
         Finally
             If Not dtApplyPayments Is Nothing Then
                 dtApplyPayments = Nothing
@@ -803,6 +804,7 @@ Public Class Payment
             txtClientRetainerAvailable.Text = Obj_BL_Payment.ClientRetainerAvailable
             txtBalance.Text = Obj_BL_Payment.NetBalance
         Catch ex As Exception
+            Me.Page.ClientScript.RegisterStartupScript(GetType(Payment), "Load Previous Payments Error", "<script language=Javascript> alert('Unable to load previous payments.'); </script>")
         Finally
             If Not dtPreviousPayments Is Nothing Then
                 dtPreviousPayments = Nothing
@@ -904,6 +906,8 @@ Public Class Payment
                 End If
             End If
         Catch ex As Exception
+            s = False
+            Me.Page.ClientScript.RegisterStartupScript(GetType(Payment), "Save Payment Error", "<script language=Javascript> alert('The payment could not be saved completely. Please review the entries and try again.'); </script>")
         End Try
         RefreshGridP()
         If ddViewBy.SelectedIndex = 0 Then
