@@ -501,6 +501,7 @@ Partial Public Class Budget
             Else
                 'new sort field
                 sSort = e.SortExpression.ToString & " ASC"
+                Session("BudgGridExp_LastSortOrder") = "ASC"
             End If
 
             ' This clause and ";" are appended to ls_BudgExpSql, so that base query must carry no
@@ -547,6 +548,7 @@ Partial Public Class Budget
             Else
                 'new sort field
                 sSort = e.SortExpression.ToString & " ASC"
+                Session("BudgGridServ_LastSortOrder") = "ASC"
             End If
 
             Session("fs_BudgServOrderBy") = " ORDER BY " & sSort

@@ -424,7 +424,7 @@ Partial Public Class ExpenseLogPage2
             End If
 
 
-            chkBillable.Checked = ds.Rows(0).Item("ELBillable") & ""
+            If Not IsDBNull(ds.Rows(0).Item("ELBillable")) Then chkBillable.Checked = ds.Rows(0).Item("ELBillable") & ""
 
             ds.Dispose()
             ' Save stays off while an existing entry is loaded, and changes go through Update.
@@ -452,6 +452,7 @@ Partial Public Class ExpenseLogPage2
             End If
         Else
             ls_SortFld = e.SortExpression.ToString & " ASC"
+            Session("EL_LastSortOrder") = "ASC"
         End If
 
         Session("EL_OrderByEL") = "ORDER BY " & ls_SortFld

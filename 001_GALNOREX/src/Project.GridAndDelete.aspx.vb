@@ -139,6 +139,7 @@ Partial Class Project
             End If
         Else
             SSQL = e.SortExpression.ToString & " ASC"
+            Session("pfs_LastSortOrder") = "ASC"
         End If
 
         Session("ProjectSortField") = e.SortExpression.ToString
