@@ -178,22 +178,10 @@ Partial Public Class ExpenseLogPage2
         Dim SaveStatus As Boolean
         SaveStatus = fp_updateEL(False)
         If SaveStatus = False Then
-            ' validation error or error updating EL record
-            If Session("RBAddNewModeEE") = True Then
-                fp_NewEL()
-            Else
-                ImgCover.Visible = True
-                cmdCancelAll.Enabled = False
-                lnkCancelAll.Enabled = False
-                cmdDelete.Enabled = False
-                lnkDelete.Enabled = False
-                lnkUpdate.Enabled = False
-                cmdUpdate.Enabled = False
-                cmdSave.Enabled = False
-                lnkSave.Enabled = False
-                cmdNew.Enabled = True
-                lnkNew.Enabled = True
-            End If
+            ' validation error or error updating EL record: the entry stays on the form, with Save
+            ' on, so that it can be corrected
+            cmdSave.Enabled = True
+            lnkSave.Enabled = True
         Else
             If Session("RBAddNewModeEE") = True Then
                 fp_NewEL()
@@ -218,22 +206,10 @@ Partial Public Class ExpenseLogPage2
         Dim SaveStatus As Boolean
         SaveStatus = fp_updateEL(False)
         If SaveStatus = False Then
-            ' validation error or error updating EL record
-            If Session("RBAddNewModeEE") = True Then
-                fp_NewEL()
-            Else
-                ImgCover.Visible = True
-                cmdCancelAll.Enabled = False
-                lnkCancelAll.Enabled = False
-                cmdDelete.Enabled = False
-                lnkDelete.Enabled = False
-                lnkUpdate.Enabled = False
-                cmdUpdate.Enabled = False
-                cmdSave.Enabled = False
-                lnkSave.Enabled = False
-                cmdNew.Enabled = True
-                lnkNew.Enabled = True
-            End If
+            ' validation error or error updating EL record: the entry stays on the form, with Save
+            ' on, so that it can be corrected
+            cmdSave.Enabled = True
+            lnkSave.Enabled = True
         Else
             If Session("RBAddNewModeEE") = True Then
                 fp_NewEL()
@@ -306,7 +282,7 @@ Partial Public Class ExpenseLogPage2
         Dim selectedDate As Date
         selectedDate = Calendar1.SelectedDate
 
-        If (Year(selectedDate) > 2010 Or Year(selectedDate) < 1980) Then  ' code added to prevent this error
+        If (rViewBy2.Checked = True AndAlso ddYear2.Items.FindByValue(CStr(Year(selectedDate))) Is Nothing) OrElse (rViewBy2.Checked = False AndAlso ddYear.Items.FindByValue(CStr(Year(selectedDate))) Is Nothing) Then  ' code added to prevent this error
         Else
             If rViewBy2.Checked = True Then
                 ddMonth2.SelectedValue = Month(selectedDate)

@@ -202,15 +202,8 @@ Partial Public Class ExpenseLogPage2
        Dim RvAction As Boolean
        RvAction = fp_updateEL(True)
        If RvAction = False Then
-           ' In add-new mode a blank entry follows whatever the update returned. Otherwise Save
-           ' is disabled only after a successful update.
-           If Session("RBAddNewModeEE") = True Then
-               fp_NewEL()
-           Else
-               ShowHideEditPanel(False)
-           End If
-
-
+           ' A failed update leaves the entry on the form, so that it can be corrected. Save is
+           ' disabled only after a successful update.
        Else
            If Session("RBAddNewModeEE") = True Then
                fp_NewEL()
@@ -226,13 +219,7 @@ Partial Public Class ExpenseLogPage2
        Dim RvAction As Boolean
        RvAction = fp_updateEL(True)
        If RvAction = False Then
-           If Session("RBAddNewModeEE") = True Then
-               fp_NewEL()
-           Else
-               ShowHideEditPanel(False)
-           End If
-
-
+           ' A failed update leaves the entry on the form, so that it can be corrected.
        Else
            If Session("RBAddNewModeEE") = True Then
                fp_NewEL()
