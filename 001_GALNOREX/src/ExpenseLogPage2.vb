@@ -88,7 +88,7 @@ Partial Public Class ExpenseLogPage2
 
         Dim strDateFormat As String = String.Empty
         If CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern <> "M/d/yyyy" Then
-            strDateFormat = ddDay2.SelectedValue & "/" & ddMonth2.SelectedValue & "/" & ddYear2.SelectedValue
+            strDateFormat = New Date(CInt(ddYear2.SelectedValue), CInt(ddMonth2.SelectedValue), CInt(ddDay2.SelectedValue)).ToShortDateString()
         Else
             strDateFormat = ddMonth2.SelectedValue & "/" & ddDay2.SelectedValue & "/" & ddYear2.SelectedValue
         End If
@@ -184,6 +184,7 @@ Partial Public Class ExpenseLogPage2
         Else
             tsText = "SELECT ExpDescription FROM Expense WHERE ExpID = '" & sqlActivity & "';"
             tsDesc = GlobalProcedures.gf_ExecuteQueryScalar(tsText, Session("CnGlobal"))
+            tsDesc = Replace(tsDesc, "'", "''")
         End If
 
         ' <<<<<<<<<<<<<<<  Validation for Units Assigned / Used >>>>>>>>>>>>>>>>>
@@ -269,6 +270,7 @@ Partial Public Class ExpenseLogPage2
                     ' Retrieve the Tax 1 rate from the Expense table for the given expense code.
 
                     strTempt = GlobalProcedures.gf_ExecuteQueryScalar("SELECT Tax1_Rate FROM Expense WHERE ExpID = '" & sqlActivity & "';", Session("cnGlobal"))
+                    If strTempt = "" Then strTempt = "0"
 
                     If txtELTax1.Text.Trim = "" OrElse CDec(txtELTax1.Text) = 0 Then
                         If pIsExisting = False Then ' Add Record has no Tax 1 on screen
@@ -316,15 +318,17 @@ Partial Public Class ExpenseLogPage2
                     End If
                 End If
 
-                oTemptax1 = CDec(strTempt)
+                oTemptax1 = CDec(IIf(strTempt = "", 0, strTempt))
 
             Else ' If Notax <> "-1" ... No Tax is "-1"
 
-                tmpTax1 = IIf(txtELTax1.Text.Trim = "", 0, CDec(txtELTax1.Text))
-                tmpTax2 = IIf(txtELTax2.Text.Trim = "", 0, CDec(txtELTax2.Text))
-                tmpTax3 = IIf(txtELTax3.Text.Trim = "", 0, CDec(txtELTax3.Text))
+                tmpTax1 = CDec(IIf(txtELTax1.Text.Trim = "", "0", txtELTax1.Text))
+                tmpTax2 = CDec(IIf(txtELTax2.Text.Trim = "", "0", txtELTax2.Text))
+                tmpTax3 = CDec(IIf(txtELTax3.Text.Trim = "", "0", txtELTax3.Text))
             End If
         Catch ex As Exception
+            bSaveError = True
+            iMsgLine += "Invalid tax value." & vbCrLf
         End Try
 
 
@@ -344,6 +348,7 @@ Partial Public Class ExpenseLogPage2
                     ' Retrieve the Tax 2 rate from the Expense table for the given expense code.
 
                     strTempt = GlobalProcedures.gf_ExecuteQueryScalar("SELECT Tax2_Rate FROM Expense WHERE ExpID = '" & sqlActivity & "';", Session("cnGlobal"))
+                    If strTempt = "" Then strTempt = "0"
 
                     If txtELTax2.Text.Trim = "" OrElse CDec(txtELTax2.Text) = 0 Then
                         If pIsExisting = False Then ' Add Record has no Tax 2 on screen
@@ -391,10 +396,12 @@ Partial Public Class ExpenseLogPage2
                     End If
                 End If
 
-                oTemptax2 = CDec(strTempt)
+                oTemptax2 = CDec(IIf(strTempt = "", 0, strTempt))
 
             End If
         Catch ex As Exception
+            bSaveError = True
+            iMsgLine += "Invalid tax value." & vbCrLf
         End Try
         '>>>>>>>>>-------------<<<<<<<<<< End 2 (Tax 2) >>>>>>>>>-------------<<<<<<<<<<<<<
         Try
@@ -411,6 +418,7 @@ Partial Public Class ExpenseLogPage2
                     ' Retrieve the Tax 3 rate from the Expense table for the given expense code.
 
                     strTempt = GlobalProcedures.gf_ExecuteQueryScalar("SELECT Tax3_Rate FROM Expense WHERE ExpID = '" & sqlActivity & "';", Session("cnGlobal"))
+                    If strTempt = "" Then strTempt = "0"
 
                     If txtELTax3.Text.Trim = "" OrElse CDec(txtELTax3.Text) = 0 Then
                         If pIsExisting = False Then ' Add Record has no Tax 3 on screen
@@ -459,10 +467,12 @@ Partial Public Class ExpenseLogPage2
                     End If
                 End If
 
-                oTemptax3 = CDec(strTempt)
+                oTemptax3 = CDec(IIf(strTempt = "", 0, strTempt))
 
             End If
         Catch ex As Exception
+            bSaveError = True
+            iMsgLine += "Invalid tax value." & vbCrLf
         End Try
         ' -----------------      <<<<<<<<<<   End 3 (Tax 3) >>>>>>>>>>    -----------------
 
@@ -558,6 +568,7 @@ Partial Public Class ExpenseLogPage2
 
             myOledbData = New OleDbCommand(mySQL, Session("CnGlobal"))
             myReader = myOledbData.ExecuteReader()
+            Try
 
             If myReader.HasRows Then
                 While myReader.Read()
@@ -669,7 +680,7 @@ Partial Public Class ExpenseLogPage2
                         If pIsExisting Then
                             If txtELTax1.Text.Trim = "" Or txtELTax1.Text = "0" Then
                                 tmpTax1 = 0
-                            ElseIf strTempt <> "" And strTempt <> "0" Then
+                            ElseIf oTemptax1 <> 0 Then
                                 tmpTax1 = CDec(txtELTax1.Text)
                             End If
                         ElseIf Not IsDBNull(myReader("Tax1_Rate")) AndAlso myReader("Tax1_Rate") & "" <> "" Then
@@ -696,7 +707,7 @@ Partial Public Class ExpenseLogPage2
                         If pIsExisting Then
                             If txtELTax2.Text.Trim = "" Or txtELTax2.Text = "0" Then
                                 tmpTax2 = 0
-                            ElseIf strTempt <> "" And strTempt <> "0" Then
+                            ElseIf oTemptax2 <> 0 Then
                                 tmpTax2 = CDec(txtELTax2.Text)
                             End If
                         ElseIf Not IsDBNull(myReader("Tax2_Rate")) AndAlso myReader("Tax2_Rate") & "" <> "" Then
@@ -775,6 +786,7 @@ Partial Public Class ExpenseLogPage2
                 End If
 
             Else
+                myReader.Close()
 
                 If tsTempCost = "" Or tsTempCost = "0" Then
                     tsTempCost = "0"
@@ -808,6 +820,11 @@ Partial Public Class ExpenseLogPage2
                     End If
                 End If
             End If
+            Finally
+                If Not myReader Is Nothing Then
+                    myReader.Close()
+                End If
+            End Try
 
         Else
 
@@ -873,6 +890,8 @@ Partial Public Class ExpenseLogPage2
         If bSaveError = True Then
             txtMsg.Text = iMsgLine
             txtMsg.Visible = True
+            fp_updateEL = False
+            Exit Function
         Else
             txtMsg.Visible = False
         End If
@@ -1024,6 +1043,7 @@ Partial Public Class ExpenseLogPage2
         Catch resExcept As Exception
 
             fp_updateEL = False
+            Page.ClientScript.RegisterStartupScript(GetType(ExpenseLogPage2), "SaveErrorMessage", "<script language=Javascript>alert('The expense entry could not be saved.') </script>")
 
         End Try ' End Try on Execute SQL
 
