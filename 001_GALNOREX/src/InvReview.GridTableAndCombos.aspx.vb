@@ -21,9 +21,9 @@ Partial Public Class InvReview
             ddToDay.SelectedValue = Day(Now)
             ddToYear.SelectedValue = Year(Now)
 
-            ddLFMonth.SelectedIndex = Month(Now)
-            ddLFDay.SelectedIndex = Day(Now)
-            ddLFYear.SelectedIndex = Year(Now)
+            ddLFMonth.SelectedValue = Month(Now)
+            ddLFDay.SelectedValue = Day(Now)
+            ddLFYear.SelectedValue = Year(Now)
 
             ddRows.SelectedIndex = 0
             chkFilters.Checked = False
@@ -108,9 +108,9 @@ Partial Public Class InvReview
                 ddToYear.SelectedValue = Year(Now)
 
                 'Set the Late Fee Date
-                ddLFMonth.SelectedIndex = Month(Now)
-                ddLFDay.SelectedIndex = Day(Now)
-                ddLFYear.SelectedIndex = Year(Now)
+                ddLFMonth.SelectedValue = Month(Now)
+                ddLFDay.SelectedValue = Day(Now)
+                ddLFYear.SelectedValue = Year(Now)
 
                 ddRows.SelectedIndex = 0
                 chkFilters.Checked = False
