@@ -284,6 +284,7 @@ Partial Public Class InvReview
                 End If
             Else
                 strSortExpression = e.SortExpression.ToString & " ASC"
+                Session("IR_LastSortOrder") = "ASC"
             End If
 
             dvTemp = New DataView(CType(Session("dtIR"), DataTable))
@@ -368,7 +369,7 @@ Partial Public Class InvReview
             Dim dt1 As String
             ' Same culture-dependent ordering as in ff_CalcLateFee. dt1 must parse to the same
             ' date used for the fee calculation.
-            If System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern = "d/MM/yyyy" Then
+            If System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern.StartsWith("d") Then
                 dt1 = ddLFDay.SelectedValue & "/" & ddLFMonth.SelectedValue & "/" & ddLFYear.SelectedValue
             Else
                 dt1 = ddLFMonth.SelectedValue & "/" & ddLFDay.SelectedValue & "/" & ddLFYear.SelectedValue
@@ -416,6 +417,7 @@ Partial Public Class InvReview
             ' show the new fee.
             Session("dtIR") = dt
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(InvReview), "Alert Message", "<script language=Javascript> alert('The late fee could not be calculated or saved.'); </script>")
         End Try
     End Sub
     Private Function ff_CalcLateFee(ByVal balance As String, ByVal iratedays As String, ByVal irate As String, ByVal invdate As Date, Optional ByVal UseApplyDate As Boolean = False) As String
@@ -424,9 +426,9 @@ Partial Public Class InvReview
         If UseApplyDate Then
             Dim strApplyDate As String
             ' The day, month and year dropdowns are joined in the order the current culture
-            ' parses, so CDate reads them correctly. Only "d/MM/yyyy" is treated as day-first;
-            ' every other pattern gets month first.
-            If System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern = "d/MM/yyyy" Then
+            ' parses, so CDate reads them correctly. A day-first pattern gets day first; every other
+            ' pattern gets month first.
+            If System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern.StartsWith("d") Then
                 strApplyDate = ddLFDay.SelectedValue & "/" & ddLFMonth.SelectedValue & "/" & ddLFYear.SelectedValue
             Else
                 strApplyDate = ddLFMonth.SelectedValue & "/" & ddLFDay.SelectedValue & "/" & ddLFYear.SelectedValue
