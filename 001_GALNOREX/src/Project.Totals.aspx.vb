@@ -401,8 +401,8 @@ Partial Public Class Project
                 lblTotExpBillAmt.Text = FormatCurrency(CDec(qTotalExpBillAmt), Session("Decimal_Places"))
                 lblTotAmtBillable.Text = FormatCurrency(CDec(sumAmtBillable), Session("Decimal_Places"))
                 lblTotAmtBilled.Text = FormatCurrency(CDec(qTotalAmtBilled), Session("Decimal_Places"))
-                LblTotalAHours.Text = FormatCurrency(CDec(LabelTA), Session("Decimal_Places"))
-                LblTotalBHours.Text = FormatCurrency(CDec(LabelTE), Session("Decimal_Places"))
+                LblTotalAHours.Text = FormatNumber(CDec(LabelTA), Session("Decimal_Places"))
+                LblTotalBHours.Text = FormatNumber(CDec(LabelTE), Session("Decimal_Places"))
                 lblTotAmtPaid.Text = FormatCurrency(CDec(qTotalAmtPaid), Session("Decimal_Places"))
                 lblRetainerPaid.Text = FormatCurrency(CDec(qRetainerPaid), Session("Decimal_Places"))
                 ' The amount owed is invoiced minus paid. For example, 1200 billed and 900 paid
