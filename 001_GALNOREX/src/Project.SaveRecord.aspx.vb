@@ -605,7 +605,7 @@ Partial Public Class Project
         Catch ex As Exception
             ' If the failure happens after ad.Update, the project row is already stored even
             ' though this error alert is shown.
-            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript> alert('Error! Ocurred while saving data.' ); </script>")
+            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Save Error Alert", "<script language=Javascript> alert('Error! Ocurred while saving data.' ); </script>")
         End Try
     End Sub
 #End Region

@@ -82,7 +82,7 @@ Partial Public Class Project
                 If Val(txtContractAmt.Text) > 0 Then
 
                 Else
-                    Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript> alert('You need to specify a contract amount greater than  zero.' ); </script>")
+                    Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Contract Amount Alert", "<script language=Javascript> alert('You need to specify a contract amount greater than  zero.' ); </script>")
 
                     Exit Sub
                 End If
@@ -92,7 +92,7 @@ Partial Public Class Project
                 If Val(mskRecurring.Text) > 0 And cmbFreq.SelectedValue <> "None" Then
 
                 Else
-                    Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript> alert('Please specify recurring  frequency at which you like to bill on the billing tab.' ); </script>")
+                    Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Recurring Frequency Alert", "<script language=Javascript> alert('Please specify recurring  frequency at which you like to bill on the billing tab.' ); </script>")
 
                     Exit Sub
                 End If
@@ -129,7 +129,7 @@ Partial Public Class Project
             If chkProjectIsPhase.Checked = True Then
                 If txtProjPhase.Text <> "" Then
                     If txtPhasePercent.Text.Trim <> "" Then
-                        Session("ProjectConAmt") = (Val(txtPhasePercent.Text.Trim) / Session("ProjectConAmt")) * 100
+                        Session("ProjectConAmt") = (Val(txtPhasePercent.Text.Trim) * Session("ProjectConAmt")) / 100
 
                     End If
                 End If
@@ -388,6 +388,7 @@ Partial Public Class Project
                 mrsUpdate.Parameters.AddWithValue("@ProjectID", Convert.ToString(Session("ProjectID")))
                 mrsUpdate.ExecuteNonQuery()
             Catch Excep As Exception
+                Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Save Error Alert", "<script language=Javascript> alert('Error! Ocurred while saving data.' ); </script>")
             End Try
             ' </Snippet9>
 
@@ -398,7 +399,7 @@ Partial Public Class Project
             ' </Snippet10>
 
         Catch Excep As Exception
-            Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript> alert('Error! Ocurred while saving data.' ); </script>")
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Save Error Alert", "<script language=Javascript> alert('Error! Ocurred while saving data.' ); </script>")
         End Try
         ' </Snippet3>
 
