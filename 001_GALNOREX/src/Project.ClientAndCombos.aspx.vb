@@ -265,9 +265,9 @@ Partial Public Class Project
       End If
       strSQL = strSQL & " FROM FeeSchedule WHERE (status IS NULL OR status = 'Active') ORDER BY FSID;"
       FsDropDown2.DataSource = fp_GetDataTable(strSQL)
-      FsDropDown2.DataBind()
       FsDropDown2.DataValueField = "FSID"
       FsDropDown2.DataTextField = "myText"
+      FsDropDown2.DataBind()
       ' Items.Add appends, so the blank choice comes after the bound rows, unlike the lists that
       ' insert at index 0.
       FsDropDown2.Items.Add("")
@@ -277,9 +277,9 @@ Partial Public Class Project
       ' This reuses the fee-schedule query built above, so both dropdowns offer the same
       ' schedules.
       DueFsDropDown2.DataSource = fp_GetDataTable(strSQL)
-      DueFsDropDown2.DataBind()
       DueFsDropDown2.DataValueField = "FSID"
       DueFsDropDown2.DataTextField = "myText"
+      DueFsDropDown2.DataBind()
       DueFsDropDown2.Items.Add("")
     Catch ex As Exception
     End Try
@@ -292,9 +292,9 @@ Partial Public Class Project
       End If
       strSQL = strSQL & " FROM FeeScheduleExp WHERE (status IS NULL OR status = 'Active') ORDER BY FSExpID;"
       cmbFSExp2.DataSource = fp_GetDataTable(strSQL)
-      cmbFSExp2.DataBind()
       cmbFSExp2.DataValueField = "FSExpID"
       cmbFSExp2.DataTextField = "myText"
+      cmbFSExp2.DataBind()
       cmbFSExp2.Items.Add("")
     Catch ex As Exception
     End Try
@@ -306,9 +306,9 @@ Partial Public Class Project
       End If
       strSQL = strSQL & " FROM Budget WHERE IsEstimate = 0 AND (status IS NULL OR status = 'Active') ORDER BY BudgetID;"
       cmbBudget.DataSource = fp_GetDataTable(strSQL)
-      cmbBudget.DataBind()
       cmbBudget.DataValueField = "BudgetID"
       cmbBudget.DataTextField = "myText"
+      cmbBudget.DataBind()
       cmbBudget.Items.Add("")
     Catch ex As Exception
     End Try
@@ -323,9 +323,9 @@ Partial Public Class Project
       strSQL = strSQL & " FROM ClientContact WHERE ClientID = '" & Replace(CStr(Session("pClientID")), "'", "''") & "' ORDER BY CliConID;"
 
       cmbContact2.DataSource = fp_GetDataTable(strSQL)
-      cmbContact2.DataBind()
       cmbContact2.DataValueField = "CliConID"
       cmbContact2.DataTextField = "myText"
+      cmbContact2.DataBind()
       cmbContact2.Items.Add("")
 
 
@@ -347,8 +347,7 @@ Partial Public Class Project
     Dim iCtr, iStep As Short
 
     Try
-      ' This defaults to allowed. It stays allowed when security is off or when reading the
-      ' settings fails.
+      ' This defaults to allowed. It stays allowed when security is off.
       Session("AllowAddNew_ClientProjScreen") = True
 
       If Session("gb_SecurityOn") = True Then
@@ -371,6 +370,7 @@ Partial Public Class Project
         'Keep everything as True if security is not turned on.
       End If
     Catch ex As Exception
+      If Session("gb_SecurityOn") = True Then Session("AllowAddNew_ClientProjScreen") = False
     Finally
     End Try
   End Sub
