@@ -164,9 +164,9 @@ Partial Public Class Project
         lnkClone.Enabled = Session("AllowAddNew_Proj")
 
         If Session("AllowGroupToUse_Proj") = True Then
-            Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled = false> </script>")
+            Page.ClientScript.RegisterStartupScript(GetType(Project), "Alert Message", "<script language=Javascript>document.getElementById('cmdGroup').disabled = false;</script>")
         Else
-            Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled = true> </script>")
+            Page.ClientScript.RegisterStartupScript(GetType(Project), "Alert Message", "<script language=Javascript>document.getElementById('cmdGroup').disabled = true;</script>")
         End If
         cmdGroup.Enabled = Session("AllowGroupToUse_Proj")
         lnkGroup.Enabled = Session("AllowGroupToUse_Proj")
