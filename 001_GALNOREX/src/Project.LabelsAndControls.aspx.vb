@@ -91,7 +91,7 @@ Partial Public Class Project
 
         Catch ex As System.Exception
         Finally
-            l_OleDB_rsLabel.Close()
+            If l_OleDB_rsLabel IsNot Nothing Then l_OleDB_rsLabel.Close()
             l_OleDB_rsLabel = Nothing
             l_OleDB_cmd.Dispose()
             l_OleDB_cmd = Nothing
