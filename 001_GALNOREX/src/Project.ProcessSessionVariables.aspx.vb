@@ -267,8 +267,8 @@ Partial Public Class Project
                             Dim xTermName As String = xcmdProject.ExecuteScalar
                             ' The dropdown is selected by the term name from TermsTable, not by
                             ' TermID.
-                            ddProjectTerm.SelectedValue = xTermName.ToString
-                            Session("TermName") = xTermName.ToString
+                            ddProjectTerm.SelectedValue = xTermName & ""
+                            Session("TermName") = xTermName & ""
                         Else
                             ddProjectTerm.SelectedValue = ""
                             Session("TermName") = ""
@@ -293,8 +293,8 @@ Partial Public Class Project
                             Dim xCurrencyCountry As String = xcmdProject.ExecuteScalar
                             ' The currency dropdown is selected by the Country text from
                             ' CurrencyMultiplier, not by CurrencyID.
-                            ddProjectCurrency.SelectedValue = xCurrencyCountry.ToString
-                            Session("CurrencyCountry") = xCurrencyCountry.ToString
+                            ddProjectCurrency.SelectedValue = xCurrencyCountry & ""
+                            Session("CurrencyCountry") = xCurrencyCountry & ""
                         Else
                             ddProjectCurrency.SelectedValue = ""
                             Session("CurrencyCountry") = ""
@@ -422,6 +422,9 @@ Partial Public Class Project
                 Catch ex As Exception
 
                 Finally
+                    If xdrProject IsNot Nothing Then
+                        xdrProject.Close()
+                    End If
                     xcmdProject.Dispose()
                     xcmdProject = Nothing
                     xsqlProject = Nothing
