@@ -396,7 +396,6 @@ Partial Class Project
         lnkClone.Enabled = False
         cmdUpdate.Enabled = False
         lnkUpdate.Enabled = False
-        Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled =true ></script>")
         cmdGroup.Enabled = False
         lnkGroup.Enabled = False
         cmdNew.Enabled = Session("AllowAddNew_Proj")

@@ -51,9 +51,9 @@ Partial Public Class Project
         If Session("AllowGroupToUse_Proj") = True Then
             ' The client script only toggles the browser element. The server-side Enabled lines
             ' below decide whether the group action can post back.
-            Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled = false> </script>")
+            Page.ClientScript.RegisterStartupScript(GetType(Project), "Group Button", "<script language=Javascript> var g = document.getElementById('cmdGroup'); if (g) g.disabled = false; </script>")
         Else
-            Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled =true> </script>")
+            Page.ClientScript.RegisterStartupScript(GetType(Project), "Group Button", "<script language=Javascript> var g = document.getElementById('cmdGroup'); if (g) g.disabled = true; </script>")
         End If
         cmdGroup.Enabled = Session("AllowGroupToUse_Proj")
         lnkGroup.Enabled = Session("AllowGroupToUse_Proj")
@@ -205,10 +205,9 @@ Partial Public Class Project
 
             ElseIf (Trim(cmbContractType.SelectedItem.Text) = "Percentage" Or Trim(cmbContractType.SelectedItem.Text) = "Recurring With Cap" Or Trim(cmbContractType.SelectedItem.Text) = "Hourly Not to Exceed") Then
 
-                ' Val reads the leading number, and CInt then rounds half to even. For example,
-                ' "0.4" gives 0 and "0.5" gives 0, so both are rejected, while "0.6" gives 1 and
-                ' is accepted.
-                If CInt(Val(txtContractAmt.Text)) <= 0 Then
+                ' CDec reads the amount, including currency formatting, so any positive amount
+                ' such as "0.4" is accepted.
+                If CDec(txtContractAmt.Text) <= 0 Then
                     Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript> alert('You need to specify a contract amount greater than zero.'); </script>")
                     Return True
                 End If
@@ -318,7 +317,9 @@ Partial Public Class Project
             End If
 
         Catch ex As Exception
-            '  just return checked back - this not will be full-proof
+            '  the check could not run, so the entry is not saved
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript> alert('The " & Session("gs_Project_CusLabels_0") & " ID could not be checked. Please try again.'); </script>")
+            Return True
         Finally
             cmd.Dispose()
         End Try

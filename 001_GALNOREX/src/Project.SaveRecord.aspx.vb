@@ -369,7 +369,7 @@ Partial Public Class Project
             ' untouched. The same rule applies to every amount below.
             If Session("ProjectConAmt") <> "" Then
                 If IsNumeric(Val(Session("ProjectConAmt"))) Then
-                    drProj.Item("ProjectConAmt") = Val(Session("ProjectConAmt"))
+                    drProj.Item("ProjectConAmt") = CDec(Session("ProjectConAmt"))
                 End If
             End If
 

@@ -79,7 +79,7 @@ Partial Public Class Project
             End If
 
             If (Session("ProjectConType") = "Recurring" Or Session("ProjectConType") = "Recurring With Cap") Or Session("ProjectConType") = "Recurring + Expense" Then
-                If Val(txtContractAmt.Text) > 0 Then
+                If CDec(txtContractAmt.Text) > 0 Then
 
                 Else
                     Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Contract Amount Alert", "<script language=Javascript> alert('You need to specify a contract amount greater than  zero.' ); </script>")
