@@ -241,6 +241,7 @@ Partial Public Class Project
             If IsDBNull(Session("ProjStartDateYear")) = False Then
                 lstClient = cmbStartYear.Items.FindByText(Session("ProjStartDateYear"))
                 If lstClient Is Nothing Then
+                    cmbStartYear.Items.Add(CStr(Session("ProjStartDateYear")))
                     cmbStartYear.SelectedValue = Session("ProjStartDateYear")
                 Else
                     cmbStartYear.SelectedValue = Session("ProjStartDateYear")
@@ -389,7 +390,7 @@ Partial Public Class Project
 
         If dt.Rows.Count > 0 Then
             Session("Proj_TaxExempted") = dt.Rows(0)("NoTax")
-            Session("Proj_TaxExempted") = CBool(Session("Proj_TaxExempted"))
+            Session("Proj_TaxExempted") = Not IsDBNull(Session("Proj_TaxExempted")) AndAlso CBool(Session("Proj_TaxExempted"))
             'If it is true then make it -1 in the project table
             If Session("Proj_TaxExempted") = True Then
                 Session("Proj_TaxExempted") = "-1"
@@ -398,7 +399,7 @@ Partial Public Class Project
             End If
 
             Session("pJoint_Invoice") = dt.Rows(0)("Joint_Invoice")
-            Session("pJoint_Invoice") = CBool(Session("pJoint_Invoice"))
+            Session("pJoint_Invoice") = Not IsDBNull(Session("pJoint_Invoice")) AndAlso CBool(Session("pJoint_Invoice"))
             ' The client's joint-invoice flag can only switch the option on. When the client's
             ' value is false, the checkbox's current state is kept (-1 or 0), so a checked box
             ' stays checked.
@@ -409,7 +410,7 @@ Partial Public Class Project
             End If
 
             Session("pEmail_Invoice") = dt.Rows(0)("Email_Invoice")
-            Session("pEmail_Invoice") = CBool(Session("pEmail_Invoice"))
+            Session("pEmail_Invoice") = Not IsDBNull(Session("pEmail_Invoice")) AndAlso CBool(Session("pEmail_Invoice"))
             ' Same rule as joint invoicing: a client with e-mail invoicing forces "-1", and
             ' otherwise the checkbox decides.
             If Session("pEmail_Invoice") = True Then
