@@ -16,6 +16,7 @@ Partial Class Project_ProjectControl2
 #End Region
 
     Protected Sub btnSave_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnSave.Click
+        If Not fp_HoursAndUnitsAreNumbers() Then Return
 
         Obj_ProjCtrl2.EmployeeID = txtEmployee.Text
         Obj_ProjCtrl2.ProjectID = txtProject.Text
@@ -39,6 +40,7 @@ Partial Class Project_ProjectControl2
     End Sub
 
     Protected Sub lnkSave_Click(sender As Object, e As System.EventArgs) Handles lnkSave.Click
+        If Not fp_HoursAndUnitsAreNumbers() Then Return
 
 
         Obj_ProjCtrl2.EmployeeID = txtEmployee.Text
@@ -94,6 +96,14 @@ Partial Class Project_ProjectControl2
             Response.End()
         End If
         fp_GetPCSecurity(Session("gs_UserID"))
+        ' Checked here as well as at PreRender, so that a click from a user without access runs no
+        ' handler.
+        If Session("gb_SecurityOn") = True Then
+            If Session("PCSecurity")(0) = 0 Then
+                Response.Write("<left><font face=Arial><b>You don't have VelroVio Permissions to access this page.<br>Please contact your System Administrator.<br>Thank You!")
+                Response.End()
+            End If
+        End If
 
         If Obj_ProjCtrl2 Is Nothing Then
             If Session("gs_DataProvider").ToUpper() = "JET" Then
@@ -285,6 +295,7 @@ Partial Class Project_ProjectControl2
                 Return
                 'If the user didn't provide all the necissary information
             End If
+            If Not fp_HoursAndUnitsAreNumbers() Then Return
             Obj_ProjCtrl2.EmployeeID = txtEmployee.Text
             Obj_ProjCtrl2.ProjectID = txtProject.Text
             Obj_ProjCtrl2.ExpenseID = txtExpense.Text
@@ -313,6 +324,7 @@ Partial Class Project_ProjectControl2
                 Return
                 'If the user didn't provide all the necissary information
             End If
+            If Not fp_HoursAndUnitsAreNumbers() Then Return
             Obj_ProjCtrl2.EmployeeID = txtEmployee.Text
             Obj_ProjCtrl2.ProjectID = txtProject.Text
             Obj_ProjCtrl2.ExpenseID = txtExpense.Text
@@ -435,5 +447,10 @@ Partial Class Project_ProjectControl2
         Session("ProjCtrl2Exp") = clsGetDatatables.GetDataTable(DORVEDOR_TableName.Expenses, DORVEDOR_Status.Active, DORVEDOR_CallingPage.TimeCardPage)
 
     End Sub
+    Private Function fp_HoursAndUnitsAreNumbers() As Boolean
+        ' Control hours and units are blank or numbers; other text would throw where it is
+        ' converted, so the save or update is not run.
+        Return (txtControlHours.Text.Trim() = "" OrElse IsNumeric(txtControlHours.Text)) AndAlso (txtControlUnits.Text.Trim() = "" OrElse IsNumeric(txtControlUnits.Text))
+    End Function
 End Class
 End Namespace
