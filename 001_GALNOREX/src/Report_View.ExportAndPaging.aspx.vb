@@ -280,7 +280,7 @@ Partial Public Class Report_View
         Else
             ' Trim binds to the empty literal, so this only turns a missing session value into ""
             ' and treats it as no bill selected.
-            If Session("BR_TEDProjectID") & "".Trim() = "" Then
+            If (Session("BR_TEDProjectID") & "").Trim() = "" Then
                 Label1.Text = "Please select a Bill before printing"
                 ' The viewer is hidden so only the message shows.
                 CrystalReportViewer1.Visible = False

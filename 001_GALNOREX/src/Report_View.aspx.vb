@@ -114,7 +114,7 @@ Partial Public Class Report_View
 
                 ' A missing session value joined to "" gives "", so a value that was never set
                 ' counts as no invoice selected.
-                If Session("IR_ContractType") & "".Trim = "" Then
+                If (Session("IR_ContractType") & "").Trim = "" Then
                     Label1.Text = "Please select an Invoice before printing"
                     Me.CrystalReportViewer1.Visible = False
                     Exit Sub
@@ -136,7 +136,7 @@ Partial Public Class Report_View
             ElseIf Session("Report_Name") = ("BR") Then
                 Session("CalledFrom") = "Billing\BReview.aspx"
 
-                If Session("BR_TEDProjectID") & "".Trim = "" Then
+                If (Session("BR_TEDProjectID") & "").Trim = "" Then
                     Label1.Text = "Please select a Bill before printing"
                     Me.CrystalReportViewer1.Visible = False
                     Exit Sub
