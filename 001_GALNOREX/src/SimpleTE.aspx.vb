@@ -718,7 +718,7 @@ tmpSkip:
         Dim userSettings As String = String.Empty
 
         Session("TCWV_EmployeeListSortField") = GALNOREX.mdlGProc.gf_GetSettings(CType(Session("cnGlobal"), OleDbConnection), "TCWV_EMP_SORTFLD", "EmployeeID", True, sUserID)
-        userSettings = GALNOREX.mdlGProc.gf_GetSettings(CType(Session("cnGlobal"), OleDbConnection), "TCWV_GRD_SORTFLD", "ASC", True, Session(""))
+        userSettings = GALNOREX.mdlGProc.gf_GetSettings(CType(Session("cnGlobal"), OleDbConnection), "TCWV_GRD_SORTFLD", "ASC", True, sUserID)
         Session("TCWV_GridSortOrder") = userSettings
 
         Session("TCWV_ProjectListSortField") = GALNOREX.mdlGProc.gf_GetSettings(CType(Session("cnGlobal"), OleDbConnection), "TCWV_PROJ_SORTFLD", "ProjectID", True, sUserID)
@@ -881,10 +881,23 @@ tmpSkip:
     End Sub
     Private Sub fp_AddNewRow()
 
+        Dim fldNames() As String = {"txtProjectID", "txtActivityID", "txtTEDescription", "H0", "H1", "H2", "H3", "H4", "H5", "H6"}
+        Dim keptRows As Integer = gridTESimple.Rows.Count
+        Dim typed(keptRows, fldNames.Length) As String
+        For r As Integer = 0 To keptRows - 1
+            For f As Integer = 0 To fldNames.Length - 1
+                typed(r, f) = DirectCast(gridTESimple.Rows(r).FindControl(fldNames(f)), TextBox).Text
+            Next
+        Next
         Dim newDR As DataRow = dtNew.NewRow
         dtNew.Rows.Add(newDR)
         gridTESimple.DataSource = dtNew
         gridTESimple.DataBind()
+        For r As Integer = 0 To keptRows - 1
+            For f As Integer = 0 To fldNames.Length - 1
+                DirectCast(gridTESimple.Rows(r).FindControl(fldNames(f)), TextBox).Text = typed(r, f)
+            Next
+        Next
     End Sub
     Private Function fp_ValidatebeforeSave(ByVal pdate As String, ByVal paHours As String, ByVal pTEHours As String) As String
 
@@ -984,13 +997,17 @@ tmpSkip:
             obj.ProjectTable = GALNOREX.mdlGProc.gf_GetDataTable(CType(Session("cnGlobal"), OleDbConnection), "Select * FROM Project WHERE ProjectID='" & fp_SqlText(pProject) & "'", 0, 10, 10, False)
         End If
 
-        obj.IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = IGNORE_OTRatesFor_COMP_VAC_SICK_HOL
+        obj.IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = CBool(Session("IGNORE_OTRatesFor_COMP_VAC_SICK_HOL")) AndAlso (Activity = Session("gs_DefaultGENVAC") Or Activity = Session("gs_DefaultGENSICK") Or Activity = Session("gs_DefaultGENHOL") Or Activity = Session("gs_DefaultGENCOMP"))
 
         'check if the EmployeeID is authorized to log time against the selected budgetid
         'Selected BudgetID
         Dim _BudgetID As String
         Dim _use_EmpfromBudgetOnly As Short
         If Me.cmbViewBy.SelectedIndex = 0 Or Me.cmbViewBy.SelectedIndex = 1 Then
+            If obj.ProjectTable Is Nothing OrElse obj.ProjectTable.Rows.Count = 0 Then
+                rtnMessage = "The " & Session("gs_Project_CusLabels_0") & " id was not found."
+                Return False
+            End If
             _BudgetID = CStr(obj.ProjectTable.Rows(0).Item("BudgetID") & "")
             _use_EmpfromBudgetOnly = CShort(obj.ProjectTable.Rows(0).Item("Use_EmpfromBudgetOnly") & "")
             If _use_EmpfromBudgetOnly = -1 And _BudgetID <> "" Then
@@ -1008,8 +1025,9 @@ tmpSkip:
                     _dr.Close()
                     _SQL = "SELECT EmployeeGroupDetail.EmployeeID FROM BudgetActivity INNER JOIN EmployeeGroupDetail "
                     _SQL &= "ON BudgetActivity.EGID = EmployeeGroupDetail.EGID WHERE "
-                    _SQL &= "((BudgetActivity.BudgetID = '" & fp_SqlText(_BudgetID) & "'));"
+                    _SQL &= "((BudgetActivity.BudgetID = '" & fp_SqlText(_BudgetID) & "') AND (EmployeeGroupDetail.EmployeeID = ?));"
                     _cmd.CommandText = _SQL
+                    _cmd.Parameters.AddWithValue("@EmployeeID", obj.EmployeeID & "")
                     _dr = _cmd.ExecuteReader
                     If Not _dr.Read Then
                         'the user is not in the budget
@@ -1096,17 +1114,17 @@ SkipResettingTxtBox:
 
         Dim CurrentEmployeeID As String = String.Empty
         Dim CurrentProjectID As String = String.Empty
-        CurrentEmployeeID = txtEmpProj.Text
+        CurrentEmployeeID = fp_UrlText(txtEmpProj.Text)
         CurrentProjectID = ""
 
         If cmbViewBy.SelectedIndex = 0 Then
             lblEmpProj.Text = Session("gs_Employee_CusLabels_0")
-            lstcmbEmp1.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=st&txtBx=1&ReqObj=0&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & CurrentEmployeeID & "&CRul=True" & "&cPID=" & CurrentProjectID & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=txtEmpProj&flts=" & chkFilters.Checked & "','List_Form','status=1,top=20,left=70,toolbar=0,width=590,height=610,scrollbars=1,resizable=0')")
-            lstProject.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=st&txtBx=2&ReqObj=0&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & CurrentEmployeeID & "&CRul=True" & "&cPID=" & CurrentProjectID & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=' + currentProjectCell + '&flts=" & chkFilters.Checked & "','List_Form','status=1,top=20,left=70,toolbar=0,width=580,height=600,scrollbars=1,resizable=0')")
+            lstcmbEmp1.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=st&txtBx=1&ReqObj=0&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & CurrentEmployeeID.Replace("%", "%25") & "&CRul=True" & "&cPID=" & CurrentProjectID & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=txtEmpProj&flts=" & chkFilters.Checked & "','List_Form','status=1,top=20,left=70,toolbar=0,width=590,height=610,scrollbars=1,resizable=0')")
+            lstProject.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=st&txtBx=2&ReqObj=0&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & CurrentEmployeeID.Replace("%", "%25") & "&CRul=True" & "&cPID=" & CurrentProjectID & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=' + currentProjectCell + '&flts=" & chkFilters.Checked & "','List_Form','status=1,top=20,left=70,toolbar=0,width=580,height=600,scrollbars=1,resizable=0')")
         ElseIf cmbViewBy.SelectedIndex = 1 Then
             lblEmpProj.Text = Session("VNDRCustonLabel")
-            lstcmbEmp1.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=st&txtBx=1&ReqObj=2&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & CurrentEmployeeID & "&CRul=True" & "&cPID=" & CurrentProjectID & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=txtEmpProj&flts=" & chkFilters.Checked & "' ,'List_Form','status=1,top=20,left=70,toolbar=0,width=590,height=610,scrollbars=1,resizable=0')")
-            lstProject.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=st&txtBx=2&ReqObj=2&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & CurrentEmployeeID & "&CRul=True" & "&cPID=" & CurrentProjectID & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=' + currentProjectCell + '&flts=" & chkFilters.Checked & "','List_Form','status=1,top=20,left=70,toolbar=0,width=580,height=600,scrollbars=1,resizable=0')")
+            lstcmbEmp1.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=st&txtBx=1&ReqObj=2&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & CurrentEmployeeID.Replace("%", "%25") & "&CRul=True" & "&cPID=" & CurrentProjectID & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=txtEmpProj&flts=" & chkFilters.Checked & "' ,'List_Form','status=1,top=20,left=70,toolbar=0,width=590,height=610,scrollbars=1,resizable=0')")
+            lstProject.Attributes.Add("href", "javascript:OpenCustomizedPage('frmList.aspx?frm=st&txtBx=2&ReqObj=2&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & CurrentEmployeeID.Replace("%", "%25") & "&CRul=True" & "&cPID=" & CurrentProjectID & "&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=' + currentProjectCell + '&flts=" & chkFilters.Checked & "','List_Form','status=1,top=20,left=70,toolbar=0,width=580,height=600,scrollbars=1,resizable=0')")
         End If
         lstActivity.Attributes.Add("onclick", "javascript:var Nwnd= window.open('../TimeExpense/frmList.aspx?frm=st&txtBx=3&ReqObj=" & CStr(cmbViewBy.SelectedIndex) & "&EmpMNGR=" & Session("gi_TEAllow_RUD_EmpMNGR") & "&TERUDNUrTEs=" & Session("giTERUDNUrTEs") & "&cEID=" & CurrentEmployeeID & "&CRul=True" & "&cPID=' + currentProjectValue + '&PC=" & Session("UseProjectCtrl") & "&reqtextbxName=' + currentActivityCell + '&flts=" & chkFilters.Checked & "','List_Form','status=1,top=20,left=70,toolbar=0,width=720,height=580,scrollbars=1,resizable=0');Nwnd.focus();return false;")
     End Sub
@@ -1240,6 +1258,11 @@ SkipResettingTxtBox:
         'doubles the quotes so the value can be placed inside a SQL string literal
         If pValue Is Nothing Then Return ""
         Return pValue.Replace("'", "''")
+    End Function
+    Private Function fp_UrlText(ByVal pValue As String) As String
+        'encodes the value so it can be placed in a query string inside a script string
+        If pValue Is Nothing Then Return ""
+        Return HttpUtility.UrlEncode(pValue).Replace("'", "%27")
     End Function
     Private Sub fp_SubmitAll()
         MaintainScrollPositionOnPostBack = False

@@ -122,7 +122,7 @@ Partial Public Class TimeEntryPage
 
         objTimeEntry.IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = IGNORE_OTRatesFor_COMP_VAC_SICK_HOL
 
-        If cmbViewBy.SelectedIndex = "0" Or cmbViewBy.SelectedIndex = "2" Then
+        If (cmbViewBy.SelectedIndex = "0" Or cmbViewBy.SelectedIndex = "2") AndAlso objTimeEntry.ProjectTable.Rows.Count > 0 Then
 
             Dim BudgetID As String
             Dim UIE_EfB As Short
