@@ -147,10 +147,11 @@ Partial Public Class TimeEntryPage
                     dr01.Close()
                     sSQL = "SELECT EmployeeGroupDetail.EmployeeID FROM BudgetActivity INNER JOIN EmployeeGroupDetail "
                     sSQL = sSQL & "ON BudgetActivity.EGID = EmployeeGroupDetail.EGID WHERE "
-                    sSQL = sSQL & "((BudgetActivity.BudgetID = ?));"
+                    sSQL = sSQL & "((BudgetActivity.BudgetID = ?) AND (EmployeeGroupDetail.EmployeeID = ?));"
                     cmd00.CommandText = sSQL
                     cmd00.Parameters.Clear()
                     cmd00.Parameters.AddWithValue("@BudgetID", BudgetID)
+                    cmd00.Parameters.AddWithValue("@EmployeeID", objTimeEntry.EmployeeID & "")
                     dr01 = cmd00.ExecuteReader
                     If Not dr01.Read Then
                         If Not dr01.IsClosed Then dr01.Close()
