@@ -1361,7 +1361,7 @@ SkipResettingTxtBox:
         Dim SelectedDate As Date
         SelectedDate = Calendar1.SelectedDate
 
-        If DateAndTime.Year(SelectedDate) > 2010 Or DateAndTime.Year(SelectedDate) < 1980 Then
+        If DateAndTime.Year(SelectedDate) < 1980 Or ddYear.Items.FindByValue(CStr(DateAndTime.Year(SelectedDate))) Is Nothing Then
             Exit Sub
         End If
 

@@ -169,7 +169,7 @@ Partial Public Class TimeEntryPage
             End If
 
         Else
-            If Me.txtaHours.Text = "" Or Me.txtaHours.Text = "0" Or Me.txtaHours.Text = "0.0" Or Me.txtTEHours.Text = "" Or Me.txtTEHours.Text = "0" Or Me.txtTEHours.Text = "0.0" Then
+            If fp_IsZeroHours(Me.txtaHours.Text) Or fp_IsZeroHours(Me.txtTEHours.Text) Then
                 Page.ClientScript.RegisterClientScriptBlock(GetType(TimeEntryPage), "Alert Message", "<script language=Javascript> alert('Zero Hour Time entry is not allowed.'); </script>")
                 Exit Sub
             Else
@@ -192,6 +192,11 @@ Partial Public Class TimeEntryPage
         End If
         Me.fp_Refresh(0, "ASC")
     End Sub
+
+    Private Function fp_IsZeroHours(ByVal s As String) As Boolean
+        Dim v As Double
+        Return s.Trim = "" OrElse (Double.TryParse(s.Trim, v) AndAlso v = 0)
+    End Function
 
 
     Private Sub cmdSave_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles cmdSave.Click
@@ -234,7 +239,7 @@ Partial Public Class TimeEntryPage
                 End If
             End If
         Else
-            If Me.txtaHours.Text = "" Or Me.txtaHours.Text = "0" Or Me.txtaHours.Text = "0.0" Or Me.txtTEHours.Text = "" Or Me.txtTEHours.Text = "0" Or Me.txtTEHours.Text = "0.0" Then
+            If fp_IsZeroHours(Me.txtaHours.Text) Or fp_IsZeroHours(Me.txtTEHours.Text) Then
                 Page.ClientScript.RegisterClientScriptBlock(GetType(TimeEntryPage), "Alert Message", "<script language=Javascript> alert('Zero Hour Time entry is not allowed.'); </script>")
                 Exit Sub
             Else
@@ -347,7 +352,7 @@ Partial Public Class TimeEntryPage
 
         Dim d_date As Date = Me.Calendar1.SelectedDate
         ''VSS 4.0.61
-        If Year(d_date) > 2010 Or Year(d_date) < 1980 Then
+        If Year(d_date) < 1980 Or (rViewBy2.Checked = True AndAlso Me.ddYear2.Items.FindByValue(CStr(Year(d_date))) Is Nothing) Or (rViewBy2.Checked = False AndAlso Me.ddYear.Items.FindByValue(CStr(Year(d_date))) Is Nothing) Then
             Exit Sub
         End If
         If rViewBy2.Checked = True Then

@@ -160,7 +160,7 @@ Partial Public Class TimeEntryPage
             Exit Sub
         End If
 
-        ' When zero-hour entries are not allowed, only the exact texts "", "0" and "0.0" count as
+        ' When zero-hour entries are not allowed, a blank or any text that reads as zero counts as
         ' zero. A rejected entry disables Save and returns without refreshing.
         If gf_GetSettings(CType(Session("cnGlobal"), OleDb.OleDbConnection), "ALLOW_ZERO_HR_TE", "1", False, "") Then
             If updateTimeEntry() = False Then
@@ -172,7 +172,7 @@ Partial Public Class TimeEntryPage
             End If
 
         Else
-            If txtaHours.Text = "" Or txtaHours.Text = "0" Or txtaHours.Text = "0.0" Or txtTEHours.Text = "" Or txtTEHours.Text = "0" Or txtTEHours.Text = "0.0" Then
+            If fp_IsZeroHours(txtaHours.Text) Or fp_IsZeroHours(txtTEHours.Text) Then
                 cmdSave.Enabled = False
                 lnkSave.Enabled = False
                 Exit Sub
@@ -230,7 +230,7 @@ Partial Public Class TimeEntryPage
             End If
 
         Else
-            If txtaHours.Text = "" Or txtaHours.Text = "0" Or txtaHours.Text = "0.0" Or txtTEHours.Text = "" Or txtTEHours.Text = "0" Or txtTEHours.Text = "0.0" Then
+            If fp_IsZeroHours(txtaHours.Text) Or fp_IsZeroHours(txtTEHours.Text) Then
                 cmdSave.Enabled = False
                 lnkSave.Enabled = False
                 Exit Sub
