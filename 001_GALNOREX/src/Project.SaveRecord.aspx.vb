@@ -305,10 +305,9 @@ Partial Public Class Project
             ad.Fill(dt)
             drProj = dt.NewRow
 
-            ' Only the exact pattern "d/MM/yyyy" builds the text day first. Every other culture
-            ' pattern, including "dd/MM/yyyy", builds it month first before CDate parses it with
-            ' the current culture.
-            If System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern = "d/MM/yyyy" Then
+            ' A day-first culture pattern builds the text day first. Every other culture pattern
+            ' builds it month first before CDate parses it with the current culture.
+            If System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern.StartsWith("d") Then
                 drProj.Item("ProjectStartDate") = CDate(Session("ProjStartDateDay") & "/" & Session("ProjStartDateMonth") & "/" & Session("ProjStartDateYear"))
             Else
                 drProj.Item("ProjectStartDate") = CDate(Session("ProjStartDateMonth") & "/" & Session("ProjStartDateDay") & "/" & Session("ProjStartDateYear"))
@@ -319,7 +318,7 @@ Partial Public Class Project
             If Session("DueDateMonth") = "MM" Or Session("DueDateDay") = "DD" Or Session("DueDateYear") = "YYYY" Then
                 drProj.Item("DueDate") = DBNull.Value
             Else
-                If System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern = "d/MM/yyyy" Then
+                If System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern.StartsWith("d") Then
                     drProj.Item("DueDate") = CDate(Session("DueDateDay") & "/" & Session("DueDateMonth") & "/" & Session("DueDateYear"))
                 Else
                     drProj.Item("DueDate") = CDate(Session("DueDateMonth") & "/" & Session("DueDateDay") & "/" & Session("DueDateYear"))

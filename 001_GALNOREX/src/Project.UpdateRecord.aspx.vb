@@ -142,7 +142,7 @@ Partial Public Class Project
 
             ' <Snippet5>
             Dim pdStartDate As Date
-            If System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern = "d/MM/yyyy" Then
+            If System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern.StartsWith("d") Then
                 pdStartDate = Session("ProjStartDateDay") & "/" & Session("ProjStartDateMonth") & "/" & Session("ProjStartDateYear")
             Else
                 pdStartDate = Session("ProjStartDateMonth") & "/" & Session("ProjStartDateDay") & "/" & Session("ProjStartDateYear")
@@ -162,7 +162,7 @@ Partial Public Class Project
                 lsSQL &= "DueDate = NULL,"
             Else
                 Dim pdDueDate As Date
-                If System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern = "d/MM/yyyy" Then
+                If System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern.StartsWith("d") Then
                     pdDueDate = Session("DueDateDay") & "/" & Session("DueDateMonth") & "/" & Session("DueDateYear")
                 Else
                     pdDueDate = Session("DueDateMonth") & "/" & Session("DueDateDay") & "/" & Session("DueDateYear")

@@ -285,7 +285,7 @@ Public Class TimeExpense_SimpleTE
     Private Sub fp_PreviousWeek()
         If ddMonth.SelectedValue = "1" And ddDay.SelectedValue = "1" And ddYear.SelectedValue = "1980" Then Exit Sub
         Dim sDate As String
-        If DateTimeFormatInfo.CurrentInfo.ShortDatePattern = "d/MM/yyyy" Then 'Changed for Web config file grouping
+        If DateTimeFormatInfo.CurrentInfo.ShortDatePattern.StartsWith("d") Then 'Changed for Web config file grouping
             sDate = ddDay.SelectedValue & "/" & ddMonth.SelectedValue & "/" & ddYear.SelectedValue
         Else
             sDate = ddMonth.SelectedValue & "/" & ddDay.SelectedValue & "/" & ddYear.SelectedValue
@@ -306,7 +306,7 @@ Public Class TimeExpense_SimpleTE
             Dim sEmpProj As String = txtEmpProj.Text
             Dim sDate As String
             Dim fromDate As String = ""
-            If DateTimeFormatInfo.CurrentInfo.ShortDatePattern = "d/MM/yyyy" Then 'Changed for Web config file grouping
+            If DateTimeFormatInfo.CurrentInfo.ShortDatePattern.StartsWith("d") Then 'Changed for Web config file grouping
                 sDate = ddDay.SelectedValue & "/" & ddMonth.SelectedValue & "/" & ddYear.SelectedValue
             Else
                 sDate = ddMonth.SelectedValue & "/" & ddDay.SelectedValue & "/" & ddYear.SelectedValue
@@ -574,7 +574,7 @@ Public Class TimeExpense_SimpleTE
     Private Sub fp_NextWeek()
         If ddMonth.SelectedValue = "12" And ddDay.SelectedValue = "31" And ddYear.SelectedValue = "2010" Then Exit Sub
         Dim sDate As String
-        If DateTimeFormatInfo.CurrentInfo.ShortDatePattern = "d/MM/yyyy" Then 'Changed for Web config file grouping
+        If DateTimeFormatInfo.CurrentInfo.ShortDatePattern.StartsWith("d") Then 'Changed for Web config file grouping
             sDate = ddDay.SelectedValue & "/" & ddMonth.SelectedValue & "/" & ddYear.SelectedValue
         Else
             sDate = ddMonth.SelectedValue & "/" & ddDay.SelectedValue & "/" & ddYear.SelectedValue

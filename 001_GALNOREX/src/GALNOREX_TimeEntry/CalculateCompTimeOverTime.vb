@@ -169,7 +169,7 @@ Public Class CalculateCompTimeOverTime
                 ' The date text is built in the order of the current short date pattern so the
                 ' conversion to Date reads day and month correctly. Days 1-15 form the first half
                 ' and the 16th to month end the second.
-                If DateTimeFormatInfo.CurrentInfo.ShortDatePattern = "d/MM/yyyy" Then
+                If DateTimeFormatInfo.CurrentInfo.ShortDatePattern.StartsWith("d") Then
                     If _StartDate.Day < 16 Then
                         'Start Date
                         _StartDate = "#1/" & _StartDate.Month & "/" & _StartDate.Year & "#"
