@@ -19,7 +19,7 @@ Partial Public Class TimeEntryPage : Inherits System.Web.UI.Page
 
         Dim ls_sql1 As String
         Dim lcmdUserInfo As New System.Data.OleDb.OleDbCommand
-        Dim ls_AllowOT As String = String.Empty
+        Dim ls_AllowOT As String = "False"
         lcmdUserInfo.Connection = Session("cnGlobal")
 
         Dim fl_CurHours As Single
@@ -47,7 +47,7 @@ Partial Public Class TimeEntryPage : Inherits System.Web.UI.Page
         ls_sql1 = "SELECT StandardHours FROM Employee WHERE EmployeeID = '" & pEmployeeID & "';"
         ls_EHrs = gf_ExecuteQueryScalar(ls_sql1, Session("cnGlobal"))
         If ls_EHrs = "" Then ls_EHrs = "0"
-        fl_EHrs = CInt(ls_EHrs)
+        fl_EHrs = CSng(ls_EHrs)
 
 
         If ls_AllowOT Then     'Allow OT only if this flag is on for employee
@@ -59,7 +59,7 @@ Partial Public Class TimeEntryPage : Inherits System.Web.UI.Page
             ls_sql1 = "SELECT StandardDayHours FROM Employee WHERE EmployeeID = '" & pEmployeeID & "';"
             ls_EHrs = gf_ExecuteQueryScalar(ls_sql1, Session("cnGlobal"))
             If ls_EHrs = "" Then ls_EHrs = "0"
-            fl_EDayHrs = CInt(ls_EHrs)
+            fl_EDayHrs = CSng(ls_EHrs)
             If fl_EDayHrs > 0 Then
 
                 ld_CurDate = ls_TEDate
@@ -113,14 +113,14 @@ Partial Public Class TimeEntryPage : Inherits System.Web.UI.Page
                     ls_sql1 = "SELECT SUM(TimeEntry.aHours)" & _
                         " FROM TimeEntry" & _
                         " WHERE EmployeeID = '" & pEmployeeID & "'" & _
-                        " AND TimeEntry.TEDate BETWEEN '" & ld_CurDate & "' AND '" & ld_WkEndDate & "';"
+                        " AND TimeEntry.TEDate BETWEEN '" & ld_CurDate.ToString("s", System.Globalization.CultureInfo.InvariantCulture) & "' AND '" & ld_WkEndDate.ToString("s", System.Globalization.CultureInfo.InvariantCulture) & "';"
                 Else
                     ld_CurDate = FormatDateTime(ld_CurDate, DateFormat.ShortDate)
                     ld_WkEndDate = FormatDateTime(ld_WkEndDate, DateFormat.ShortDate)
                     ls_sql1 = "SELECT SUM(TimeEntry.aHours)" & _
                         " FROM TimeEntry" & _
                         " WHERE EmployeeID = '" & pEmployeeID & "'" & _
-                        " AND TimeEntry.TEDate BETWEEN #" & ld_CurDate & "# AND #" & ld_WkEndDate & "#;"
+                        " AND TimeEntry.TEDate BETWEEN #" & ld_CurDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "# AND #" & ld_WkEndDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "#;"
                 End If
 
                 lcmdUserInfo.CommandText = ls_sql1
@@ -177,6 +177,7 @@ Partial Public Class TimeEntryPage : Inherits System.Web.UI.Page
             End If
 
             lcmdUserInfo.CommandText = ls_sql1
+            fl_CurHours = 0
             If IsDBNull(lcmdUserInfo.ExecuteScalar) = False Then fl_CurHours = lcmdUserInfo.ExecuteScalar
             fl_SumHours = fl_CurHours
             fl_CurHours = fl_CurHours + pHours
