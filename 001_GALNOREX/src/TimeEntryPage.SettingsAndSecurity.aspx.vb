@@ -223,7 +223,7 @@ Partial Public Class TimeEntryPage
         Dim s As String = String.Empty
 
         Session("TCWV_EmployeeListSortField") = gf_GetSettings(Session("cnGlobal"), "TCWV_EMP_SORTFLD", "EmployeeID", True, sUserID)
-        s = gf_GetSettings(Session("cnGlobal"), "TCWV_GRD_SORTFLD", "ASC", True, Session(""))
+        s = gf_GetSettings(Session("cnGlobal"), "TCWV_GRD_SORTFLD", "ASC", True, sUserID)
 
         Session("TCWV_GridSortOrder") = s
         Session("TCWV_ProjectListSortField") = gf_GetSettings(Session("cnGlobal"), "TCWV_PROJ_SORTFLD", "ProjectID", True, sUserID)
@@ -361,6 +361,7 @@ Partial Public Class TimeEntryPage
             End If
         Else
             i = " ASC"
+            Session("UMLastSortOrder") = "ASC"
         End If
 
         fp_Refresh(0, i)
