@@ -89,7 +89,7 @@ Partial Public Class TimeEntryPage
     Protected Sub Page_PreRender(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.PreRender
         ' The user ID is compared upper-cased, so SUPERVISOR in any casing skips the pinning and
         ' the reload below.
-        If CBool(Session("gs_UserID") <> "" And Session("gs_UserID").ToString.ToUpper <> "SUPERVISOR") Then
+        If CBool(Session("gs_UserID") <> "" AndAlso Session("gs_UserID").ToString.ToUpper <> "SUPERVISOR") Then
             If CObj(Session("giTERUDNUrTEs")) = CObj(False) Then
                 If CObj(Session("gi_TEAllow_RUD_EmpMNGR")) = CObj(True) Then
                 Else
