@@ -80,7 +80,7 @@ Partial Public Class ExpenseLogPage2
            tmpEndDate = pDate
            ' The text is built in the session culture's day/month order so CDate at the end
            ' parses it back to the same date.
-           If System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern = "d/MM/yyyy" Then
+           If System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern.StartsWith("d") Then
                If pDate.Day < 16 Then
                    tmpStartDate = "1/" & pDate.Month & "/" & DateAndTime.Year(CDate(tmpStartDate))
                    tmpEndDate = "15/" & pDate.Month & "/" & DateAndTime.Year(CDate(tmpStartDate))
@@ -253,7 +253,7 @@ Partial Public Class ExpenseLogPage2
 
            Dim sFirstDate As String
            'Use the date format sent from the server.
-           If System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern = "d/MM/yyyy" Then
+           If System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern.StartsWith("d") Then
                ' Example: day 5, month 3, year 2024 gives "5/3/2024", which CDate reads in this
                ' culture as 5 March.
                sFirstDate = ddDay.SelectedValue & "/" & ddMonth.SelectedValue & "/" & ddYear.SelectedValue
