@@ -161,7 +161,7 @@ Partial Public Class ExpenseLogPage2
             If b(2) = 0 Then Session("giELAllowDelete") = False
             If b(3) = 0 Then Session("giELAllowAddNew") = False
             If b(4) = 0 Then Session("giELReadAllEmpData") = False
-            If b(5) = 0 Then Session("giELPostWhenEmpIsMgr") = False
+            If b(5) = 0 Then Session("giELPostWhenEmpIsMgr") = False Else Session("giELPostWhenEmpIsMgr") = True
             If b(6) = 0 Then Session("giELAllowPost") = False
             If b(7) = 0 Then Session("giELAccesBillCol") = False
             If b(9) = 0 Then Session("giELAllowRemb") = False
