@@ -262,9 +262,9 @@ Public Class frmList
                     ElseIf BudgetID.Length <> 0 And useEmpfromBudget = True Then
                         Dim budgetstr As String = String.Empty
                         If Reqfrm = "tc1" Or Reqfrm = "tc2" Or Reqfrm = "st" Or Reqfrm = "tmr" Then
-                            budgetstr = " AND (EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetActivity WHERE BudgetID = '" & BudgetID & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetActivity INNER JOIN EmployeeGroupDetail ON BudgetActivity.EGID = EmployeeGroupDetail.EGID WHERE BudgetActivity.BudgetID = '" & BudgetID & "')) "
+                            budgetstr = " AND ((EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetActivity WHERE BudgetID = '" & BudgetID & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetActivity INNER JOIN EmployeeGroupDetail ON BudgetActivity.EGID = EmployeeGroupDetail.EGID WHERE BudgetActivity.BudgetID = '" & BudgetID & "'))) "
                         ElseIf Reqfrm = "el" Then
-                            budgetstr = " AND (EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetExpense WHERE BudgetID = '" & BudgetID & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetExpense INNER JOIN EmployeeGroupDetail ON BudgetExpense.EGID = EmployeeGroupDetail.EGID WHERE BudgetExpense.BudgetID = '" & BudgetID & "')) "
+                            budgetstr = " AND ((EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetExpense WHERE BudgetID = '" & BudgetID & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetExpense INNER JOIN EmployeeGroupDetail ON BudgetExpense.EGID = EmployeeGroupDetail.EGID WHERE BudgetExpense.BudgetID = '" & BudgetID & "'))) "
                         End If
                         cmdSTring = cmdSTring + budgetstr
                     End If
@@ -307,9 +307,9 @@ Public Class frmList
                     ElseIf BudgetID.Length <> 0 And useEmpfromBudget = True Then
                         Dim budgetstr As String = String.Empty
                         If Reqfrm = "tc1" Or Reqfrm = "tc2" Or Reqfrm = "st" Or Reqfrm = "tmr" Then
-                            budgetstr = " AND (EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetActivity WHERE BudgetID = '" & BudgetID & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetActivity INNER JOIN EmployeeGroupDetail ON BudgetActivity.EGID = EmployeeGroupDetail.EGID WHERE BudgetActivity.BudgetID = '" & BudgetID & "')) "
+                            budgetstr = " AND ((EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetActivity WHERE BudgetID = '" & BudgetID & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetActivity INNER JOIN EmployeeGroupDetail ON BudgetActivity.EGID = EmployeeGroupDetail.EGID WHERE BudgetActivity.BudgetID = '" & BudgetID & "'))) "
                         ElseIf Reqfrm = "el" Then
-                            budgetstr = " AND (EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetExpense WHERE BudgetID = '" & BudgetID & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetExpense INNER JOIN EmployeeGroupDetail ON BudgetExpense.EGID = EmployeeGroupDetail.EGID WHERE BudgetExpense.BudgetID = '" & BudgetID & "')) "
+                            budgetstr = " AND ((EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetExpense WHERE BudgetID = '" & BudgetID & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetExpense INNER JOIN EmployeeGroupDetail ON BudgetExpense.EGID = EmployeeGroupDetail.EGID WHERE BudgetExpense.BudgetID = '" & BudgetID & "'))) "
                         End If
                         cmdSTring = cmdSTring + budgetstr
                     End If
@@ -357,9 +357,9 @@ Public Class frmList
                     ElseIf BudgetID.Length <> 0 And useEmpfromBudget = True Then
                         Dim budgetstr As String = String.Empty
                         If Reqfrm = "tc1" Or Reqfrm = "tc2" Or Reqfrm = "st" Or Reqfrm = "tmr" Then
-                            budgetstr = " AND (EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetActivity WHERE BudgetID = '" & BudgetID & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetActivity INNER JOIN EmployeeGroupDetail ON BudgetActivity.EGID = EmployeeGroupDetail.EGID WHERE BudgetActivity.BudgetID = '" & BudgetID & "')) "
+                            budgetstr = " AND ((EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetActivity WHERE BudgetID = '" & BudgetID & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetActivity INNER JOIN EmployeeGroupDetail ON BudgetActivity.EGID = EmployeeGroupDetail.EGID WHERE BudgetActivity.BudgetID = '" & BudgetID & "'))) "
                         ElseIf Reqfrm = "el" Then
-                            budgetstr = " AND (EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetExpense WHERE BudgetID = '" & BudgetID & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetExpense INNER JOIN EmployeeGroupDetail ON BudgetExpense.EGID = EmployeeGroupDetail.EGID WHERE BudgetExpense.BudgetID = '" & BudgetID & "')) "
+                            budgetstr = " AND ((EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetExpense WHERE BudgetID = '" & BudgetID & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetExpense INNER JOIN EmployeeGroupDetail ON BudgetExpense.EGID = EmployeeGroupDetail.EGID WHERE BudgetExpense.BudgetID = '" & BudgetID & "'))) "
                         End If
                         cmdSTring = cmdSTring + budgetstr
                     End If
@@ -472,7 +472,7 @@ Public Class frmList
                     cmdSTring = cmdSTring + "SELECT ControlID FROM ProjectControl WHERE ControlType= 2 AND ProjectID='" & pProjectID & "'"
                     cmdSTring = cmdSTring + ") "
                 ElseIf projCtrlCount = "0" And BudgetID.Length <> 0 And useACfromBudget = True Then
-                    Dim budgetstr As String = " AND (ActivityID IN(SELECT DISTINCT ActivityID FROM BudgetActivity WHERE BudgetID = '" & BudgetID & "')) OR (ActivityID IN(SELECT ActivityGroupDetail.ActivityID FROM BudgetActivity INNER JOIN ActivityGroupDetail ON BudgetActivity.AGID = ActivityGroupDetail.AGID WHERE BudgetActivity.BudgetID = '" & BudgetID & "'))"
+                    Dim budgetstr As String = " AND ((ActivityID IN(SELECT DISTINCT ActivityID FROM BudgetActivity WHERE BudgetID = '" & BudgetID & "')) OR (ActivityID IN(SELECT ActivityGroupDetail.ActivityID FROM BudgetActivity INNER JOIN ActivityGroupDetail ON BudgetActivity.AGID = ActivityGroupDetail.AGID WHERE BudgetActivity.BudgetID = '" & BudgetID & "'))) "
                     cmdSTring = cmdSTring + budgetstr
                 End If
 
@@ -507,7 +507,7 @@ Public Class frmList
                     cmdSTring = cmdSTring + "SELECT ControlID FROM ProjectControl WHERE ControlType= 3 AND ProjectID='" & pProjectID & "'"
                     cmdSTring = cmdSTring + ") "
                 ElseIf CDbl(projCtrlCount) = 0 And BudgetID.Length <> 0 And useECfromBudget = True Then
-                    Dim budgetstr As String = "AND (ExpID IN (SELECT DISTINCT ExpID FROM BudgetExpense WHERE BudgetID = '" & BudgetID & "')) OR (ExpID IN(SELECT ExpenseGroupDetail.ExpID FROM BudgetExpense INNER JOIN ExpenseGroupDetail ON BudgetExpense.ExpID = ExpenseGroupDetail.ExpID WHERE BudgetExpense.BudgetID = '" & BudgetID & "'))"
+                    Dim budgetstr As String = "AND ((ExpID IN (SELECT DISTINCT ExpID FROM BudgetExpense WHERE BudgetID = '" & BudgetID & "')) OR (ExpID IN(SELECT ExpenseGroupDetail.ExpID FROM BudgetExpense INNER JOIN ExpenseGroupDetail ON BudgetExpense.XGID = ExpenseGroupDetail.XGID WHERE BudgetExpense.BudgetID = '" & BudgetID & "'))) "
                     cmdSTring = cmdSTring + budgetstr
                 End If
 
