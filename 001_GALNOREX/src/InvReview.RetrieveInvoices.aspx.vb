@@ -195,9 +195,9 @@ Partial Public Class InvReview
             Dim s_ToDate As String
 
             ' CDate parses with the current culture, so the parts are put in the order that
-            ' culture expects. Under "d/MM/yyyy" it is day/month/year; otherwise it is
+            ' culture expects. Under a day-first pattern it is day/month/year; otherwise it is
             ' month/day/year.
-            If DateTimeFormatInfo.CurrentInfo.ShortDatePattern = "d/MM/yyyy" Then
+            If DateTimeFormatInfo.CurrentInfo.ShortDatePattern.StartsWith("d") Then
 
                 s_FromDate = ddFromDay.SelectedValue & "/" & ddFromMonth.SelectedValue & "/" & ddFromYear.SelectedValue
                 s_ToDate = ddToDay.SelectedValue & "/" & ddToMonth.SelectedValue & "/" & ddToYear.SelectedValue
@@ -382,7 +382,7 @@ Partial Public Class InvReview
 
         rsInvoices = CmdInvoices.ExecuteReader()
 
-        On Error GoTo 0
+        On Error GoTo RetrieveInv_Err
 
         Dim drInv As DataRow
 
