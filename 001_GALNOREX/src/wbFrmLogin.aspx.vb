@@ -21,7 +21,7 @@ Partial Public Class wbFrmLogin
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim strVersion As String
-        If Not Request.QueryString("Show") Is Nothing AndAlso Request.QueryString("Show").ToUpper() = "TRUE" Then
+        If Request.IsLocal AndAlso Not Request.QueryString("Show") Is Nothing AndAlso Request.QueryString("Show").ToUpper() = "TRUE" Then
             Try
                 Response.Write("<DIV>")
                 Response.Write("Request LogonUserIdentity VARIABLE -------------------------")
@@ -1102,10 +1102,10 @@ Partial Public Class wbFrmLogin
         Dim strSecurityTimer As String = gf_GetSecuritySettings(23, UID, Session("cnGlobal"), True)  'to get the timer security
 
         Dim sSecurityTimer() As String = strSecurityTimer.Split("|"c)
-        If sSecurityTimer(0) = 0 Then
+        If sSecurityTimer(0) = "0" Then
             Session("giTimerAllowRun") = False
         End If
-        If sSecurityTimer(2) = 0 Then
+        If sSecurityTimer.Length > 2 AndAlso sSecurityTimer(2) = "0" Then
             Session("giAllowMutipleTimer") = False
         End If
 
@@ -1115,7 +1115,7 @@ Partial Public Class wbFrmLogin
         strSecurityTimer = gf_GetSecuritySettings(8, UID, Session("cnGlobal"), True)
 
         sSecurityTimer = strSecurityTimer.Split("|"c)
-        If sSecurityTimer(0) = 0 Then
+        If sSecurityTimer(0) = "0" Then
             Session("giAllowToUseTC") = False
         End If
 
@@ -1124,7 +1124,7 @@ Partial Public Class wbFrmLogin
         strSecurityTimer = gf_GetSecuritySettings(13, UID, Session("cnGlobal"), True)
 
         sSecurityTimer = strSecurityTimer.Split("|"c)
-        If sSecurityTimer(0) = 0 Then
+        If sSecurityTimer(0) = "0" Then
             Session("AllowRead_IR") = False
         End If
 
@@ -1133,7 +1133,7 @@ Partial Public Class wbFrmLogin
         strSecurityTimer = gf_GetSecuritySettings(10, UID, Session("cnGlobal"), True)
 
         sSecurityTimer = strSecurityTimer.Split("|"c)
-        If sSecurityTimer(0) = 0 Then
+        If sSecurityTimer(0) = "0" Then
             Session("giAllowToUseEL") = False
         End If
     End Function
@@ -1150,7 +1150,7 @@ Partial Public Class wbFrmLogin
                 Session("SYS_AllowRead") = False
             End If
 
-            If lscls_SecurityParams(1) = "0" Then
+            If lscls_SecurityParams.Length > 1 AndAlso lscls_SecurityParams(1) = "0" Then
                 Session("SYS_AllowUpdate") = False
             End If
         End If
