@@ -42,9 +42,9 @@ Partial Public Class Project
         cmdClone.Enabled = CBool(Session("AllowAddNew_Proj"))
         lnkClone.Enabled = CBool(Session("AllowAddNew_Proj"))
         If Session("AllowGroupToUse_Proj") = True Then
-            Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled = false> </script>")
+            Page.ClientScript.RegisterStartupScript(GetType(Project), "Group Button", "<script language=Javascript> var g = document.getElementById('cmdGroup'); if (g) g.disabled = false; </script>")
         Else
-            Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled = true> </script>")
+            Page.ClientScript.RegisterStartupScript(GetType(Project), "Group Button", "<script language=Javascript> var g = document.getElementById('cmdGroup'); if (g) g.disabled = true; </script>")
         End If
         cmdGroup.Enabled = CBool(Session("AllowGroupToUse_Proj"))
         lnkGroup.Enabled = CBool(Session("AllowGroupToUse_Proj"))
@@ -97,6 +97,8 @@ Partial Public Class Project
             cmdf.Dispose()
             cmdf = Nothing
         Catch ex As Exception
+            If cmdf IsNot Nothing Then cmdf.Dispose()
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript> alert('Your search could not be completed. Please check the search value and try again.'); </script>")
         End Try
     End Sub
 
