@@ -19,7 +19,7 @@ Partial Public Class frmWebiServer
                 If chkUseWinAuth.Checked Then
                     gs_ConnectString = "Provider=SQLOLEDB;Data Source=" & fs_ServerName & ";Initial Catalog=" & fs_InitialCatalog & ";Integrated Security = SSPI;"
                 Else
-                    gs_ConnectString = "Provider=SQLOLEDB;Data Source=" & fs_ServerName & ";Initial Catalog=" & fs_InitialCatalog & ";User ID=" & txtSaID.Text.Trim & ";Password=" & fs_DBPwd & ";"
+                    gs_ConnectString = ff_SqlLoginString(fs_InitialCatalog, fs_DBPwd)
                 End If
             Else
                 fs_TempDBDir = txtDb_Path.Text.Trim

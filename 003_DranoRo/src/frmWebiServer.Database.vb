@@ -281,7 +281,7 @@ Partial Public Class frmWebiServer
 			If chkUseWinAuth.Checked Then
 				.ConnectionString = "Provider=SQLOLEDB;Data Source=" & txtServerName.Text.Trim & ";Initial Catalog=;Integrated Security = SSPI;"
 			Else
-				.ConnectionString = "Provider=SQLOLEDB;Data Source=" & txtServerName.Text.Trim & ";Initial Catalog=;User ID=" & txtSaID.Text.Trim & ";Password=" & txtSaPwd.Text.Trim & ";"
+				.ConnectionString = ff_SqlLoginString("", txtSaPwd.Text.Trim)
 			End If
 			.Open()
 		End With
@@ -338,6 +338,19 @@ Partial Public Class frmWebiServer
 		lblStatus.Refresh()
 	End Sub
 	''' <summary>
+	''' The SQL Server login string. The builder quotes an ID or password that holds a semicolon
+	''' or a quote, so it can't break the string or add options to it.
+	''' </summary>
+	Private Function ff_SqlLoginString(ByVal sCatalog As String, ByVal sPwd As String) As String
+		Dim csb As New System.Data.Common.DbConnectionStringBuilder
+		csb("Provider") = "SQLOLEDB"
+		csb("Data Source") = txtServerName.Text.Trim
+		csb("Initial Catalog") = sCatalog
+		csb("User ID") = txtSaID.Text.Trim
+		csb("Password") = sPwd
+		Return csb.ConnectionString
+	End Function
+	''' <summary>
 	''' Only the server and credentials are tested; the catalog is left empty. Before the form is
 	''' loaded, answering Yes repeats the attempt, and any other answer returns False.
 	''' </summary>
@@ -350,7 +363,7 @@ Partial Public Class frmWebiServer
 				If chkUseWinAuth.Checked Then
 					.ConnectionString = "Provider=SQLOLEDB;Data Source=" & txtServerName.Text.Trim & ";Initial Catalog=;Integrated Security = SSPI;"
 				Else
-					.ConnectionString = "Provider=SQLOLEDB;Data Source=" & txtServerName.Text.Trim & ";Initial Catalog=;User ID=" & txtSaID.Text.Trim & ";Password=" & txtSaPwd.Text.Trim & ";"
+					.ConnectionString = ff_SqlLoginString("", txtSaPwd.Text.Trim)
 				End If
 				.Open()
 			End With
@@ -447,6 +460,7 @@ Partial Public Class frmWebiServer
 				End If
 			Loop
 
+			FileClose(llFileNum)
 			llFileNum = FreeFile()
 			FileOpen(llFileNum, ls_PwdfileName, OpenMode.Output)
 			PrintLine(llFileNum, ls_temp)
