@@ -174,7 +174,7 @@ Partial Public Class frmWebiServer
             End If
         End If
 
-        Call gf_Connection(False)
+        If Not eventArgs.Cancel Then Call gf_Connection(False)
     End Sub
     Private Sub txtWebFolder_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtWebFolder.TextChanged
         ' Changes made while fiFormIsLoaded is 0 are ignored, so filling the controls during load
@@ -446,11 +446,11 @@ Partial Public Class frmWebiServer
         Try
             cmd = New OleDbCommand(sSQL, gc_Connection)
 
-            ' If the update fails, the empty Catch ignores the error and shows no message.
+            ' If the update fails, the Catch shows the error in a message.
             cmd.ExecuteNonQuery()
 
-        Catch
-
+        Catch ex As Exception
+            MessageBox.Show("An error occurred while updating the projects." & vbCrLf & vbCrLf & "Error:" & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Finally
             cmd.Dispose()
             If cmd IsNot Nothing Then cmd = Nothing
@@ -473,8 +473,8 @@ Partial Public Class frmWebiServer
 
             cmd.ExecuteNonQuery()
 
-        Catch
-
+        Catch ex As Exception
+            MessageBox.Show("An error occurred while updating the projects." & vbCrLf & vbCrLf & "Error:" & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Finally
             cmd.Dispose()
             If cmd IsNot Nothing Then cmd = Nothing
