@@ -28,7 +28,7 @@ Module mdlGProc
     Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As Int32, ByVal lpString As Int32, ByVal lpFileName As String) As Int32
     Public Declare Function lstrcat Lib "kernel32" Alias "lstrcatA" (ByVal lpString1 As String, ByVal lpString2 As String) As Int32
     Public Declare Function BQHelp Lib "user32" Alias "WinHelpA" (ByVal hwnd As Int32, ByVal lpHelpFile As String, ByVal wCommand As Int32, ByVal dwData As Int32) As Int32
-    Public Declare Function GetSystemMetrics Lib "User32" (ByVal metric As Int32) As Long
+    Public Declare Function GetSystemMetrics Lib "User32" (ByVal metric As Int32) As Int32
     '*******************************************************
     ' Name:	MyTrim()
     ' Abstract:	Remove leading and trailing junk from string
@@ -96,7 +96,7 @@ Module mdlGProc
         If WorkKey Is Nothing Then
             If defaultValue <> "" Then retvalue = defaultValue
         Else
-            retvalue = WorkKey.GetValue(KeyValue)
+            retvalue = WorkKey.GetValue(KeyValue, If(defaultValue <> "", defaultValue, Nothing))
         End If
         If WorkKey IsNot Nothing Then WorkKey.Close()
         gf_GetfromReg = retvalue
@@ -110,7 +110,7 @@ Module mdlGProc
             If WorkKey Is Nothing Then
                 If defaultValue <> "" Then retvalue = defaultValue
             Else
-                retvalue = WorkKey.GetValue(KeyValue)
+                retvalue = WorkKey.GetValue(KeyValue, defaultValue)
             End If
             If WorkKey IsNot Nothing Then WorkKey.Close()
             Return retvalue
@@ -321,7 +321,9 @@ oldversioncheck:
         l_ServiceVersion = FileVersionInfo.GetVersionInfo(Reflection.Assembly.GetExecutingAssembly().Location()).FileBuildPart & ""
 
 
-        If (CInt(l_NewMajorVersion) >= CInt(l_MajorVersion) And CInt(l_NewMinorVersion) >= CInt(l_MinorVersion) And CInt(l_NewServiceVersion) > CInt(l_ServiceVersion)) Then
+        Dim l_HasUpdate As Boolean = False
+        l_HasUpdate = CInt(l_NewMajorVersion) > CInt(l_MajorVersion) OrElse (CInt(l_NewMajorVersion) = CInt(l_MajorVersion) AndAlso (CInt(l_NewMinorVersion) > CInt(l_MinorVersion) OrElse (CInt(l_NewMinorVersion) = CInt(l_MinorVersion) AndAlso CInt(l_NewServiceVersion) > CInt(l_ServiceVersion))))
+        If l_HasUpdate Then
 
 
             If l_paidupdate <> "1" Then
@@ -409,10 +411,12 @@ oldversioncheck:
             resp = wrte.GetResponse
             If ShowProgress = True Then
                 gp_WritetoReg("Software\BRINOMEX\BQWIS07\", "RunUpdate", "0")
-                Dim fstr As IO.FileStream = New IO.FileStream(APP_PATH & "\WSUpdate.exe", IO.FileMode.Create)
+                Dim fstr As IO.FileStream = Nothing
+                Dim frm As msgForm = Nothing
+                Try
+                fstr = New IO.FileStream(APP_PATH & "\WSUpdate.exe", IO.FileMode.Create)
 
                 retstream = resp.GetResponseStream
-                Dim frm As msgForm
                 frm = New msgForm
                 frm.cmdCancel.Visible = True
                 frm.Text1.Visible = False
@@ -420,7 +424,7 @@ oldversioncheck:
                 frm.Text2.Text = "Downloading Update:"
 
                 frm.Show()
-                frm.pbProg.Maximum = resp.ContentLength
+                If resp.ContentLength >= 0 Then frm.pbProg.Maximum = resp.ContentLength
                 gb_CancelPressed = False
                 Do
                     i = retstream.Read(buf, 0, 1000)
@@ -455,6 +459,12 @@ nextStep:
                 End If
 
                 strResp = "Done"
+                Catch ex2 As Exception
+                    If fstr IsNot Nothing Then fstr.Close()
+                    resp.Close()
+                    If frm IsNot Nothing Then frm.Close()
+                    Throw
+                End Try
             Else
 
                 Dim reader As System.IO.StreamReader = New System.IO.StreamReader(resp.GetResponseStream, System.Text.Encoding.UTF7)
