@@ -187,6 +187,9 @@ Public Class ExpenseLogTests
         ' The page registers its refusal under the key of this first alert, so only this one shows.
         Assert.Contains("alert('Assigned Units = 5,   Used = 6,   Left = -1')", b.Html)
         Assert.Equal("", Expense("ELDate = '2026-11-06'"))
+        ' The refused entry stays on the form, with Save on, to be corrected.
+        Assert.Equal("2", InputValue(b.Html, "txtUnits"))
+        Assert.Contains("__doPostBack(&#39;lnkSave&#39;", b.Html)
     End Sub
 
     <Fact>

@@ -37,6 +37,15 @@ Public Class LoginTests
         Assert.Equal("0", site.Query("SELECT COUNT(*) FROM BQUsers WHERE EmployeeID = 'ADMIN'"))
     End Sub
 
+    ' The login's security step for a user with security on and no security rows.
+    <Fact>
+    Public Sub WithSecurityOnAUserWithoutSecurityRowsGetsIn()
+        Dim b As Browser = site.NewBrowser()
+        b.Get("TestSession.aspx?user=T5EMP&security=on")
+        Assert.Equal(200, b.Status)
+        Assert.Contains("txtID", b.Html)
+    End Sub
+
     ' Mono does not implement Request.LogonUserIdentity, so the dump stops after its first heading.
     <Fact>
     Public Sub ShowTrueDumpsDiagnosticsInsteadOfTheForm()

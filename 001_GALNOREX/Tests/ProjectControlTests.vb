@@ -73,6 +73,9 @@ Public Class ProjectControlTests
         Dim b As Browser = Open("ProjectControl2.aspx", "P11-U")
         SelectLine(b, "11d00000-0000-0000-0000-000000000003")
         Assert.Equal("10", BudgetTests.Box(b.Html, "txtControlHours"))
+        ' Hours that are not a number are not written, and the page stays up.
+        Send(b, "lnkUpdate", "txtControlHours", "ten")
+        Assert.Equal(200, b.Status)
         Assert.Contains("The control row has been updated.", Send(b, "lnkUpdate", "txtControlHours", "25"))
         Assert.Equal("P11E1|P11ACT1|25", site.Query("SELECT EmployeeID || '|' || ActivityID || '|' || ControlHours FROM EmployeeProjectData WHERE ProjectID = 'P11-U'"))
     End Sub
@@ -112,6 +115,16 @@ Public Class ProjectControlTests
     End Sub
 
     <Fact>
+    Public Sub AClickAfterTheRightIsTakenAwayChangesNoRows()
+        Dim b As Browser = site.NewBrowser()
+        b.Get("TestSession.aspx?user=P11OFF&security=on&go=ProjectControl2/ProjectControl2.aspx")
+        Send(b, "txtProject", "txtProject", "P11-OFF")
+        site.Query("UPDATE WebSecurity SET SecString = '|0|1|1|' WHERE EmployeeID = 'P11OFF' AND SecModule = 31")
+        Assert.Contains("You don't have VelroVio Permissions", Send(b, "lnkSave", "txtEmployee", "P11E1", "txtActivity", "P11ACT2", "txtControlHours", "8"))
+        Assert.Equal("0", site.Query("SELECT COUNT(*) FROM EmployeeProjectData WHERE ProjectID = 'P11-OFF'"))
+    End Sub
+
+    <Fact>
     Public Sub AssignedStateOfAProjectIsShown()
         Dim html As String = Open("projectcontrol.aspx", "P11-SRC").Html
         Assert.Equal({True, False, True, False, True, False}, {Ticked(html, "P11E1"), Ticked(html, "P11E2"), Ticked(html, "P11ACT1"), Ticked(html, "P11ACT2"), Ticked(html, "P11EXP1"), Ticked(html, "P11EXP2")})
@@ -146,6 +159,7 @@ Public Class ProjectControlTests
         Assert.Contains("RefreshOpener", Send(b, "", "txtProject", "P11-SRC", "ddProjectGroup", "P11PG", "btnClone", "Clone"))
         Assert.Equal("1:P11E1,2:P11ACT1,3:P11EXP1", Controls("P11-C"))
         Assert.Equal("1:P11E1,2:P11ACT1,3:P11EXP1", Controls("P11-D"))
+        Assert.Equal("0", site.Query("SELECT COUNT(*) FROM ProjectControl WHERE ProjectID = ''"))
     End Sub
 
     ''' <summary>The time card's and expense log's lookup tables (AJAX GetDataTables) with project control on.</summary>

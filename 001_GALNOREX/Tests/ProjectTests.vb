@@ -52,6 +52,7 @@ Public Class ProjectTests
         Assert.Equal("$710.00", Field(b, "lblTotAmtBillable"))
         Assert.Equal("$600.00", Field(b, "lblTotalAmtOwed"))
         Assert.Equal("7.10%", Field(b, "lblEarnedValuePercent"))
+        Assert.Equal("12.00", Field(b, "LblTotalBHours"))
     End Sub
 
     <Fact>
@@ -81,6 +82,13 @@ Public Class ProjectTests
         Dim b As Browser = OpenProject("P4-UPD")
         Post(b, New Dictionary(Of String, String) From {{"txtName", "Renamed"}, {"cmbStatus", "InActive"}, {"__EVENTTARGET", "lnkUpdate"}})
         Assert.Equal("Renamed|InActive|P4-UPD", site.Query("SELECT ProjectName || '|' || ProjectStatus || '|' || ProjectCode FROM Project WHERE ProjectID = 'P4-UPD:1'"))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateOfAPhaseTakesItsPercentOfTheContractAmount()
+        Dim b As Browser = OpenProject("P4-PHS")
+        Post(b, New Dictionary(Of String, String) From {{"txtPhasePercent", "50"}, {"__EVENTTARGET", "lnkUpdate"}})
+        Assert.Equal("500", site.Query("SELECT ProjectConAmt::float FROM Project WHERE ProjectID = 'P4-PHS:2'"))
     End Sub
 
     <Fact>

@@ -198,6 +198,14 @@ Public Class TimeCardTests
         Assert.Equal("2 0 -1 75 35", Entries("T5CMP", "2026-06-19"))
     End Sub
 
+    <Fact>
+    Public Sub CalendarPicksADateOfTheCurrentYears()
+        Dim b As Browser = ShowWeek("TC2.aspx", "T5EMP", #6/10/2026#)
+        ' The calendar shows the week's month; a day is picked by its number of days from 1/1/2000.
+        b.Post(Fields("txtEmpProj", "T5EMP", "__EVENTTARGET", "Calendar1", "__EVENTARGUMENT", CStr((#6/24/2026# - #1/1/2000#).Days)))
+        Assert.Contains("<option selected=""selected"" value=""24"">", Regex.Match(b.Html, "<select name=""ddDay"".*?</select>", RegexOptions.Singleline).Value)
+    End Sub
+
     ' ---- refusals of a save ----
 
     <Fact>
@@ -211,6 +219,14 @@ Public Class TimeCardTests
         Assert.Contains("that is more than 7 days in advance.", b.Html)
         SaveEntry(b, "T5P1", "T5DES", Today.AddDays(7), "1")
         Assert.Equal("1", site.Query("SELECT COUNT(*) FROM TimeEntry WHERE EmployeeID = 'T5LIM'"))
+    End Sub
+
+    <Fact>
+    Public Sub OnABudgetsProjectOnlyTheBudgetsEmployeeGroupRecordsTime()
+        Dim b As Browser = ShowWeek("TC2.aspx", "T5EMP", #11/11/2026#)
+        SaveEntry(b, "T5P3", "T5DES", #11/11/2026#, "1")
+        Assert.Contains("You are not allowed to record time against this", b.Html)
+        Assert.Equal("", Entries("T5EMP", "2026-11-11"))
     End Sub
 
     <Fact>
@@ -237,8 +253,10 @@ Public Class TimeCardTests
     Public Sub SimpleTimeCardAddsARow()
         Dim b As Browser = ShowWeek("SimpleTE.aspx", "T5EMP", #6/10/2026#)
         Dim rows As Integer = Regex.Matches(b.Html, "\$txtProjectID""").Count
-        b.Post(Fields("txtEmpProj", "T5EMP", "__EVENTTARGET", "lnkNew"))
+        b.Post(Fields("txtEmpProj", "T5EMP", "gridTESimple$ctl02$H3", "2", "__EVENTTARGET", "lnkNew"))
         Assert.Equal(rows + 1, Regex.Matches(b.Html, "\$txtProjectID""").Count)
+        ' Hours typed and not yet saved stay in their row.
+        Assert.Equal("2", InputValue(b.Html, "gridTESimple$ctl02$H3"))
     End Sub
 
     <Fact>

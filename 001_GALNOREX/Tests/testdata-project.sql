@@ -21,6 +21,10 @@ INSERT INTO Project (ProjectID, ProjectCode, ProjectPhase, ProjectName, ClientID
   ('P4-MAIN:1', 'P4-MAIN', '1', 'Has a phase', 'P4CLI', 'P4MGR', 'Main', 'Hourly', 0, '2025-03-04', NULL, NULL, '', '2026-01-01'),
   ('P4-MAIN:2', 'P4-MAIN', '2', 'The phase', 'P4CLI', 'P4MGR', 'Active', 'Hourly', 0, '2025-03-04', NULL, NULL, '', '2026-01-01');
 UPDATE Project SET ParentProjectID = 'P4-MAIN:1', ProjectIsPhase = -1 WHERE ProjectID = 'P4-MAIN:2';
+-- A phase of P4-MAIN with a contract amount of 1000.
+INSERT INTO Project (ProjectID, ProjectCode, ProjectPhase, ProjectName, ClientID, EmployeeID, ProjectStatus, ProjectConType, ProjectConAmt,
+    ProjectStartDate, ParentProjectID, ProjectIsPhase, LastUpdated) VALUES
+  ('P4-PHS:2', 'P4-PHS', '2', 'Part phase', 'P4CLI', 'P4MGR', 'Active', 'Hourly', 1000, '2025-03-04', 'P4-MAIN:1', -1, '2026-01-01');
 INSERT INTO ProjectGroupDetail (PGID, ProjectID) VALUES ('ALL', 'P4-DEL:1');
 -- P4-OPEN: regular 10 h at cost 20 / bill 50 (+10 % tax1), extra 2 h at cost 30 / bill 60; expenses 3 x 10
 -- reimbursable (charged 40) and 2 x 5 not; an invoice of 1000 with 400 paid.

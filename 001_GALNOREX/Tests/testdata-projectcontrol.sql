@@ -21,13 +21,15 @@ INSERT INTO ProjectControl (ProjectControlID, ProjectID, ControlType, ControlID,
   ('11c00000-0000-0000-0000-000000000005', 'P11-TC', 1, 'P11E2', now()),
   ('11c00000-0000-0000-0000-000000000006', 'P11-TC', 2, 'P11ACT2', now());
 INSERT INTO ProjectGroup (PGID, PGName) VALUES ('P11PG', 'Clone targets');
-INSERT INTO ProjectGroupDetail (PGID, ProjectID) VALUES ('P11PG', 'P11-C'), ('P11PG', 'P11-D');
+-- P11-C stands in the group twice.
+INSERT INTO ProjectGroupDetail (PGID, ProjectID) VALUES ('P11PG', 'P11-C'), ('P11PG', 'P11-D'), ('P11PG', 'P11-C');
 INSERT INTO EmployeeProjectData (LineID, ProjectID, EmployeeID, ActivityID, ExpID, ControlHours, ControlUnits) VALUES
   ('11d00000-0000-0000-0000-000000000001', 'P11-A', 'P11E1', 'P11ACT1', NULL, 40, 0),
   ('11d00000-0000-0000-0000-000000000002', 'P11-A', 'P11E2', NULL, 'P11EXP1', 0, 12),
   ('11d00000-0000-0000-0000-000000000003', 'P11-U', 'P11E1', 'P11ACT1', NULL, 10, 0),
   ('11d00000-0000-0000-0000-000000000004', 'P11-X', 'P11E1', 'P11ACT1', NULL, 10, 0);
 -- A user whose project-control security (module 31) allows use and add new but not update.
--- (The login's readers of modules 8, 10, 13, 20 and 23 need rows once security is on.)
 INSERT INTO WebSecurity (EmployeeID, SecModule, SecString) VALUES ('P11SEC', 8, '1|1'), ('P11SEC', 10, '1|1'),
   ('P11SEC', 13, '1|1'), ('P11SEC', 20, '1|1'), ('P11SEC', 23, '1|1|1'), ('P11SEC', 31, '|1|0|1|');
+-- A user whose project-control rights a test takes away while the page is open.
+INSERT INTO WebSecurity (EmployeeID, SecModule, SecString) VALUES ('P11OFF', 31, '|1|1|1|');

@@ -9,6 +9,11 @@ INSERT INTO Employee (EmployeeID, EmpFName, EmpLName, Status, IsSub, EmpBillRate
   ('T5LIM', 'Lim', 'Ited', 'Active', 0, 70, 30, 0, 0, 0, NULL, NULL, NULL, 1);
 INSERT INTO Project (ProjectID, ProjectName, ProjectStatus, FSID) VALUES
   ('T5P1', 'Card Project One', 'Active', 'T5FS'), ('T5P2', 'Card Project Two', 'Active', NULL);
+-- T5P3's budget lets only its employee group, which holds T5CMP, record time.
+INSERT INTO Project (ProjectID, ProjectName, ProjectStatus, BudgetID, Use_EmpfromBudgetOnly) VALUES ('T5P3', 'Card Project Three', 'Active', 'T5BUD', -1);
+INSERT INTO Budget (BudgetID, BudgetGroupDesc) VALUES ('T5BUD', 'Card budget');
+INSERT INTO BudgetActivity (BAID, BudgetID, EGID) VALUES ('a5000000-0000-0000-0000-000000000200', 'T5BUD', 'T5EG');
+INSERT INTO EmployeeGroupDetail (EGID, EmployeeID) VALUES ('T5EG', 'T5CMP');
 INSERT INTO Activity (ActivityID, ActivityDescription, ActivityBillable, AC_BillRate) VALUES
   ('T5DES', 'Design', -1, 0), ('T5MTG', 'Meeting', -1, 75);
 INSERT INTO FeeSchedule (FSID, FSName, Status) VALUES ('T5FS', 'Card fees', 'Active');

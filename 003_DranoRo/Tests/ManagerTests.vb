@@ -220,6 +220,24 @@ Public Class ManagerTests
     End Sub
 
     <Fact>
+    Public Sub Close_Cancelled_LeavesTheDatabaseOpen()
+        ManagerDb.Scalar("UPDATE Project SET AutoApproveTE = 0")
+        Dim f As frmWebiServer
+        Using m As New Modal()
+            f = OpenManager(NewFolder())
+            Verify(f)
+            f.cmdCS.PerformClick()
+            f.chkAutopostTE.Checked = True
+        End Using
+        Using m As New Modal("Cancel", "No")
+            f.Close()
+            f.cmdAATE.PerformClick()
+            Assert.Equal(2L, ManagerDb.Scalar("SELECT count(*) FROM Project WHERE AutoApproveTE = -1"))
+            f.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub About_ShowsTheVersionAndClosesOnClick()
         Using m As New Modal()
             Dim f As frmWebiServer = OpenManager(NewFolder())
