@@ -57,7 +57,6 @@ Public Class TimeExpense_SimpleTE
 
     Dim dtNew As New Data.DataTable
     Private obj_GetDataTable As GALNOREX.AJAXEngine.GetDataTables
-    Dim IGNORE_OTRatesFor_COMP_VAC_SICK_HOL As Boolean = False
     'the time entry primary key of all recorded time entries for a page load.
     Private fs_InsertedGUIDArray As String = ""
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load

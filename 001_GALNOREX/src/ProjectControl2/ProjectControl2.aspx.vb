@@ -96,8 +96,7 @@ Partial Class Project_ProjectControl2
             Response.End()
         End If
         fp_GetPCSecurity(Session("gs_UserID"))
-        ' Checked here as well as at PreRender, so that a click from a user without access runs no
-        ' handler.
+        ' Checked at load, before the click handlers, so that a user without access changes nothing.
         If Session("gb_SecurityOn") = True Then
             If Session("PCSecurity")(0) = 0 Then
                 Response.Write("<left><font face=Arial><b>You don't have VelroVio Permissions to access this page.<br>Please contact your System Administrator.<br>Thank You!")
@@ -250,11 +249,6 @@ Partial Class Project_ProjectControl2
         objusermgmt.fp_BindGridCheckBox(dt, gridEmpControlData, "chkIsExpense", "IsExpense", CShort(gridEmpControlData.CurrentPageIndex * gridEmpControlData.PageSize), Page, 2, -1)
 
         If Session("gb_SecurityOn") = True Then
-            If Session("PCSecurity")(0) = 0 Then
-                Response.Write("<left><font face=Arial><b>You don't have VelroVio Permissions to access this page.<br>Please contact your System Administrator.<br>Thank You!")
-                Response.End()
-            End If
-
             If Session("PCSecurity")(1) = 0 Then
                 cmdUpdate.Enabled = False
                 lnkUpdate.Enabled = False
