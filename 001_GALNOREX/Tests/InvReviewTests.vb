@@ -99,6 +99,15 @@ Public Class InvReviewTests
     End Sub
 
     <Fact>
+    Public Sub RecurringInvoicePrintsOnTheRecurringTemplate()
+        IO.Directory.CreateDirectory(IO.Path.Combine(site.Root, "Reports(SQL)"))
+        IO.File.WriteAllText(IO.Path.Combine(site.Root, "Reports(SQL)", "Recurring Inv.rpc"), "")
+        Dim b As Browser = SelectInvoice("IR907")
+        Post(b, "__EVENTTARGET", "lnkPrint")
+        Assert.Contains("Reports(SQL)\Recurring Inv.rpc</div>", b.Get("Reports/Report_View.aspx"))
+    End Sub
+
+    <Fact>
     Public Sub PostMarksJointInvoicePrinted()
         Dim b As Browser = SelectInvoice("IR901")
         Assert.Contains("Selected Invoice(s) were successfully Posted!", Post(b, "__EVENTTARGET", "lnkMarkPrinted"))

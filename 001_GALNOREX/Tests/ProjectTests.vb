@@ -44,6 +44,7 @@ Public Class ProjectTests
         Assert.Equal("P4 Net 30", Field(b, "ddProjectTerm"))
         Assert.Equal("P4 Land", Field(b, "ddProjectCurrency"))
         Assert.Equal("3/4/2025", Field(b, "cmbStartMonth") & "/" & Field(b, "cmbStartDay") & "/" & Field(b, "cmbStartYear"))
+        Assert.Equal("6/30/2060", Field(b, "cmbDDMonth") & "/" & Field(b, "cmbDDDay") & "/" & Field(b, "cmbDDYear"))
         ' Labor: 10 h at 20/50 (+10 % tax), extra 2 h at 30/60; expenses 3 x 10 billed 40 and 2 x 5; invoiced 1000, 400 paid.
         Assert.Equal("$260.00", Field(b, "lblTotLbrCostAmt"))
         Assert.Equal("$670.00", Field(b, "lblTotLbrBillAmt"))

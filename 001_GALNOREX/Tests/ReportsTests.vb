@@ -12,6 +12,7 @@ Public Class ReportsTests
         ' A firm's own invoice template (the template choice takes it when the file is there).
         Directory.CreateDirectory(Path.Combine(site.Root, "Reports(SQL)"))
         File.WriteAllText(Path.Combine(site.Root, "Reports(SQL)", "Custom Inv.rpc"), "")
+        File.WriteAllText(Path.Combine(site.Root, "Reports(SQL)", "O'Neil Inv.rpc"), "")
         File.WriteAllText(Path.Combine(site.Root, "ReportHandOver.aspx"), "<%@ Page Language=""C#"" AutoEventWireup=""false"" Inherits=""GALNOREX.Tests.ReportHandOver"" %><form runat=""server""></form>")
     End Sub
 
@@ -56,7 +57,10 @@ Public Class ReportsTests
         Dim b As Browser = OpenFromNavigator("Linkbutton50")
         Dim last As Integer = CInt(Math.Ceiling(CInt(site.Query("SELECT COUNT(*) FROM Project")) / 20))
         Assert.Contains("Page 2 of " & last, b.Post(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnknext"}}))
+        ' Another user's one-page report does not disable this report's next link on its page 1.
+        HandOver("report=Project Master File (Details)&ProjectID=R10-P03")
         Assert.Contains("Page 1 of " & last, b.Post(New Dictionary(Of String, String) From {{"__EVENTTARGET", "PreviousPageLink"}}))
+        Assert.DoesNotContain("<a id=""lnknext"" class=""aspNetDisabled"">", b.Html)
         Assert.Contains("<a id=""lnkfirst"" class=""aspNetDisabled"">", b.Html)
         Assert.Contains("Page " & last & " of " & last, b.Post(New Dictionary(Of String, String) From {{"__EVENTTARGET", "LastPageLink2"}}))
         Assert.Contains("<a id=""lnknext"" class=""aspNetDisabled"">", b.Html)
@@ -74,6 +78,9 @@ Public Class ReportsTests
             If format = "PDF" Then Assert.StartsWith("%PDF", exported)
             b.Get("Reports/Report_View.aspx")
         Next
+        ' A quote in the report's file name stays inside the script's string.
+        b = HandOver("report=IR&AllowtoPrintPrevInvs_IR=True&IR_InvNum=R10-INV1&IR_IsManualInv=False&IR_ContractType=Fixed&IR_IsJointInv=False&IR_ProjectInvoiceType=Custom&IR_ProjectInvoiceFile=O'Neil Inv.rpc")
+        Assert.Matches("window.open\('\.\./ReportExports/[^/]+/O\\u0027Neil Inv\.pdf'", b.Post(New Dictionary(Of String, String) From {{"__EVENTTARGET", "lnkExport"}, {"cmbExportType", "PDF"}}))
     End Sub
 
     <Fact>

@@ -25,6 +25,11 @@ INSERT INTO TransactionTable (TransactionID, TransactionInvNum, IsDraft, Transac
 -- IR906 is a manual invoice on the hourly project IR-P1, which has no invoice file of its own.
 INSERT INTO TransactionTable (TransactionID, TransactionInvNum, IsDraft, TransactionInvSendBillFlag, ProjectID, EmployeeID, InvoiceDate,
   TransactionInvBillAmt, ServiceAmt, TransactionManInv) VALUES ('f7000000-0000-0000-0000-000000000011', 'IR906', 0, 'Y', 'IR-P1', 'ADMIN', '2026-05-03', 70, 70, -1);
+-- IR907 is on the recurring project IR-P4; recurring invoices have a template setting of their own.
+INSERT INTO Project (ProjectID, ProjectName, ClientID, EmployeeID, ProjectConType) VALUES ('IR-P4', 'Monthly Care', 'IRC3', 'ADMIN', 'Recurring');
+INSERT INTO TransactionTable (TransactionID, TransactionInvNum, IsDraft, TransactionInvSendBillFlag, ProjectID, EmployeeID, InvoiceDate,
+  TransactionInvBillAmt, ServiceAmt) VALUES ('f7000000-0000-0000-0000-000000000013', 'IR907', 0, 'Y', 'IR-P4', 'ADMIN', '2026-05-04', 80, 80);
+INSERT INTO WebSettings (EmployeeID, SettingName, SettingValue) VALUES ('', 'MODULE_REPORTS_RECURRINGINV', 'Recurring Inv.rpc');
 -- Payments are rows of their own under the invoice's number (IR900 part paid, IR905 paid).
 -- Time, expenses and billing schedule posted on invoice 1000.
 INSERT INTO TimeEntry (TEID, TEBillStatus, TransactionID) VALUES ('f7000000-0000-0000-0000-000000000101', 'B', 'f7000000-0000-0000-0000-000000000001'),

@@ -21,6 +21,8 @@ INSERT INTO Project (ProjectID, ProjectCode, ProjectPhase, ProjectName, ClientID
   ('P4-MAIN:1', 'P4-MAIN', '1', 'Has a phase', 'P4CLI', 'P4MGR', 'Main', 'Hourly', 0, '2025-03-04', NULL, NULL, '', '2026-01-01'),
   ('P4-MAIN:2', 'P4-MAIN', '2', 'The phase', 'P4CLI', 'P4MGR', 'Active', 'Hourly', 0, '2025-03-04', NULL, NULL, '', '2026-01-01');
 UPDATE Project SET ParentProjectID = 'P4-MAIN:1', ProjectIsPhase = -1 WHERE ProjectID = 'P4-MAIN:2';
+-- A due date beyond the due-date year list.
+UPDATE Project SET DueDate = '2060-06-30' WHERE ProjectID = 'P4-OPEN:1';
 -- A phase of P4-MAIN with a contract amount of 1000.
 INSERT INTO Project (ProjectID, ProjectCode, ProjectPhase, ProjectName, ClientID, EmployeeID, ProjectStatus, ProjectConType, ProjectConAmt,
     ProjectStartDate, ParentProjectID, ProjectIsPhase, LastUpdated) VALUES

@@ -279,10 +279,12 @@ Partial Public Class InvReview
         cmdCmd = Nothing
         Exit Function
 
-' Errors raised while closing the reader are ignored, and the function returns False. Statements
-' already run are not undone here.
+' The error is shown, and the function returns False. Errors raised while closing the reader are
+' ignored. Statements already run are not undone here.
 ErrTag:
+        strSQL = "Error! The invoice could not be reversed: " & Err.Description
         On Error Resume Next
+        Page.ClientScript.RegisterClientScriptBlock(GetType(InvReview), "Alert Message", "<script language=Javascript> alert('" & ff_JsStringEncode(strSQL) & "'); </script>")
         If cmdReader.IsClosed = False Then
             cmdReader.Close()
         End If
@@ -410,11 +412,10 @@ ErrTag:
                     Exit Sub
                 End If
 
-                ' Select Case takes the first matching Case, so "Recurring" resolves to the
-                ' fixed-invoice setting. A contract type not listed leaves the file empty while
-                ' the type is set to Custom.
+                ' "Recurring" has a setting of its own below. A contract type not listed leaves
+                ' the file empty while the type is set to Custom.
                 Select Case Session("IR_ContractType")
-                    Case "Fixed", "Recurring", "Recurring With Cap", "Recurring + Expense"
+                    Case "Fixed", "Recurring With Cap", "Recurring + Expense"
                         Session("IR_ProjectInvoiceFile") = GlobalProcedures.gf_GetSettings(CType(Session("cnGlobal"), OleDb.OleDbConnection), "MODULE_REPORTS_FIXEDINV", "", False, "") & ""
                     Case "Hourly"
                         Session("IR_ProjectInvoiceFile") = GlobalProcedures.gf_GetSettings(CType(Session("cnGlobal"), OleDb.OleDbConnection), "MODULE_REPORTS_HOURLYINV", "", False, "") & ""

@@ -420,7 +420,7 @@ Partial Public Class Project
                     End If
 
                 Catch ex As Exception
-
+                    Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Load Error Alert", "<script language=Javascript> alert('Error! Ocurred while loading data.' ); </script>")
                 Finally
                     If xdrProject IsNot Nothing Then
                         xdrProject.Close()

@@ -263,6 +263,7 @@ Partial Public Class Project
                 cmbDDMonth.SelectedValue = "MM"
             End If
             If IsDBNull(Session("DueDateYear")) = False Then
+                If cmbDDYear.Items.FindByText(Session("DueDateYear")) Is Nothing Then cmbDDYear.Items.Add(CStr(Session("DueDateYear")))
                 cmbDDYear.SelectedValue = Session("DueDateYear")
             Else
                 cmbDDYear.SelectedValue = "YYYY"

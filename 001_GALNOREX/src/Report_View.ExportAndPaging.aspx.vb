@@ -12,10 +12,17 @@ Partial Public Class Report_View
     Implements System.Web.SessionState.IRequiresSessionState
 
     ''' <summary>
-    ''' Shared, so one value serves every session in the application. It is set only by
+    ''' Kept in the page's ViewState, so each viewer has its own value. It is set only by
     ''' GetLastPageNumber.
     ''' </summary>
-    Private Shared LastPageNumber As Integer
+    Private Property LastPageNumber As Integer
+        Get
+            Return CInt(ViewState("LastPageNumber"))
+        End Get
+        Set(ByVal value As Integer)
+            ViewState("LastPageNumber") = value
+        End Set
+    End Property
 
 
     Private Sub fp_ExportReport(ByVal exportFormat As String)
@@ -108,7 +115,7 @@ Partial Public Class Report_View
             MaintainScrollPositionOnPostBack = False
             ' The script runs when the page reaches the browser and opens the exported file in a
             ' separate window.
-            Page.ClientScript.RegisterClientScriptBlock(GetType(Report_View), "ExpWinScript", "<script language=Javascript> var ExpWnd=window.open('" & lsExportReportName & "','Export','status=0,top=20,left=70,toolbar=0,height=700,scrollbars=1,resizable=1, width=760');ExpWnd.focus()</script>")
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Report_View), "ExpWinScript", "<script language=Javascript> var ExpWnd=window.open('" & HttpUtility.JavaScriptStringEncode(lsExportReportName) & "','Export','status=0,top=20,left=70,toolbar=0,height=700,scrollbars=1,resizable=1, width=760');ExpWnd.focus()</script>")
         Catch ex As Exception
             ' The exception text is encoded because gf_BuildHTMLErrMsg places Details into the
             ' HTML as is.

@@ -69,12 +69,12 @@ Partial Public Class TimeEntryPage : Inherits System.Web.UI.Page
                     ls_sql1 = "SELECT SUM(TimeEntry.aHours)" & _
                         " FROM TimeEntry" & _
                         " WHERE EmployeeID = '" & pEmployeeID & "'" & _
-                        " AND TimeEntry.TEDate = '" & ld_CurDate & "';"
+                        " AND TimeEntry.TEDate = '" & ld_CurDate.ToString("s", System.Globalization.CultureInfo.InvariantCulture) & "';"
                 Else
                     ls_sql1 = "SELECT SUM(TimeEntry.aHours)" & _
                         " FROM TimeEntry" & _
                         " WHERE EmployeeID = '" & pEmployeeID & "'" & _
-                        " AND TimeEntry.TEDate = #" & ld_CurDate & "#;"
+                        " AND TimeEntry.TEDate = #" & ld_CurDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "#;"
                 End If
 
                 lcmdUserInfo.CommandText = ls_sql1
@@ -124,6 +124,7 @@ Partial Public Class TimeEntryPage : Inherits System.Web.UI.Page
                 End If
 
                 lcmdUserInfo.CommandText = ls_sql1
+                fl_CurHours = 0
                 If IsDBNull(lcmdUserInfo.ExecuteScalar) = False Then fl_CurHours = lcmdUserInfo.ExecuteScalar
                 fl_SumHours = fl_CurHours
                 fl_CurHours = fl_CurHours + pHours
@@ -166,14 +167,14 @@ Partial Public Class TimeEntryPage : Inherits System.Web.UI.Page
                 ls_sql1 = "SELECT SUM(TimeEntry.aHours)" & _
                     " FROM TimeEntry" & _
                     " WHERE EmployeeID = '" & pEmployeeID & "'" & _
-                    " AND TimeEntry.TEDate BETWEEN '" & ld_CurDate & "' AND '" & ld_WkEndDate & "';"
+                    " AND TimeEntry.TEDate BETWEEN '" & ld_CurDate.ToString("s", System.Globalization.CultureInfo.InvariantCulture) & "' AND '" & ld_WkEndDate.ToString("s", System.Globalization.CultureInfo.InvariantCulture) & "';"
             Else
                 ld_CurDate = FormatDateTime(ld_CurDate, DateFormat.ShortDate)
                 ld_WkEndDate = FormatDateTime(ld_WkEndDate, DateFormat.ShortDate)
                 ls_sql1 = "SELECT SUM(TimeEntry.aHours)" & _
                     " FROM TimeEntry" & _
                     " WHERE EmployeeID = '" & pEmployeeID & "'" & _
-                    " AND TimeEntry.TEDate BETWEEN #" & ld_CurDate & "# AND #" & ld_WkEndDate & "#;"
+                    " AND TimeEntry.TEDate BETWEEN #" & ld_CurDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "# AND #" & ld_WkEndDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "#;"
             End If
 
             lcmdUserInfo.CommandText = ls_sql1

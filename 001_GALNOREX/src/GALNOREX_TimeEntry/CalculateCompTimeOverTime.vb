@@ -360,6 +360,9 @@ Public Class CalculateCompTimeOverTime
         Dim ExtraHours As Double = _aHours
         Dim CompRegularHours As Double = _aHours
 
+        ' The flags of an earlier calculation on this instance do not carry over.
+        _IsOTEntry = False
+        _CompTime = False
         GetLoggedHours()
 
         If _IsOTChecked Then
@@ -467,7 +470,8 @@ Public Class CalculateCompTimeOverTime
         ' Leave, holiday and comp activity codes never count as overtime. Only the flag is
         ' cleared; the hour split above stays as calculated.
         If _IsOTEntry Then
-            For i As Integer = 0 To _CustomizableActivityCodes.Length - 1
+            ' Slots 0 to 3 only, as in the comp time loop below.
+            For i As Integer = 0 To _CustomizableActivityCodes.Length - 2
                 If _ActivityCode = _CustomizableActivityCodes(i) Then
                     _IsOTEntry = False
                     Exit For
