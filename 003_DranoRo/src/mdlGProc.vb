@@ -278,7 +278,7 @@ Module mdlGProc
 
         l_veryOldVersion = False
 
-        l_UpdateText = gf_GetWebDoc("http://www.vendor.example/UserService/GALNOREXUpdates.txt", False)
+        l_UpdateText = gf_GetWebDoc("https://www.vendor.example/UserService/GALNOREXUpdates.txt", False)
         If l_UpdateText = "" Then Exit Sub
 
 oldversioncheck:
@@ -330,7 +330,8 @@ oldversioncheck:
 
                 l_UpdateText = ""
                 If Not MessageOnly Then
-                    l_UpdateText = gf_GetWebDoc(l_UpgradeLink, False, , , , , , True)
+                    ' The update is saved and later run, so it is taken only over https.
+                    If l_UpgradeLink.StartsWith("https://", StringComparison.OrdinalIgnoreCase) Then l_UpdateText = gf_GetWebDoc(l_UpgradeLink, False, , , , , , True)
                 Else
 
                     l_UpgradeFromVersion = l_NewMajorVersion & "." & l_NewMinorVersion & "." & l_NewServiceVersion
@@ -369,7 +370,7 @@ oldversioncheck:
         Else
 
             If l_veryOldVersion Then
-                l_UpdateText = gf_GetWebDoc("http://www.vendor.example/UserService/GALNOREXUpdates.txt", False)
+                l_UpdateText = gf_GetWebDoc("https://www.vendor.example/UserService/GALNOREXUpdates.txt", False)
                 l_veryOldVersion = False
 
                 GoTo oldversioncheck
