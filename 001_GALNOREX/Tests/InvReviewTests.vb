@@ -107,22 +107,38 @@ Public Class InvReviewTests
         Assert.Contains("Reports(SQL)\Recurring Inv.rpc</div>", b.Get("Reports/Report_View.aspx"))
     End Sub
 
+    ''' <summary>A joint invoice's rows are all marked; a blank joint flag reads as not joint.</summary>
     <Fact>
     Public Sub PostMarksJointInvoicePrinted()
-        Dim b As Browser = SelectInvoice("IR901")
-        Assert.Contains("Selected Invoice(s) were successfully Posted!", Post(b, "__EVENTTARGET", "lnkMarkPrinted"))
-        Assert.Equal("B|B", site.Query("SELECT string_agg(TransactionInvSendBillFlag, '|') FROM TransactionTable WHERE TransactionInvNum = 'IR901'"))
+        For Each invoice As String() In {({"IR901", "B|B"}), ({"IR908", "B"})}
+            Dim b As Browser = SelectInvoice(invoice(0))
+            Assert.Contains("Selected Invoice(s) were successfully Posted!", Post(b, "__EVENTTARGET", "lnkMarkPrinted"))
+            Assert.Equal(invoice(1), site.Query("SELECT string_agg(TransactionInvSendBillFlag, '|') FROM TransactionTable WHERE TransactionInvNum = '" & invoice(0) & "'"))
+        Next
     End Sub
 
     <Fact>
     Public Sub ProcessingDraftGivesItTheNextInvoiceNumber()
-        Dim nextNum As Integer = CInt(site.Query("SELECT LastInvNum FROM Miscellaneous").Trim("{"c, "}"c)) + 1
-        Dim b As Browser = Open()
-        Post(b, "chkDraftInv", "on", "__EVENTTARGET", "chkDraftInv")
-        Assert.Equal({"<IR6>"}, Listed(Post(b, "chkDraftInv", "on", "chkInv", "on", "lbInvNo", "<IR6>", "__EVENTTARGET", "lnkRefresh")))
-        Post(b, "chkDraftInv", "on", "__EVENTTARGET", "gridIR$ctl03$ctl00")
-        Assert.DoesNotContain("<IR6>", Listed(Post(b, "chkDraftInv", "on", "__EVENTTARGET", "lnkMarkPrinted")))
-        Assert.Equal(nextNum & "|0", site.Query("SELECT TransactionInvNum || '|' || IsDraft FROM TransactionTable WHERE TransactionID = 'f7000000-0000-0000-0000-000000000009'"))
+        Dim counter As String = site.Query("SELECT LastInvNum FROM Miscellaneous")
+        Dim nextNum As Integer = CInt(counter.Trim("{"c, "}"c)) + 1
+        Dim process = Function() As String
+                          Dim b As Browser = Open()
+                          Post(b, "chkDraftInv", "on", "__EVENTTARGET", "chkDraftInv")
+                          Assert.Equal({"<IR6>"}, Listed(Post(b, "chkDraftInv", "on", "chkInv", "on", "lbInvNo", "<IR6>", "__EVENTTARGET", "lnkRefresh")))
+                          Post(b, "chkDraftInv", "on", "__EVENTTARGET", "gridIR$ctl03$ctl00")
+                          Return Post(b, "chkDraftInv", "on", "__EVENTTARGET", "lnkMarkPrinted")
+                      End Function
+        Dim draft As String = "SELECT TransactionInvNum || '|' || IsDraft FROM TransactionTable WHERE TransactionID = 'f7000000-0000-0000-0000-000000000009'"
+        ' A counter that is not a number gives no next number, and the draft keeps its own.
+        site.Query("UPDATE Miscellaneous SET LastInvNum = '{A1}'")
+        Try
+            Assert.Contains("Error! The next invoice number could not be made", process())
+        Finally
+            site.Query("UPDATE Miscellaneous SET LastInvNum = '" & counter & "'")
+        End Try
+        Assert.Equal("<IR6>|-1", site.Query(draft))
+        Assert.DoesNotContain("<IR6>", Listed(process()))
+        Assert.Equal(nextNum & "|0", site.Query(draft))
     End Sub
 
     <Fact>

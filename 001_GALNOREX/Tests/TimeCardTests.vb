@@ -198,6 +198,31 @@ Public Class TimeCardTests
         Assert.Equal("2 0 -1 75 35", Entries("T5CMP", "2026-06-19"))
     End Sub
 
+    ''' <summary>A yearly comp-time period, under a culture whose calendar is not the Gregorian one (a culture the manager may set).</summary>
+    <Fact>
+    Public Sub YearlyCompTimePeriodIsTheYearOfTheEntry()
+        Dim cn As Object = Activator.CreateInstance(GetType(GALNOREX.mdlGProc).Assembly.GetType("System.Data.OleDb.OleDbConnection"),
+            "Provider=SQLOLEDB;Data Source=localhost;Initial Catalog=" & SiteFixture.Database & ";User ID=VelroVioSQL;Password=YOUR_DB_PASSWORD")
+        cn.Open()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("th-TH")
+        Try
+            Dim emp As New DataTable
+            For Each column As String In {"EmployeeID", "StandardDayHours", "StandardHours", "CompTimeHours", "AutoOTCheck", "CompTimeFreq"}
+                emp.Columns.Add(column, GetType(Object))
+            Next
+            emp.Rows.Add("T5CMP", 0, 0, 40, False, GALNOREX.BQENUMS.DORVEDOR_CompTimeFrequency.Yearly)
+            Dim calc As New GALNOREX.GALNOREX_TimeEntry.CalculateCompTimeOverTime(cn, GALNOREX.BQENUMS.DORVEDOR_DataBaseType.SQL) With {.EmployeeDataTable = emp, .TimeEntryDate = #7/1/2026#, .aHours = 2}
+            calc.CalculateOverTimeCompTime()
+            ' T5CMP's 80 hours of June 2026 are over the year's 40, so the 2 hours are all comp time.
+            Assert.True(calc.IsCompTimeEntry)
+            Assert.Equal(2.0, calc.ExtraHours)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+            cn.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub CalendarPicksADateOfTheCurrentYears()
         Dim b As Browser = ShowWeek("TC2.aspx", "T5EMP", #6/10/2026#)

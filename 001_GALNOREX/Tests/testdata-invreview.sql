@@ -30,6 +30,9 @@ INSERT INTO Project (ProjectID, ProjectName, ClientID, EmployeeID, ProjectConTyp
 INSERT INTO TransactionTable (TransactionID, TransactionInvNum, IsDraft, TransactionInvSendBillFlag, ProjectID, EmployeeID, InvoiceDate,
   TransactionInvBillAmt, ServiceAmt) VALUES ('f7000000-0000-0000-0000-000000000013', 'IR907', 0, 'Y', 'IR-P4', 'ADMIN', '2026-05-04', 80, 80);
 INSERT INTO WebSettings (EmployeeID, SettingName, SettingValue) VALUES ('', 'MODULE_REPORTS_RECURRINGINV', 'Recurring Inv.rpc');
+-- IR908's joint flag is blank (NULL), which is read as not joint.
+INSERT INTO TransactionTable (TransactionID, TransactionInvNum, IsDraft, TransactionInvSendBillFlag, ProjectID, EmployeeID, InvoiceDate,
+  TransactionInvBillAmt, ServiceAmt, TransactionJointInv) VALUES ('f7000000-0000-0000-0000-000000000014', 'IR908', 0, 'Y', 'IR-P2', 'ADMIN', '2026-05-05', 90, 90, NULL);
 -- Payments are rows of their own under the invoice's number (IR900 part paid, IR905 paid).
 -- Time, expenses and billing schedule posted on invoice 1000.
 INSERT INTO TimeEntry (TEID, TEBillStatus, TransactionID) VALUES ('f7000000-0000-0000-0000-000000000101', 'B', 'f7000000-0000-0000-0000-000000000001'),

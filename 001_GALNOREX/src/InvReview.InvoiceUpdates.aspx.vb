@@ -324,7 +324,8 @@ ErrTag:
         strTransactionInvSendBill = dtRows(0).Item("TransactionInvSendBill") & ""
         strTransactionInvNum = dtRows(0).Item("Inv#") & ""
         strTransactionID = dtRows(0).Item("TransactionID") & ""
-        blnJointInv = dtRows(0).Item("TransactionJointInv") & ""
+        ' A blank joint flag is read as not joint, as in fp_ReverseInvoice.
+        blnJointInv = (dtRows(0).Item("TransactionJointInv") & "").Trim <> "" AndAlso CBool(dtRows(0).Item("TransactionJointInv"))
         '**************************************************
         Dim blnInvoiceExists As Boolean
         ' A leading "<" marks a draft number. Drafts get the next free number and IsDraft = 0;
@@ -353,6 +354,11 @@ ErrTag:
             GlobalProcedures.gf_ExecuteQuery(CType(Session("cnGlobal"), OleDb.OleDbConnection), strSQL)
         Else
             Dim strNextInvNo As String = ff_funGetNextInvNo()
+            ' An empty number means the counter could not be read; the draft keeps its number.
+            If strNextInvNo = "" Then
+                Page.ClientScript.RegisterClientScriptBlock(GetType(InvReview), "Alert Message", "<script language=Javascript> alert('Error! The next invoice number could not be made from the last invoice number.'); </script>")
+                Exit Sub
+            End If
             ' Removes the counter braces, so "INV{106}" becomes "INV106".
             strNextInvNo = Replace(Replace(strNextInvNo, "{", ""), "}", "")
             strSQL = "UPDATE TransactionTable SET TransactionInvNum = '" & Replace(strNextInvNo, "'", "''") & "', IsDraft = 0 WHERE "
@@ -390,7 +396,7 @@ ErrTag:
         Session("IR_ContractType") = dtRows(0).Item("ProjectConType")
         Session("IR_InvNum") = dtRows(0).Item("Inv#")
         Session("IR_TransID") = dtRows(0).Item("TransactionID")
-        Session("IR_IsJointInv") = CBool(dtRows(0).Item("TransactionJointInv"))
+        Session("IR_IsJointInv") = (dtRows(0).Item("TransactionJointInv") & "").Trim <> "" AndAlso CBool(dtRows(0).Item("TransactionJointInv"))
         Session("IR_IsManualInv") = CBool(dtRows(0).Item("TransactionManInv"))
         Session("IR_ProjectInvoiceType") = dtRows(0).Item("InvType") & ""
         Session("IR_ProjectInvoiceFile") = dtRows(0).Item("InvFile") & ""

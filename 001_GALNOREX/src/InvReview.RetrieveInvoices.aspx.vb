@@ -471,7 +471,7 @@ Partial Public Class InvReview
 
             drInv("ProjectIRateDays") = rsInvoices("cProjectIRateDays") & ""
             drInv("ProjectIRate") = rsInvoices("cProjectIRate") & ""
-            If CBool(rsInvoices("cTransactionJointInv")) Then
+            If Not IsDBNull(rsInvoices("cTransactionJointInv")) AndAlso CBool(rsInvoices("cTransactionJointInv")) Then
                 drInv(5) = "JOINT INV"
             Else
                 drInv(5) = rsInvoices("cProjectName") & ""
@@ -544,7 +544,7 @@ Partial Public Class InvReview
 
             End If
 
-            If CBool(rsInvoices("cTransactionJointInv")) Then
+            If Not IsDBNull(rsInvoices("cTransactionJointInv")) AndAlso CBool(rsInvoices("cTransactionJointInv")) Then
                 If drInv("ProjIDJoint") = "" Then
                     drInv("ProjIDJoint") = drInv("Project ID")
                 Else
@@ -595,7 +595,7 @@ Partial Public Class InvReview
             End If
 
 
-            If CBool(rsInvoices("cTransactionJointInv")) Then
+            If Not IsDBNull(rsInvoices("cTransactionJointInv")) AndAlso CBool(rsInvoices("cTransactionJointInv")) Then
 
                 drInv(33) = ff_getDueDate(True, _
                     rsInvoices("cProjectID") & "", _

@@ -209,9 +209,9 @@ Public Class CalculateCompTimeOverTime
 
             Case BQENUMS.DORVEDOR_CompTimeFrequency.Yearly
                 'Start Date
-                _StartDate = CDate("#1/1/" & _StartDate.Year & "#")
+                _StartDate = New Date(_StartDate.Year, 1, 1)
                 'End Date
-                _EndDate = CDate("#December 31 " & _StartDate.Year & "#")
+                _EndDate = New Date(_StartDate.Year, 12, 31)
         End Select
     End Sub
     ''' <summary>
