@@ -324,8 +324,7 @@ ErrTag:
         strTransactionInvSendBill = dtRows(0).Item("TransactionInvSendBill") & ""
         strTransactionInvNum = dtRows(0).Item("Inv#") & ""
         strTransactionID = dtRows(0).Item("TransactionID") & ""
-        ' A blank joint flag is read as not joint, as in fp_ReverseInvoice.
-        blnJointInv = (dtRows(0).Item("TransactionJointInv") & "").Trim <> "" AndAlso CBool(dtRows(0).Item("TransactionJointInv"))
+        blnJointInv = dtRows(0).Item("TransactionJointInv") & ""
         '**************************************************
         Dim blnInvoiceExists As Boolean
         ' A leading "<" marks a draft number. Drafts get the next free number and IsDraft = 0;
@@ -396,7 +395,7 @@ ErrTag:
         Session("IR_ContractType") = dtRows(0).Item("ProjectConType")
         Session("IR_InvNum") = dtRows(0).Item("Inv#")
         Session("IR_TransID") = dtRows(0).Item("TransactionID")
-        Session("IR_IsJointInv") = (dtRows(0).Item("TransactionJointInv") & "").Trim <> "" AndAlso CBool(dtRows(0).Item("TransactionJointInv"))
+        Session("IR_IsJointInv") = CBool(dtRows(0).Item("TransactionJointInv"))
         Session("IR_IsManualInv") = CBool(dtRows(0).Item("TransactionManInv"))
         Session("IR_ProjectInvoiceType") = dtRows(0).Item("InvType") & ""
         Session("IR_ProjectInvoiceFile") = dtRows(0).Item("InvFile") & ""

@@ -458,7 +458,8 @@ Partial Public Class InvReview
 
             drInv(7) = rsInvoices("cTransactionID").ToString
             drInv(8) = rsInvoices("cTransactionInvSendBillFlag") & ""
-            drInv(9) = rsInvoices("cTransactionJointInv") & ""
+            ' A blank (NULL) joint flag is read as not joint.
+            drInv(9) = If(IsDBNull(rsInvoices("cTransactionJointInv")), "0", rsInvoices("cTransactionJointInv") & "")
             drInv("TransactionManInv") = rsInvoices("cTransactionManInv") & ""
 
             drInv(11) = ""
@@ -471,7 +472,7 @@ Partial Public Class InvReview
 
             drInv("ProjectIRateDays") = rsInvoices("cProjectIRateDays") & ""
             drInv("ProjectIRate") = rsInvoices("cProjectIRate") & ""
-            If Not IsDBNull(rsInvoices("cTransactionJointInv")) AndAlso CBool(rsInvoices("cTransactionJointInv")) Then
+            If CBool(drInv(9)) Then
                 drInv(5) = "JOINT INV"
             Else
                 drInv(5) = rsInvoices("cProjectName") & ""
@@ -544,7 +545,7 @@ Partial Public Class InvReview
 
             End If
 
-            If Not IsDBNull(rsInvoices("cTransactionJointInv")) AndAlso CBool(rsInvoices("cTransactionJointInv")) Then
+            If CBool(drInv(9)) Then
                 If drInv("ProjIDJoint") = "" Then
                     drInv("ProjIDJoint") = drInv("Project ID")
                 Else
@@ -595,7 +596,7 @@ Partial Public Class InvReview
             End If
 
 
-            If Not IsDBNull(rsInvoices("cTransactionJointInv")) AndAlso CBool(rsInvoices("cTransactionJointInv")) Then
+            If CBool(drInv(9)) Then
 
                 drInv(33) = ff_getDueDate(True, _
                     rsInvoices("cProjectID") & "", _
